@@ -3,22 +3,10 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 Imports System.Windows.Interop
 
-Partial Public Class CommentPlayer
+Partial Public Class b
     Inherits Window
 
-    Friend WithEvents btnPlay As Label
-    Friend WithEvents btnStop As Label
-    Friend WithEvents lblVolume As Label
-    Friend WithEvents slVolume As Slider
-    Friend WithEvents btnPrev As Label
-    Friend WithEvents btnNext As Label
-    Friend WithEvents tbComment As Label
-    Friend WithEvents btnPrevFile As Label
-    Friend WithEvents btnNextFile As Label
-    Friend WithEvents btnSpeed As Label
 
-    Dim bMouseRightDown As Boolean
-    Dim bZoomLine As Boolean
     Dim bSliderButtonDown As Boolean
     Dim speedMenu As ContextMenu
     Dim currentSpeedMenu As MenuItem
@@ -42,12 +30,8 @@ Partial Public Class CommentPlayer
 
     Dim prevCursor As Cursor
 
-    Dim saveMousePointX As Double
     Dim saveMousePointY As Double
 
-    Dim bTimeDown As Boolean
-    Dim bPlayDown As Boolean
-    Dim bStopDown As Boolean
     Dim bPrevDown As Boolean
     Dim bNextDown As Boolean
     Dim bPrevFileDown As Boolean
@@ -56,7 +40,6 @@ Partial Public Class CommentPlayer
     Dim bCommentDown As Boolean
     Dim bVolumeDown As Boolean
 
-    Dim isCommentPause As Boolean
     Dim commentPauseSwTimer As Long
     Dim commentPauseLogElapsedMilliseconds As Long
 

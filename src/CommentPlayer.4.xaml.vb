@@ -655,7 +655,7 @@ Partial Public Class b
                 End If
                 ' The stopwatch runs only while playing. When paused it is zeroed, so elapsed time
                 ' starts from the new position.
-                If bPlaying = PLAY_STAT.PLAY_STAT_PLAY Then
+                If bPlaying = PLAY_STAT.PLAYING Then
                     clsCommon.sw.Restart()
                 Else
                     clsCommon.sw.Reset()
@@ -709,7 +709,7 @@ Partial Public Class b
                         clsCommon.getCurrentPosition(posMilliseconds)
                         clsCommon.currentPositionMilliseconds = posMilliseconds / 1000 / 10
 
-                        If bPlaying = PLAY_STAT.PLAY_STAT_PLAY Then
+                        If bPlaying = PLAY_STAT.PLAYING Then
                             clsCommon.sw.Restart()
                         Else
                             clsCommon.sw.Reset()

@@ -248,7 +248,7 @@ Partial Public Class b
                         currentPositionMilliseconds = (seekBarValue - skipSecondsPrev) * 1000
                     End If
 
-                    If bPlaying = PLAY_STAT.PlayStatStop Then 'Stop
+                    If bPlaying = PLAY_STAT.PLAYING Then
                         ' Both branches zero sw, because the full position is now held in
                         ' currentPositionMilliseconds. The branches differ only in whether sw
                         ' keeps running.
@@ -299,7 +299,7 @@ Partial Public Class b
                         currentPositionMilliseconds = (seekBarValue + skipSecondsNext) * 1000
                     End If
 
-                    If bPlaying = PLAY_STAT.PlayStatStop Then 'Stop
+                    If bPlaying = PLAY_STAT.PLAYING Then
                         sw.Restart()
                     Else
                         sw.Reset()
@@ -423,7 +423,7 @@ Partial Public Class b
 
                 End If
 
-                If bPlaying = PLAY_STAT.PlayStatStop Then 'Stop
+                If bPlaying = PLAY_STAT.PLAYING Then
                     sw.Restart()
                 Else
                     sw.Reset()

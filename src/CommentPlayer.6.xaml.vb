@@ -8,11 +8,9 @@ Imports System.Windows.Threading
 Imports commeon.clsCommon
 Imports DirectShowLib
 
-Partial Public Class CommentPlayer
+Partial Public Class b
     Inherits System.Windows.Window
 
-    Public bForceBmpRedraw As Boolean
-    Public bThumbBlockRefresh As Boolean
 
     Public commentCountBmp As RenderTargetBitmap
 
@@ -28,15 +26,6 @@ Partial Public Class CommentPlayer
     Private g_bdr As Border
     Private g_sv As ScrollViewer
 
-    Friend WithEvents CommentPlayer As CommentPlayer
-    Friend WithEvents canvas1 As System.Windows.Controls.Canvas
-    Friend WithEvents Slider1 As System.Windows.Controls.Label
-    Friend WithEvents btnOpenPlayList As System.Windows.Controls.Button
-    Friend WithEvents btnClearPlayList As System.Windows.Controls.Button
-    Friend WithEvents btnSortFileNamePlayList As System.Windows.Controls.Button
-    Friend WithEvents btnSortNicoIdPlayList As System.Windows.Controls.Button
-    Friend WithEvents btnSortUpdateDatePlayList As System.Windows.Controls.Button
-    Friend WithEvents btnShufflePlayList As System.Windows.Controls.Button
 
     ''' <summary>
     ''' Stops playback by pausing and seeking rather than tearing the graph down. With no file

@@ -12,8 +12,7 @@ Imports System.Drawing.Bitmap
 Imports System.Net.Security
 Imports System.Security.Cryptography.X509Certificates
 
-Partial Public Class _
-CommentPlayer
+Partial Public Class b
     Inherits System.Windows.Window
 
     Public Sub New()

@@ -41,7 +41,7 @@ Imports controlPanels
 Imports JikkyouList
 Imports JikkyouChecklist
 
-Partial Public Class MainWindow
+Partial Public Class b
     Inherits System.Windows.Window
 
     ''' <summary>

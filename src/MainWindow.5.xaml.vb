@@ -5,28 +5,16 @@ Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Input
 
-Partial Public Class CommentPlayer
+Partial Public Class b
     Inherits System.Windows.Window
 
-    Private bWindowFramRemove As Boolean
-    Private bWindowResizeBorder As Boolean
-    Public mainWindow As MainWindow
-    Public fpsTimer As Stopwatch
 
     Public CONTROL_PANEL_HEIGHT As Integer 'ウィンドウサイズからコントロールパネルサイズを除いた領域が描画サイズとなります。
     Public CAPTION_HEIGHT As Integer
 
     Private bThumbDisplay As Boolean
-    Private isPlayListAreaIn As Boolean
-    Private commentDrawHeight As Double
     Private topMargin As Double
 
-    Private lblMinBtn As System.Windows.Controls.Label
-    Private lblMaxBtn As System.Windows.Controls.Label
-    Private lblCloseBtn As System.Windows.Controls.Label
-    Private txtComment As System.Windows.Controls.TextBox
-    Friend WithEvents lblTime As System.Windows.Controls.Label
-    Friend WithEvents playListWrapPanel As System.Windows.Controls.WrapPanel
 
     Private Function getNicoscript(comment As String) As String()
 
@@ -418,8 +406,6 @@ frameChangeSet:
 CONTROL_POINT:
     End Sub
 
-    Private isTimeControlHover As Boolean
-    Private TimeControlLeaveTime As Long
 
     Private bTsukamu As Boolean
 
@@ -493,7 +479,5 @@ CONTROL_POINT:
     Private isCommentDisplayAreaSettingModeTop As Boolean
     Private isCommentDisplayAreaSettingModeBottom As Boolean
     Private playListMinPos As Integer
-    Private isPlayListHover As Boolean
-    Private playListLeaveTime As Long
     Private createPlayListShowTime As Long
 End Class

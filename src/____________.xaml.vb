@@ -8,31 +8,22 @@ Imports System.Windows.Media.Animation
 Imports System.Web.HttpUtility
 Imports System.Runtime.InteropServices
 
-Partial Public Class CommentPlayer
+Partial Public Class b
     Inherits System.Windows.Window
 
-    Public bPlaying As PLAY_STAT
     Public bCommentShiftReset As Boolean
-    Public bVolumeDisplay As Boolean
-    Public seekBarValue As Double
-    Private bCommentFileOnly As Boolean
-    Public bForceRecompute As Boolean
     Public playListBmp As RenderTargetBitmap
     Private createPlayListMessage As String
     Private bCreatedPlayListInFolder As Boolean
-    Public playListScrollPos As Integer
 
-    Private mouseWheelStartElapsedMilliseconds As Long
-    Private targetLogElapsedMilliseconds As Long
 
-    Friend WithEvents thumbStackPanel As StackPanel
 
 #Region "キーボードイベントハンドラ"
     ''' <summary>
     ''' Each shortcut is checked independently, so one key event can trigger several actions. A
     ''' Return in any branch skips every later check, and any exception is swallowed.
     ''' </summary>
-    Public Sub keyDownProc(ByVal e As System.Windows.Input.KeyEventArgs, mainWindow As MainWindow, commentPlayer As CommentPlayer)
+    Public Sub keyDownProc(ByVal e As System.Windows.Input.KeyEventArgs, mainWindow As MainWindow, commentPlayer As b)
         Try
             ' Only the children before the first Border are checked. When a ScrollViewer among
             ' them has focus, the keys are left for the playlist.
@@ -55,7 +46,7 @@ Partial Public Class CommentPlayer
             If clsCommon.isKeyHit("動画をリロードする", e) Then
                 If clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing Then
                     If mainWindow.reloadVideo(clsCommon.playingMovieInfo.playingMovieFilePath) Then
-                        If Me.bPlaying = PLAY_STAT.PLAY_STOP Then
+                        If Me.bPlaying = PLAY_STAT.PLAYING Then
                             clsCommon.sw.Restart()
                         End If
                         mainWindow.videoPlayForReload()
@@ -149,7 +140,7 @@ Partial Public Class CommentPlayer
                 End If
                 ' Restart zeroes the stopwatch and keeps it running. Reset zeroes it and leaves it
                 ' stopped.
-                If bPlaying = PLAY_STAT.PLAY_STOP Then
+                If bPlaying = PLAY_STAT.PLAYING Then
                     clsCommon.sw.Restart()
                 Else
                     clsCommon.sw.Reset()
@@ -177,7 +168,7 @@ Partial Public Class CommentPlayer
                 Else
                     clsCommon.currentPositionMilliseconds = CType((seekBarValue + clsCommon.WHEEL_SKIP_NEXT) * 1000, Long)
                 End If
-                If bPlaying = PLAY_STAT.PLAY_STOP Then
+                If bPlaying = PLAY_STAT.PLAYING Then
                     clsCommon.sw.Restart()
                 Else
                     clsCommon.sw.Reset()

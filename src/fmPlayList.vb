@@ -5,7 +5,7 @@ Partial Public Class frmPlayList
     ''' Set by the owner before any menu that reads it (sort, shuffle, paste) is used.
     ''' </summary>
     Public mainWindow As MainWindow
-    Public commentPlayer As CommentPlayer
+    Public commentPlayer As b
 
     Dim copyNode As TreeNode
 

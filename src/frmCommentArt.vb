@@ -1,7 +1,7 @@
 Public Class frmCommentArt
     Public Shared _instance As frmCommentArt
     Public mainWindow As winMain
-    Public commentPlayer As winCommentPlayer
+    Public commentPlayer As b
     Public bTopMost As Boolean = False
     Private mousePoint As System.Windows.Point
 

@@ -5,7 +5,7 @@
 Public Class frmDirectSeek
 
     Public mainWindow As MainWindow
-    Public commentPlayer As CommentPlayerWPF
+    Public commentPlayer As b
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         Dim seekSecond As Integer = 0
@@ -55,7 +55,7 @@ Public Class frmDirectSeek
             End If
 
             ' Restart zeroes and starts the stopwatch. Reset zeroes it and leaves it stopped.
-            If commentPlayer.bPlaying = STATE_STOP Then
+            If commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then
                 sw.Restart()
             Else
                 sw.Reset()

@@ -920,9 +920,9 @@ Public Class frmLogDownload
             clsCommon.currentPositionMilliseconds = d / 1000 / 10
 
 
-            ' The stopwatch restarts only when the player reports PAUSE; otherwise it is reset and
+            ' The stopwatch restarts only when the player is PLAYING; otherwise it is reset and
             ' left stopped.
-            If commentPlayer.bPlaying = b.ePlayingJk.PAUSE Then
+            If commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then
                 clsCommon.sw.Restart()
             Else
                 clsCommon.sw.Reset()

@@ -1,6 +1,6 @@
 Public Class frmSearchCommentList
     Public mainWindow As frmMain
-    Public commentPlayer As frmCommentPlayer
+    Public commentPlayer As b
 
     Private selectComment As clsComment
     Private selectCommentList As New List(Of clsComment)

@@ -6,7 +6,7 @@ Imports System.Threading
 ''' </summary>
 Public Class frmStatistics
     Public mainWindow As frmMain
-    Public commentPlayer As player
+    Public commentPlayer As b
     Private userCommentList As New List(Of clsUserCommentCount)
     Private selectedUserComment As clsUserCommentCount
     Private selectedModeratorComment As clsComment

@@ -4,7 +4,7 @@ Imports System.Threading
 Public Class frmUserCommentList
 
     Public mainWindow As frmMain
-    Public commentPlayer As frmCommentPlayer
+    Public commentPlayer As b
 
     Public argUserId As String
 
