@@ -192,7 +192,7 @@ Public Class clsSeekBarPreview
             ' videoLoad set up.
             If EVRCtrl IsNot Nothing Then
                 Dim r As System.Drawing.Rectangle = New System.Drawing.Rectangle(0, 0, picVideo.Size.Width, picVideo.Size.Height)
-                EVRCtrl.SetVideoPosition(Nothing, DSInterfaces.DsRect.FromRectangle(r))
+                EVRCtrl.SetVideoPosition(Nothing, DsRect.FromRectangle(r))
             Else
                 '表示位置の設定
                 vw.SetWindowPosition(0, 0, picVideo.Width, picVideo.Height)

@@ -37,4 +37,11 @@ Public Interface IMFVideoDisplayControl
     Function GetFullscreen(<Out, MarshalAs(UnmanagedType.Bool)> ByRef pfFullscreen As Boolean) As Integer
 End Interface
 
+''' <summary>
+''' MFVideoAspectRatioMode of evr9.h, the value passed to SetAspectRatioMode.
+''' </summary>
+Public Enum MFVideoAspectRatioMode
+    PreservePicture = 1
+End Enum
+
 End Namespace

@@ -1,0 +1,230 @@
+' Stand-in for DirectShowLib (DirectShowLib-2005.dll), the .NET wrapper of Windows DirectShow.
+' The wrapper is not served from NuGet and DirectShow's COM parts exist only on Windows, so this
+' assembly carries only the types and members commeon calls, under the same assembly name and
+' namespace, so the project builds and runs here. FilterGraph plays nothing: every call returns
+' E_NOTIMPL, so the callers' error paths run. On Windows the real DLL takes its place.
+Imports System.Runtime.InteropServices
+Imports System.Runtime.InteropServices.ComTypes
+
+Namespace DirectShowLib
+
+    <Flags>
+    Public Enum AMSeekingSeekingFlags
+        NoPositioning = 0
+        AbsolutePositioning = 1
+        SeekToKeyFrame = 4
+    End Enum
+
+    <Flags>
+    Public Enum AMStreamSelectInfoFlags
+        Disabled = 0
+    End Enum
+
+    <Flags>
+    Public Enum AMStreamSelectEnableFlags
+        Enable = 1
+    End Enum
+
+    <Flags>
+    Public Enum CDef
+        None = 0
+    End Enum
+
+    Public Enum OABool
+        [False] = 0
+        [True] = -1
+    End Enum
+
+    <Flags>
+    Public Enum WindowStyle
+        Child = &H40000000
+        ClipSiblings = &H4000000
+    End Enum
+
+    ''' <summary>
+    ''' A 64-bit position in 100-nanosecond units, passed by reference to IMediaSeeking.
+    ''' </summary>
+    Public Class DsLong
+        Private Value As Long
+
+        Public Sub New(ByVal Value As Long)
+            Me.Value = Value
+        End Sub
+
+        Public Shared Widening Operator CType(ByVal l As Long) As DsLong
+            Return New DsLong(l)
+        End Operator
+    End Class
+
+    Public Class DsRect
+        Public left As Integer
+        Public top As Integer
+        Public right As Integer
+        Public bottom As Integer
+
+        Public Shared Function FromRectangle(ByVal r As System.Drawing.Rectangle) As DsRect
+            Return New DsRect With {.left = r.Left, .top = r.Top, .right = r.Right, .bottom = r.Bottom}
+        End Function
+    End Class
+
+    Public Structure DsCAUUID
+        Public cElems As Integer
+        Public pElems As IntPtr
+    End Structure
+
+    Public Structure FilterInfo
+        Public achName As String
+    End Structure
+
+    Public Class AMMediaType
+    End Class
+
+    Public Interface IBaseFilter
+        Function QueryFilterInfo(ByRef pInfo As FilterInfo) As Integer
+    End Interface
+
+    Public Interface IEnumFilters
+        Function [Next](ByVal cFilters As Integer, ByVal ppFilter As IBaseFilter(), ByVal pcFetched As IntPtr) As Integer
+    End Interface
+
+    Public Interface IGraphBuilder
+        Function AddFilter(ByVal pFilter As IBaseFilter, ByVal pName As String) As Integer
+        Function RemoveFilter(ByVal pFilter As IBaseFilter) As Integer
+        Function EnumFilters(ByRef ppEnum As IEnumFilters) As Integer
+    End Interface
+
+    Public Interface IMediaControl
+        Function Run() As Integer
+        Function Pause() As Integer
+        Function [Stop]() As Integer
+        Function RenderFile(ByVal strFilename As String) As Integer
+    End Interface
+
+    Public Interface IMediaSeeking
+        Function SetPositions(ByVal pCurrent As DsLong, ByVal dwCurrentFlags As AMSeekingSeekingFlags, ByVal pStop As DsLong, ByVal dwStopFlags As AMSeekingSeekingFlags) As Integer
+    End Interface
+
+    Public Interface IVideoWindow
+        Function put_WindowStyle(ByVal windowStyle As WindowStyle) As Integer
+        Function put_AutoShow(ByVal autoShow As OABool) As Integer
+        Function put_Visible(ByVal visible As OABool) As Integer
+        Function put_Owner(ByVal owner As IntPtr) As Integer
+        Function SetWindowPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer
+    End Interface
+
+    Public Interface IBasicVideo
+        Function SetDestinationPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer
+    End Interface
+
+    Public Interface IBasicAudio
+        Function put_Volume(ByVal lVolume As Integer) As Integer
+        Function put_Balance(ByVal lBalance As Integer) As Integer
+        Function get_Balance(ByRef plBalance As Integer) As Integer
+    End Interface
+
+    Public Interface IAMStreamSelect
+        Function Count(ByRef pcStreams As Integer) As Integer
+        Function Info(ByVal lIndex As Integer, ByRef ppmt As AMMediaType, ByRef pdwFlags As AMStreamSelectInfoFlags, ByRef plcid As Integer, ByRef pdwGroup As Integer, ByRef ppszName As String, ByRef ppObject As Object, ByRef ppUnk As Object) As Integer
+        Function Enable(ByVal lIndex As Integer, ByVal dwFlags As AMStreamSelectEnableFlags) As Integer
+    End Interface
+
+    Public Interface ICreateDevEnum
+        Function CreateClassEnumerator(ByVal pType As Guid, ByRef ppEnumMoniker As IEnumMoniker, ByVal dwFlags As CDef) As Integer
+    End Interface
+
+    Public Interface IErrorLog
+    End Interface
+
+    ''' <summary>
+    ''' The GUID is IPropertyBag's IID, which the callers pass to IMoniker.BindToStorage.
+    ''' </summary>
+    <Guid("55272A00-42CB-11CE-8135-00AA004BB851")>
+    Public Interface IPropertyBag
+        Function Read(ByVal pszPropName As String, ByRef pVar As Object, ByVal pErrorLog As IErrorLog) As Integer
+    End Interface
+
+    Public Interface ISpecifyPropertyPages
+        Function GetPages(ByRef pPages As DsCAUUID) As Integer
+    End Interface
+
+    ''' <summary>
+    ''' The filter graph manager. Without DirectShow it renders nothing: each call returns
+    ''' E_NOTIMPL and leaves its out values empty.
+    ''' </summary>
+    Public Class FilterGraph
+        Implements IGraphBuilder, IMediaControl, IMediaSeeking, IVideoWindow, IBasicVideo, IBasicAudio
+
+        Private Const E_NOTIMPL As Integer = &H80004001
+
+        Public Function AddFilter(pFilter As IBaseFilter, pName As String) As Integer Implements IGraphBuilder.AddFilter
+            Return E_NOTIMPL
+        End Function
+
+        Public Function RemoveFilter(pFilter As IBaseFilter) As Integer Implements IGraphBuilder.RemoveFilter
+            Return E_NOTIMPL
+        End Function
+
+        Public Function EnumFilters(ByRef ppEnum As IEnumFilters) As Integer Implements IGraphBuilder.EnumFilters
+            ppEnum = Nothing
+            Return E_NOTIMPL
+        End Function
+
+        Public Function Run() As Integer Implements IMediaControl.Run
+            Return E_NOTIMPL
+        End Function
+
+        Public Function Pause() As Integer Implements IMediaControl.Pause
+            Return E_NOTIMPL
+        End Function
+
+        Public Function [Stop]() As Integer Implements IMediaControl.Stop
+            Return E_NOTIMPL
+        End Function
+
+        Public Function RenderFile(strFilename As String) As Integer Implements IMediaControl.RenderFile
+            Return E_NOTIMPL
+        End Function
+
+        Public Function SetPositions(pCurrent As DsLong, dwCurrentFlags As AMSeekingSeekingFlags, pStop As DsLong, dwStopFlags As AMSeekingSeekingFlags) As Integer Implements IMediaSeeking.SetPositions
+            Return E_NOTIMPL
+        End Function
+
+        Public Function put_WindowStyle(windowStyle As WindowStyle) As Integer Implements IVideoWindow.put_WindowStyle
+            Return E_NOTIMPL
+        End Function
+
+        Public Function put_AutoShow(autoShow As OABool) As Integer Implements IVideoWindow.put_AutoShow
+            Return E_NOTIMPL
+        End Function
+
+        Public Function put_Visible(visible As OABool) As Integer Implements IVideoWindow.put_Visible
+            Return E_NOTIMPL
+        End Function
+
+        Public Function put_Owner(owner As IntPtr) As Integer Implements IVideoWindow.put_Owner
+            Return E_NOTIMPL
+        End Function
+
+        Public Function SetWindowPosition(left As Integer, top As Integer, width As Integer, height As Integer) As Integer Implements IVideoWindow.SetWindowPosition
+            Return E_NOTIMPL
+        End Function
+
+        Public Function SetDestinationPosition(left As Integer, top As Integer, width As Integer, height As Integer) As Integer Implements IBasicVideo.SetDestinationPosition
+            Return E_NOTIMPL
+        End Function
+
+        Public Function put_Volume(lVolume As Integer) As Integer Implements IBasicAudio.put_Volume
+            Return E_NOTIMPL
+        End Function
+
+        Public Function put_Balance(lBalance As Integer) As Integer Implements IBasicAudio.put_Balance
+            Return E_NOTIMPL
+        End Function
+
+        Public Function get_Balance(ByRef plBalance As Integer) As Integer Implements IBasicAudio.get_Balance
+            plBalance = 0
+            Return E_NOTIMPL
+        End Function
+    End Class
+
+End Namespace
