@@ -155,7 +155,7 @@ Partial Public Class b
         ' remain.
         If clsCommon.playingMovieInfo.filterList.Count > 0 Then
             filterMenu.Items.Clear()
-            For Each filter In clsCommon.playingMovieInfo.filterList
+            For Each filter As clsFilter In clsCommon.playingMovieInfo.filterList
                 Dim subitem As New MenuItem()
                 subitem.Tag = filter
                 subitem.Header = filter.filterName

@@ -161,9 +161,9 @@ Partial Public Class b
     ''' process alive on exit.
     ''' </summary>
     Public Sub playingListSort(bNicoIdSort As Boolean)
-        Dim t As New Threading.Thread(AddressOf playingListSortThread)
+        Dim t As New System.Threading.Thread(AddressOf playingListSortThread)
         t.IsBackground = True
-        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.SetApartmentState(System.Threading.ApartmentState.STA)
         t.Start(bNicoIdSort)
     End Sub
 
@@ -176,7 +176,7 @@ Partial Public Class b
         Try
             ' This overload sets bLocked only once the lock is taken, so the Catch block releases
             ' it only when it is actually held.
-            Threading.Monitor.Enter(syncPlayNext, bLocked)
+            System.Threading.Monitor.Enter(syncPlayNext, bLocked)
 
             Dim lst As New List(Of clsPlayList)
             For Each p In seqPlayList
@@ -246,18 +246,18 @@ Partial Public Class b
                 bSortFileNameAscending = Not bSortFileNameAscending
             End If
 
-            Threading.Monitor.Exit(syncPlayNext)
+            System.Threading.Monitor.Exit(syncPlayNext)
         Catch ex As Exception
             If bLocked = True Then
-                Threading.Monitor.Exit(syncPlayNext)
+                System.Threading.Monitor.Exit(syncPlayNext)
             End If
         End Try
     End Sub
 
     Public Sub playingListSortUpdateDate()
-        Dim t As New Threading.Thread(AddressOf playingListSortUpdateDateThread)
+        Dim t As New System.Threading.Thread(AddressOf playingListSortUpdateDateThread)
         t.IsBackground = True
-        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.SetApartmentState(System.Threading.ApartmentState.STA)
         t.Start()
     End Sub
 
@@ -268,7 +268,7 @@ Partial Public Class b
     Private Sub playingListSortUpdateDateThread()
         Dim bLocked As Boolean = False
         Try
-            Threading.Monitor.Enter(syncPlayNext, bLocked)
+            System.Threading.Monitor.Enter(syncPlayNext, bLocked)
 
             Dim lst As New List(Of clsPlayList)
             For Each p In seqPlayList
@@ -312,18 +312,18 @@ Partial Public Class b
 
             bSortUpdateDateAscending = Not bSortUpdateDateAscending
 
-            Threading.Monitor.Exit(syncPlayNext)
+            System.Threading.Monitor.Exit(syncPlayNext)
         Catch ex As Exception
             If bLocked = True Then
-                Threading.Monitor.Exit(syncPlayNext)
+                System.Threading.Monitor.Exit(syncPlayNext)
             End If
         End Try
     End Sub
 
     Public Sub playingListShufful()
-        Dim t As New Threading.Thread(AddressOf playingListShuffulThread)
+        Dim t As New System.Threading.Thread(AddressOf playingListShuffulThread)
         t.IsBackground = True
-        t.SetApartmentState(Threading.ApartmentState.STA)
+        t.SetApartmentState(System.Threading.ApartmentState.STA)
         t.Start()
     End Sub
 
@@ -333,13 +333,13 @@ Partial Public Class b
     Private Sub playingListShuffulThread()
         Dim bLocked As Boolean = False
         Try
-            Threading.Monitor.Enter(syncPlayNext, bLocked)
+            System.Threading.Monitor.Enter(syncPlayNext, bLocked)
 
             If seqPlayFlg = False OrElse
                 seqPlayList Is Nothing OrElse seqPlayList.Count <= 0 Then
                 ' Releases the lock before the early return, because the Catch block only runs on
                 ' an exception.
-                Threading.Monitor.Exit(syncPlayNext)
+                System.Threading.Monitor.Exit(syncPlayNext)
                 Return
             End If
 
@@ -381,10 +381,10 @@ Partial Public Class b
             createPlayListShowTime = fpsTimer.ElapsedMilliseconds
             playListScrollPos = 0
 
-            Threading.Monitor.Exit(syncPlayNext)
+            System.Threading.Monitor.Exit(syncPlayNext)
         Catch ex As Exception
             If bLocked = True Then
-                Threading.Monitor.Exit(syncPlayNext)
+                System.Threading.Monitor.Exit(syncPlayNext)
             End If
         End Try
     End Sub

@@ -77,7 +77,7 @@ Partial Public Class b
 #End Region
 
 #Region "影文字を生成"
-    Private waitCallbackKage As WaitCallback
+    Private waitCallbackKage As New WaitCallback(AddressOf kageMojiDrawThread)
     ''' <summary>
     ''' Called on every frame. The first call queues the background render and later calls draw the
     ''' finished image. bDrawing is set before queueing so the next frames do not queue it again.
@@ -493,7 +493,7 @@ Partial Public Class b
 #End Region
 
 #Region "縁文字を生成"
-    Private waitCallbackFuchi As WaitCallback
+    Private waitCallbackFuchi As New WaitCallback(AddressOf direct2DMojiDrawThread)
     ''' <summary>
     ''' Same queue-then-draw pattern as kageMoji, using waitCallbackFuchi.
     ''' </summary>

@@ -5,7 +5,7 @@ Imports System.Windows.Media
 Partial Public Class b
     Inherits System.Windows.Window
 
-    Private rnd As Random
+    Private rnd As New Random
 
     Private Sub getCommentColor(ByRef comment As clsComment, bGetNicoDefaultColor As Boolean)
         comment.isDefaultColor = True

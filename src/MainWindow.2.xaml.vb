@@ -10,7 +10,7 @@ Partial Public Class b
 #Region "メソッド"
 
 #Region "コメント描画"
-    Private waitCallbackDirect2D As WaitCallback
+    Private waitCallbackDirect2D As New WaitCallback(AddressOf direct2DMojiDrawThread)
     ''' <summary>
     ''' GDIを使用せずにコメントを描画します。
     ''' </summary>

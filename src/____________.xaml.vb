@@ -328,7 +328,7 @@ Partial Public Class b
             End If
 
             If clsCommon.isKeyHit("CyberLink TimeStretch Filterのプロパティを開く", e) Then
-                For Each filter In clsCommon.playingMovieInfo.filterList
+                For Each filter As clsFilter In clsCommon.playingMovieInfo.filterList
                     If filter.baseFilter Is mainWindow.CyberLinkTimeStretchFilter Then
                         ' A temporary MenuItem carries the filter in Tag and its name in Header,
                         ' so the same handler as the menu click can be used.
@@ -467,7 +467,7 @@ Partial Public Class b
     ''' does not keep the process alive on exit.
     ''' </summary>
     Public Sub createPlayListInFolder()
-        Dim thread As Threading.Thread = New Threading.Thread(AddressOf createPlayListInFolderThread)
+        Dim thread As System.Threading.Thread = New System.Threading.Thread(AddressOf createPlayListInFolderThread)
         thread.IsBackground = True
         thread.SetApartmentState(System.Threading.ApartmentState.STA)
         thread.Start()
@@ -478,15 +478,15 @@ Partial Public Class b
         Try
             ' Every return path must release syncPlayNext exactly once. The catch releases it only
             ' when the lock was actually taken.
-            Threading.Monitor.Enter(clsCommon.syncPlayNext, nowLocked)
+            System.Threading.Monitor.Enter(clsCommon.syncPlayNext, nowLocked)
             If clsCommon.playingMovieInfo.playingMovieFilePath Is Nothing Then
                 '再生ファイルがない
-                Threading.Monitor.Exit(clsCommon.syncPlayNext)
+                System.Threading.Monitor.Exit(clsCommon.syncPlayNext)
                 Return
             End If
             If clsCommon.playingMovieInfo.playingMovieFilePath.Length = 0 Then
                 '再生ファイルがない
-                Threading.Monitor.Exit(clsCommon.syncPlayNext)
+                System.Threading.Monitor.Exit(clsCommon.syncPlayNext)
                 Return
             End If
 
@@ -563,9 +563,9 @@ Partial Public Class b
             createPlayListShowTime = fpsTimer.ElapsedMilliseconds
             playListScrollPos = 0
 
-            Threading.Monitor.Exit(clsCommon.syncPlayNext)
+            System.Threading.Monitor.Exit(clsCommon.syncPlayNext)
         Catch ex As Exception
-            If nowLocked Then Threading.Monitor.Exit(clsCommon.syncPlayNext)
+            If nowLocked Then System.Threading.Monitor.Exit(clsCommon.syncPlayNext)
         End Try
     End Sub
 
@@ -587,7 +587,7 @@ Partial Public Class b
         Dim nowLocked As Boolean = False
         If clsCommon.seqPlayFlg = True Then
             Try
-                Threading.Monitor.Enter(clsCommon.syncPlayNext, nowLocked)
+                System.Threading.Monitor.Enter(clsCommon.syncPlayNext, nowLocked)
                 ' The loop keeps the last played entry, which is the current file. Marking it and
                 ' the entry before it as unplayed makes the previous file the next unplayed one.
                 Dim bPlayingIndex As Integer = 0
@@ -613,9 +613,9 @@ Partial Public Class b
                     End If
                 End If
 
-                Threading.Monitor.Exit(clsCommon.syncPlayNext)
+                System.Threading.Monitor.Exit(clsCommon.syncPlayNext)
             Catch ex As Exception
-                If nowLocked Then Threading.Monitor.Exit(clsCommon.syncPlayNext)
+                If nowLocked Then System.Threading.Monitor.Exit(clsCommon.syncPlayNext)
             End Try
 
             ' seqPlayNext is called after syncPlayNext has been released.

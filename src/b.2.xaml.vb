@@ -40,8 +40,8 @@ Partial Public Class b
     Private bComputeForceCancel As Boolean
     Private computeForceProgressCnt As Integer
 
-    Private waitCallbackDownloadUserIcon As WaitCallback
-    Private waitCallbackDownloadUserNickName As WaitCallback
+    Private waitCallbackDownloadUserIcon As New WaitCallback(AddressOf downloadUserIcon)
+    Private waitCallbackDownloadUserNickName As New WaitCallback(AddressOf downloadUserNickName)
 
 #Region "youtube処理"
 

@@ -16,7 +16,7 @@ Partial Public Class b
     ' 再生用
     Public bPlaying As PLAY_STAT
     ''シークバー用
-    Public fpsTimer As Stopwatch
+    Public fpsTimer As New Stopwatch
 
     '上、下の段
     Private ueRow, shitaRow As Integer
@@ -133,7 +133,7 @@ Partial Public Class b
                 If isCommentOnly Then
                     If clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing OrElse clsCommon.playingMovieInfo.isCommentOnlyPlaying Then
                         ' This holds only when Shift is the sole key state reported.
-                        If e.KeyStates = Input.DragDropKeyStates.ShiftKey Then
+                        If e.KeyStates = DragDropKeyStates.ShiftKey Then
                             bCommentOnly = True
                             commentAddMerge(files, False, True) : Exit Sub
                         End If
