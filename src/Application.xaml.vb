@@ -486,6 +486,11 @@ Friend Class Application
             End If
             ' Runs only after every setting above has been copied into the shared values.
             initKeyBind()
+            ' clsComment を持つリストは WPF が読み込めるここで作る
+            commentList = New List(Of clsComment)
+            bspCommentList = New List(Of clsComment)
+            nicoDefaultColorList = New List(Of clsComment)
+            deletedCommentList = New List(Of clsComment)
 
             ' The single-copy check runs only when running several copies is turned off.
             If MULTI_EXEC = False Then

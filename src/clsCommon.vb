@@ -1,0 +1,551 @@
+Imports System.Net
+Imports System.Xml
+
+''' <summary>
+''' Settings and state shared by every window. Application.App.Main fills the settings from
+''' clsConfig at start; the windows read and change them while the program runs.
+''' </summary>
+Public Module clsCommon
+
+#Region "設定"
+    Public appFileName As String = "commeon"
+    Public CONFIG_FOLDER As String = ""
+
+    Public SPEED As Double
+    Public SPEED_RESET As Boolean
+    Public COMMENT_SPEED_1X As Boolean
+    Public skipSecondsPrev As Double
+    Public skipSecondsNext As Double
+    Public WHEEL_SKIP_PREV As Double
+    Public WHEEL_SKIP_NEXT As Double
+    Public COMMENT_SHIT_TIME_PREV As Double
+    Public COMMENT_SHIT_TIME_NEXT As Double
+    Public MOUSE_WHEEL_SKIP_SWITCH As Boolean
+    Public MOUSE_CLICK_PAUSE As Boolean
+    Public HISTORY_PLAYING_TIME_RESTORE As Boolean
+    Public WATCH_URL_STREAMING As Boolean
+    Public APP_END_NICK_NAME_CLEAR As Boolean
+    Public WINDOW_ROUND As Boolean
+    Public NICO_184_AUTO_OFF As Boolean
+    Public COMMENT_184 As Boolean
+    Public PLAYLIST_EXTENSTIONS As String
+    Public SPEED_CHANGE_LIST As String
+    Public READ_DELETED_COMMENT As Boolean
+    Public OWNER_DELETED_COMMENT_EFFECT As Boolean
+    Public NICORU_COMMENT_EFFECT As Boolean
+    Public NICORU_COMMENT_MULTI_LINE_NO_EFFECT As Boolean
+    Public NICORU_TEXT_DRAW As Boolean
+    Public NICORU_TEXT_DRAW_NO_DISPLAY As Boolean
+    Public COMMENT_SHIFT_KEEP_FLAG As Boolean
+    Public PLAY_START_FULL_SCREEN As Boolean
+    Public PLAY_START_COMMENT_PLAYER_ACTIVATE As Boolean
+    Public TRACK_INFO_VIEW As Boolean
+    Public CREATE_PLAY_LIST_SORT_TYPE As Integer
+    Public PLAYLIST_SUB_FOLDER As Boolean
+    Public fullScreenCancel As Boolean
+    Public COMMENT_SHIFT_RESTORE_FLAG As Boolean
+    Public COMMENT_SHIFT_RESTORE_VALUE As Long
+    Public controlZoom As Double
+    Public controlOpacity As Double
+    Public BIG_SMALL_FACTOR As Double
+    Public videoEndMargin As Integer
+    Public FPS As Integer
+    Public FPS_DISPLAY As Boolean
+    Public COMME_DISPLAY As Boolean
+    Public VIDEO_DISPLAY_SIZE As Boolean
+    Public COMMENT_ROWS As Integer
+    Public COMMENT_DISPLAY_TIME As Double
+    Public FIX_COMMENT_DISPLAY_TIME As Double
+    Public TOP_MARGIN As Double
+    Public BOTTOM_MARGIN As Double
+    Public COMMENT_FONT_WEIGHT As String
+    Public COMMENT_FONT_ITALIC As Boolean
+    Public COMMENT_AA_FONT_WEIGHT As String
+    Public COMMENT_AA_FONT_ITALIC As Boolean
+    Public COMMENT_FONT_SIZE_RATE As Integer
+    Public COMMENT_DISPLAY_MAX As Integer
+    Public COMMENT_DISPLAY_LIMIT_PER_MIN As Integer
+    Public PART_COMMENT_COUNT As Integer
+    Public COMMENT_FONT As String
+    Public COMMENT_AA_FONT As String
+    Public LIST_VIEW_FONT_BOLD As Boolean
+    Public LIST_VIEW_FONT_ITALIC As Boolean
+    Public LOGIN_MAIL_ADDR As String
+    Public LOGIN_TYPE As String
+    Public LOGIN_COOKIE_FOLDER As String
+    Public SEARCH_SUB_FOLDER As Boolean
+    Public CHROME_COOKIE_FILE As String
+    Public BOUYOMICHAN_FOLDER As String
+    Public BOUYOMICHAN_WAIT_TIME As Double
+    Public WEB_BROWSER_PATH As String
+    Public WEB_BROWSER_PATH_FOR_YOUTUBE As String
+    Public play_list_left As Integer
+    Public play_list_top As Integer
+    Public play_list_width As Integer
+    Public play_list_height As Integer
+    Public comment_list_left As Integer
+    Public comment_list_top As Integer
+    Public comment_list_width As Integer
+    Public comment_list_height As Integer
+    Public comment_post_history_list_left As Integer
+    Public comment_post_history_list_top As Integer
+    Public comment_post_history_list_width As Integer
+    Public comment_post_history_list_height As Integer
+    Public statistics_window_left As Integer
+    Public statistics_window_top As Integer
+    Public statistics_window_width As Integer
+    Public statistics_window_height As Integer
+    Public VIDEO_TRANSPARENT As Boolean
+    Public COMMENT_PLAYER_TOP_MOST As Boolean
+    Public bCommentPostTopMost As Boolean
+    Public COMMENT_LIST_TOP_MOST As Boolean
+    Public CONTROL_PANEL_DISPLAY As Boolean
+    Public CONTROL_PANEL_OUTSIDE As Boolean
+    Public bWindowFramRemove As Boolean
+    Public bWindowResizeBorder As Boolean
+    Public bCommentListWindowRemoveFrame As Boolean
+    Public bCommentListActivate As Boolean
+    Public COMMENT_LIST_AUTO_OPEN As Boolean
+    Public bWindowSnap As Boolean
+    Public NEXT_FILE_BTN_DISPLAY As Boolean
+    Public COMMENT_FUCHI As Double
+    Public COMMENT_FUCHI_BOKASHI As Boolean
+    Public DRAW_TYPE_DIRECT2D As Boolean
+    Public DRAW_COLOR_EMOJI As Boolean
+    Public DRAW_CUSTOM_EMOJI As Boolean
+    Public COMMENT_EDGING_STYLE As Boolean
+    Public COMMENT_KAGE_KYORI As Double
+    Public VSYNC As Boolean
+    Public USE_DWM_FLUSH As Boolean
+    Public defaultColorRandom As Boolean
+    Public ueShitaMSPGothic As Boolean
+    Public COMMENT_ART_PRIORITY As Boolean
+    Public applyNicoDefaultColor As Boolean
+    Public applyNicoReplace As Boolean
+    Public ctrlVStreaming As Boolean
+    Public saveCommentPostHistory As Boolean
+    Public DRAW_TYPE As Integer
+    Public THROW_COMMENT_NG As Boolean
+    Public THROW_BOTTOM_NG_WORD As Boolean
+    Public PLAY_LIST_DISPLAY_ROWS As Integer
+    Public SEEK_TO_KEYFRAME As Boolean
+    Public mouse_wheel_volume_change As Boolean
+    Public thumbnail_display_left_top As Boolean
+    Public KEYFRAME_PREVIEW As Boolean
+    Public COMMENT_GRAPH_ALWAYS_DISPLAY As Boolean
+    Public USER_NAME_DISPLAY As Boolean
+    Public BADGE_IMAGE_DISPLAY As Boolean
+    Public COMMENT_AREA_DISPLAY As Boolean
+    Public USE_SEEK_BAR_PREVIEW As Boolean
+    Public SEEK_PREVIEW_WINDOW_SIZE As Integer
+    Public SEEK_PREVIEW_TOP_MOST As Boolean
+    Public SEEK_PREVIEW_EVR_RENDERING As Boolean
+    Public SEEK_PREVIEW_MOVIE As Boolean
+    Public CAPTION_HEIGHT As Integer
+    Public TITLE_BAR_FONT_SIZE As Double
+    Public OFFLINE_MODE As Boolean
+    Public dmc_high_speed_download As Boolean
+    Public hls_priority As Boolean
+    Public dmc_smile_auto_switch As Boolean
+    Public download_dmc_server As Boolean
+    Public GET_HIMA_COMMENT As Boolean
+    Public HIMA_FILE_NAME_CONVERT As Boolean
+    Public HIMA_OFFICIAL_COMMENT As Boolean
+    Public GET_NICO_COMMENT As Boolean
+    Public GET_YOUTUBE_COMMENT As Boolean
+    Public GET_NICO_COMMENT_ADJUST As Boolean
+    Public GET_NICO_EXTRA_COMMENT As Boolean
+    Public GET_NICO_EASY_COMMENT As Boolean
+    Public GET_NICO_COMMENT_COUNT As Integer
+    Public GET_NICO_THUMB_INFO As Boolean
+    Public GET_HIMA_THUMB_INFO As Boolean
+    Public GET_YOUTUBE_THUMB_INFO As Boolean
+    Public MULTI_EXEC As Boolean
+    Public DANMAKU_MODE_NO_DISPLAY As Boolean
+    Public COMMENT_CONVERT As Boolean
+    Public COMMENT_LIST_COLOR_EMOJI As Boolean
+    Public COMMENT_LIST_COLOR_COMMAND As Boolean
+    Public COMMENT_LIST_PADDING_COMMENT As Boolean
+    Public CURRENT_COMMENT_HIGHTLIGHT As Boolean
+    Public WINDOW_SIZE_MOVIE_SIZE As Boolean
+    Public ALL_FILE_AUTO_ASPECT As Boolean
+    Public TS_FILE_AUTO_ASPECT As Boolean
+    Public ZOOM_FIT As Boolean
+    Public WINDOW_ASPECT_FIXED As Boolean
+    Public BOOT_VIDEO_RATE As Integer
+    Public search_history_save_count As Integer
+    Public bRestraintScreenSaver As Boolean
+    Public bHistorySaveLimit As Boolean
+    Public bCommentFileAllLoad As Boolean
+    Public bCommentFileExistsNoAutoGet As Boolean
+    Public bPlayStatusRestore As Boolean
+    Public COMMENT_DRAW_VIDEO_SIZE As Boolean
+    Public historySaveLimitCount As Integer
+    Public streaming_buffer_size As Integer
+    Public niconico_video_quolity As String
+    Public BACK_PANEL As Boolean
+    Public playListEnd As Integer
+    Public COMMENT_SEARCH_SITE As Integer
+    Public saveCommentFileNameOption As Integer
+    Public OPACITY As Integer
+    Public OPACITY_UP As Boolean
+    Public OPACITY_SCREEN As Boolean
+    Public NICONICO_OPACITY_CANCEL As Boolean
+    Public nickNameAutoRegist As Boolean
+    Public FIRST_COMMENT As Boolean
+    Public PERM_COMMENT As Boolean
+    Public PERM_COMMENT_COLOR As Color
+    Public USER_ICON_DISPLAY As Boolean
+    Public NICKNAME_AUTO_GET As Boolean
+    Public RTB_NEW As Boolean
+    Public USE_AERO_GLASS As Boolean
+    Public volume As Integer
+    Public commentListWindowPos As Integer
+    Public playListSelectTab As Integer
+    Public renderer As Integer
+    Public PLAY_LIST_DISPLAY As Boolean
+    Public COMMENT_LIST_DISPLAY As Boolean
+    Public MOUSE_ENTER_AUTO_SCROLL_OFF As Boolean
+    Public NG_ALL_CANCEL As Boolean
+    Public NG_COMMENT_AUTO_NG_USER_ADD As Boolean
+    Public AUTO_SCROLL As Boolean
+    Public bLogDownloadVposRecompute As Boolean
+    Public bUseTVRemotePlusAPI As Boolean
+    Public logAutoEndDateTime As Boolean
+    Public ngUserList As New HashSet(Of String)
+    Public priorityUserList As New HashSet(Of String)
+    Public ngCommentList As New HashSet(Of String)
+    Public ngCommandList As New HashSet(Of String)
+    Public commandRemoveList As New HashSet(Of String)
+    Public nickNameList As New Dictionary(Of String, String)
+    Public userMemoList As New Dictionary(Of String, String)
+    Public userColorList As New Dictionary(Of String, Color)
+    Public sidBindJkList As New Dictionary(Of Integer, String)
+    Public commandReplace As String
+    Public ngScore As String
+    Public ngLength As String
+    Public ngContSeconds As String
+    Public ngContCount As String
+    Public FFMPEG_PATH As String
+    Public GIF_WIDTH As String
+    Public GIF_FPS As String
+    Public USER_COMMENT_LIST_WIDTH As Integer
+    Public USER_COMMENT_LIST_HEIGHT As Integer
+    Public COMMENT_SEARCH_WIDTH As Integer
+    Public COMMENT_SEARCH_HEIGHT As Integer
+    Public COMMENT_EDIT_WIDTH As Integer
+    Public COMMENT_EDIT_HEIGHT As Integer
+    Public COMMENT_DETAIL_WIDTH As Integer
+    Public COMMENT_DETAIL_HEIGHT As Integer
+    Public LIST_VIEW_WIDTHS As String
+    Public playListHistoryColumnWidths As String
+    Public playListBookmarkColumnWidths As String
+    Public playingFileListColumnWidths As String
+    Public LIST_VIEW_COLUMN_ORDER As String
+    Public COMMENT_POST_HISTORY_LIST_VIEW_WIDTHS As String
+    Public COMMENT_POST_HISTORY_LIST_VIEW_COLUMN_ORDER As String
+    Public playListHistory As New List(Of clsPlayList)
+    Public playListBookmark As New List(Of clsPlayList)
+    Public searchHistoryHistory As New List(Of String)
+    Public searchBookmarkHistory As New List(Of String)
+    Public searchMyListHistory As New List(Of String)
+    Public COMMENT_LIST_BACK_COLOR As Color
+    Public COMMENT_LIST_FORE_COLOR As Color
+    Public COMMENT_LIST_CURRENT_COMMENT_HIGHLIGHT_COLOR As Color
+    Public COMMENT_LIST_OPACITY As Integer
+    Public COMMENT_LIST_NICORU_EFFECT As Boolean
+    Public GOTHIC_FONT_NAME As String = "游ゴシック"
+    Public MINCHO_FONT_NAME As String = "游明朝"
+    Public DEFONT_FONT_NAME As String = "ＭＳ Ｐゴシック"
+    Public LIST_VIEW_FONT As Font
+    Public PLAYLIST_FONT As Font
+    Public defaultColor As Color = Color.White
+    Public outlineColor As Color = Color.Black
+    Public userNameColor As Color = Color.Gray
+    Public memberNameColor As Color = Color.Green
+    Public LOGIN_PASSWORD As String = ""
+    Public NICO_USER_SESSION_ID As String = ""
+    Public NICO_USER_SESSION_ID_WEBVIEW2 As String = ""
+    Public YOUTUBE_USER_SESSION_ID_WEBVIEW2 As String = ""
+    Public YOUTUBE_API_KEY As String = ""
+    Public TRANSLATE_ON_OPEN As Boolean = False
+    Public fileNameFormat As Integer = 0
+    Public fileNameFreeFormat As String = ""
+    Public dmc_mp4_file_download As Boolean = False
+    Public commeon_dll As Boolean = False
+
+    Public addFilterList As New List(Of clsAddFilter)
+    Public seekPreviewFilterList As New List(Of clsAddFilter)
+    Public keyBindList As New List(Of clsKeyBind)
+    Public commentPostHistoryList As New List(Of clsCommentPostHistory)
+    ''' <summary>
+    ''' Comment shift (logElapsedMilliseconds) kept per movie file path.
+    ''' </summary>
+    Public dicCommentShift As New Dictionary(Of String, Long)
+    Public playListTreeDoc As New XmlDocument
+    Public playStatus As New clsPlayStatus
+#End Region
+
+#Region "状態"
+    Public seqPlayFlg As Boolean = False
+    Public seqPlayList As New List(Of clsPlayList)
+
+    ' clsComment holds a WPF bitmap, so these lists are created by the start (App.Main), not
+    ' here: creating them here would make this module fail to load where WPF is missing.
+    Public commentList As List(Of clsComment)
+    Public commentHash As clsComment()
+    Public bspCommentList As List(Of clsComment)
+    Public nicoDefaultColorList As List(Of clsComment)
+    Public deletedCommentList As List(Of clsComment)
+    Public partCommentList As New List(Of clsPartCommentList)
+    Public replaceCommentList As New List(Of clsReplaceComment)
+    Public reverseCommentList As New List(Of clsReverseComment)
+    ''' <summary>
+    ''' Number of comments per user id.
+    ''' </summary>
+    Public commentCount As New Dictionary(Of String, Integer)
+    Public nickNameErrorList As New List(Of String)
+    Public ensureCommentIndex As Integer = -1
+    Public newCommentCnt As Integer = 0
+    Public minPostDate As Long = 0
+    Public selectComment As clsComment = Nothing
+    Public bSelectComment As Boolean = False
+    Public selectCommentX As Integer
+    Public selectCommentY As Integer
+    Public bCommentDrawCancel As Boolean = False
+    Public COMMENT_DISPLAY_AREA_SETTING_MODE As Boolean = False
+
+    ''' <summary>
+    ''' The comment clock: the play position in milliseconds when sw was last restarted.
+    ''' </summary>
+    Public currentPositionMilliseconds As Long = 0
+    Public sw As New Stopwatch
+    ''' <summary>
+    ''' Shift of the comments against the video in milliseconds.
+    ''' </summary>
+    Public logElapsedMilliseconds As Long = 0
+    Public logElapsedMillisecondsForForceGraph As Long = 0
+    Public bMute As Boolean = False
+    Public bPostDateDisplay As Boolean = False
+    Public bPlayListTabSelect As Boolean = False
+    Public bCommentPostExp As Boolean = False
+    Public bLiveLogOpenTime As Boolean = False
+    Public commentListFormInstanceHandle As IntPtr = IntPtr.Zero
+    Public commentPlayerConfigTabIndex As Integer = 0
+
+    Public youtubeInfo As New clsYoutubeInfo
+    Public nicoLiveInfo As New clsNicoLiveInfo
+    Public userSessionCookie As CookieContainer = Nothing
+    Public isPremiumAccount As Boolean = False
+    Public youtubeDlpId As Process = Nothing
+
+    Public logChannel As Integer = 0
+    Public logDateStart As DateTime = DateTime.Now
+    Public logTimeStart As DateTime = DateTime.Now
+    Public logDateEnd As DateTime = DateTime.Now
+    Public logTimeEnd As DateTime = DateTime.Now
+    Public prevNicoLogDateTime As DateTime = DateTime.Now
+    Public prevNicoLogClear As Boolean = False
+    Public prevNicoLogGetCntSelectedIndex As Integer = 0
+
+    Public syncCommentList As New Object
+    Public syncLoadVideo As New Object
+    Public syncPlayListHistory As New Object
+    Public syncPlayNext As New Object
+#End Region
+
+    ''' <summary>
+    ''' Adds the default binding of every command that has none in keyBindList, so bindings loaded
+    ''' from the settings are kept and commands added later still get a key.
+    ''' </summary>
+    Public Sub initKeyBind()
+        Dim defaults As clsKeyBind() = {
+            New clsKeyBind("動画をリロードする", False, False, System.Windows.Input.Key.F5),
+            New clsKeyBind("プレイリストをシャッフルする", True, False, System.Windows.Input.Key.R),
+            New clsKeyBind("設定を保存する", True, False, System.Windows.Input.Key.S),
+            New clsKeyBind("動画の先頭に戻る", False, False, System.Windows.Input.Key.Home),
+            New clsKeyBind("区間リピート開始点設定", False, False, System.Windows.Input.Key.OemOpenBrackets),
+            New clsKeyBind("区間リピート終了点設定", False, False, System.Windows.Input.Key.OemCloseBrackets),
+            New clsKeyBind("区間リピート設定クリア", False, False, System.Windows.Input.Key.Oem5),
+            New clsKeyBind("ウィンドウを動画のアスペクト比に変更", False, False, System.Windows.Input.Key.W),
+            New clsKeyBind("動画の位置・拡大/縮小をリセット", True, False, System.Windows.Input.Key.D0),
+            New clsKeyBind("黒縁が無くなるように動画を拡大", False, True, System.Windows.Input.Key.F),
+            New clsKeyBind("動画のアスペクト比を切り替える", False, True, System.Windows.Input.Key.W),
+            New clsKeyBind(".tsファイルのTOT情報の日時を元にvposを再計算する", True, False, System.Windows.Input.Key.T),
+            New clsKeyBind("フルスクリーン解除", False, False, System.Windows.Input.Key.Escape),
+            New clsKeyBind("フルスクリーン化/解除", False, False, System.Windows.Input.Key.F11),
+            New clsKeyBind("動画を透明化", True, True, System.Windows.Input.Key.T),
+            New clsKeyBind("コメント検索ウィンドウ表示", True, False, System.Windows.Input.Key.F),
+            New clsKeyBind("コメント投稿ウィンドウ表示", True, False, System.Windows.Input.Key.P),
+            New clsKeyBind("コメントリスト表示", True, False, System.Windows.Input.Key.L),
+            New clsKeyBind("プレイリスト表示", True, True, System.Windows.Input.Key.P),
+            New clsKeyBind("コメントファイルを開く", True, True, System.Windows.Input.Key.O),
+            New clsKeyBind("コメントをファイルに保存", True, True, System.Windows.Input.Key.S),
+            New clsKeyBind("現在の再生位置をお気に入りへ追加", True, False, System.Windows.Input.Key.B),
+            New clsKeyBind("現在の再生位置をブックマークファイルに保存", True, False, System.Windows.Input.Key.K),
+            New clsKeyBind("コメント編集ウィンドウ表示", True, False, System.Windows.Input.Key.E),
+            New clsKeyBind("90秒戻す", False, False, System.Windows.Input.Key.PageUp),
+            New clsKeyBind("90秒進める", False, False, System.Windows.Input.Key.PageDown),
+            New clsKeyBind("動画ファイルを開く", True, False, System.Windows.Input.Key.O),
+            New clsKeyBind("一時停止/再生", False, False, System.Windows.Input.Key.Space),
+            New clsKeyBind("ミュート", False, False, System.Windows.Input.Key.M),
+            New clsKeyBind("5秒戻す", False, False, System.Windows.Input.Key.Left),
+            New clsKeyBind("5秒進める", False, False, System.Windows.Input.Key.Right),
+            New clsKeyBind("音量を上げる", False, False, System.Windows.Input.Key.Up),
+            New clsKeyBind("音量を下げる", False, False, System.Windows.Input.Key.Down),
+            New clsKeyBind("コメント表示/非表示切り替え", False, False, System.Windows.Input.Key.C),
+            New clsKeyBind("次の動画へ移動", False, False, System.Windows.Input.Key.N),
+            New clsKeyBind("前の動画へ移動", False, False, System.Windows.Input.Key.P),
+            New clsKeyBind("再生中ファイルのフォルダ内のファイルをプレイリスト化", True, False, System.Windows.Input.Key.D),
+            New clsKeyBind("プレイリストを解除", True, True, System.Windows.Input.Key.D),
+            New clsKeyBind("新しいコメントを取得", True, False, System.Windows.Input.Key.N),
+            New clsKeyBind("過去のコメントを1000件取得", True, False, System.Windows.Input.Key.G),
+            New clsKeyBind("AまたはＡというコメントにコメントシフト", True, True, System.Windows.Input.Key.A),
+            New clsKeyBind("BまたはＢというコメントにコメントシフト", True, True, System.Windows.Input.Key.B),
+            New clsKeyBind("CまたはＣというコメントにコメントシフト", True, True, System.Windows.Input.Key.C),
+            New clsKeyBind("ｷﾀまたはキタというコメントにコメントシフト", True, True, System.Windows.Input.Key.K),
+            New clsKeyBind("再生速度を1倍にリセット", False, False, System.Windows.Input.Key.OemQuestion),
+            New clsKeyBind("-1秒コメントシフト", True, False, System.Windows.Input.Key.Left),
+            New clsKeyBind("+1秒コメントシフト", True, False, System.Windows.Input.Key.Right),
+            New clsKeyBind("-30秒くらいコメントシフト", True, True, System.Windows.Input.Key.Left),
+            New clsKeyBind("+30秒くらいコメントシフト", True, True, System.Windows.Input.Key.Right),
+            New clsKeyBind("コメントシフトをリセット", True, False, System.Windows.Input.Key.Back),
+            New clsKeyBind("再生速度を下げる", False, False, System.Windows.Input.Key.OemComma),
+            New clsKeyBind("再生速度を上げる", False, False, System.Windows.Input.Key.OemPeriod),
+            New clsKeyBind("時間表示をコメントの投稿時間に切り替え", False, False, System.Windows.Input.Key.T),
+            New clsKeyBind("CyberLink TimeStretch Filterのプロパティを開く", True, True, System.Windows.Input.Key.F),
+            New clsKeyBind("アプリケーションを終了する", True, False, System.Windows.Input.Key.Q),
+            New clsKeyBind("コメント勢いグラフをリセットする", True, True, System.Windows.Input.Key.G),
+            New clsKeyBind("動画再生位置からリプレイチャットを取得(YouTube)", True, False, System.Windows.Input.Key.Y),
+            New clsKeyBind("ニコニコ実況の過去ログコメントを取得", True, False, System.Windows.Input.Key.J)
+        }
+        For Each d As clsKeyBind In defaults
+            If Not keyBindList.Exists(Function(kb) kb.command = d.command) Then
+                keyBindList.Add(d)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' True when the key and exactly the Ctrl/Shift state of the event are the ones bound to the
+    ''' command. keyCode holds a WPF Key value.
+    ''' </summary>
+    Public Function isKeyHit(ByVal command As String, ByVal e As System.Windows.Input.KeyEventArgs) As Boolean
+        Dim key As System.Windows.Input.Key = e.Key
+        ' Alt を押しながらのキーは SystemKey に入る
+        If key = System.Windows.Input.Key.System Then key = e.SystemKey
+        Dim modifiers As System.Windows.Input.ModifierKeys = e.KeyboardDevice.Modifiers
+        Return isKeyHit(command, CInt(key), (modifiers And System.Windows.Input.ModifierKeys.Control) <> 0, (modifiers And System.Windows.Input.ModifierKeys.Shift) <> 0)
+    End Function
+
+    Public Function isKeyHit(ByVal command As String, ByVal e As System.Windows.Forms.KeyEventArgs) As Boolean
+        Dim key As Integer = CInt(System.Windows.Input.KeyInterop.KeyFromVirtualKey(CInt(e.KeyCode)))
+        Return isKeyHit(command, key, e.Control, e.Shift)
+    End Function
+
+    Private Function isKeyHit(ByVal command As String, ByVal keyCode As Integer, ByVal bCtrl As Boolean, ByVal bShift As Boolean) As Boolean
+        For Each kb As clsKeyBind In keyBindList
+            If kb.command = command AndAlso kb.keyCode = keyCode AndAlso kb.bCtrl = bCtrl AndAlso kb.bShift = bShift Then
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' vpos (1/100 s) as "HH:mm:ss"; hours go past 24 for long logs, negative values get a "-".
+    ''' </summary>
+    Public Function getFormatTime(ByVal vpos As Long) As String
+        Dim sign As String = ""
+        If vpos < 0 Then
+            sign = "-"
+            vpos = -vpos
+        End If
+        Dim sec As Long = vpos \ 100
+        Return sign & (sec \ 3600).ToString("00") & ":" & (sec \ 60 Mod 60).ToString("00") & ":" & (sec Mod 60).ToString("00")
+    End Function
+
+    ''' <summary>
+    ''' Unix time (seconds) to local time.
+    ''' </summary>
+    Public Function convertUnixTime(ByVal unixTime As Double) As DateTime
+        Return New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc).AddSeconds(unixTime).ToLocalTime()
+    End Function
+
+    ''' <summary>
+    ''' Local (or UTC) time to unix time in whole seconds.
+    ''' </summary>
+    Public Function getUnixTime(ByVal dt As DateTime) As Long
+        Return CLng(Math.Floor((dt.ToUniversalTime() - New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)).TotalSeconds))
+    End Function
+
+    ''' <summary>
+    ''' Text for one list view cell: Nothing becomes "", line breaks and other control characters
+    ''' become spaces.
+    ''' </summary>
+    Public Function getValidString(ByVal str As String) As String
+        If str Is Nothing Then Return ""
+        Dim sb As New System.Text.StringBuilder(str.Length)
+        For Each c As Char In str
+            If Char.IsControl(c) Then
+                sb.Append(" "c)
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
+    End Function
+
+    ''' <summary>
+    ''' The main window's current play position in DirectShow units (100 ns). Leaves the value
+    ''' as it is when there is no media seeking interface.
+    ''' </summary>
+    Public Sub getCurrentPosition(ByRef currentPosition As Long)
+        Dim mainWindow As Object = System.Windows.Application.Current.MainWindow
+        If mainWindow Is Nothing OrElse mainWindow.ms Is Nothing Then Return
+        Dim pos As Long
+        mainWindow.ms.GetCurrentPosition(pos)
+        currentPosition = pos
+    End Sub
+
+    ''' <summary>
+    ''' Opens the URL in the browser set for it (WEB_BROWSER_PATH_FOR_YOUTUBE for YouTube,
+    ''' WEB_BROWSER_PATH otherwise), or in the default browser when none is set.
+    ''' </summary>
+    Public Sub openWebBrowser(ByVal url As String)
+        Try
+            Dim browser As String = WEB_BROWSER_PATH
+            If url.Contains("youtube.com") OrElse url.Contains("youtu.be") Then
+                browser = WEB_BROWSER_PATH_FOR_YOUTUBE
+            End If
+            If browser IsNot Nothing AndAlso browser.Length > 0 Then
+                Process.Start(browser, """" & url & """")
+            Else
+                Process.Start(url)
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' "loaded N comments." for the main window's loading message.
+    ''' </summary>
+    Public Function getLoadedMessage() As String
+        Return "loaded " & commentList.Count & " comments."
+    End Function
+
+    ''' <summary>
+    ''' Replaces the characters Windows does not allow in a file name with full-width ones.
+    ''' </summary>
+    Public Function fileNameSanitize(ByVal fileName As String) As String
+        Dim ret As String = fileName
+        ret = ret.Replace("\", "￥").Replace("/", "／").Replace(":", "：").Replace("*", "＊")
+        ret = ret.Replace("?", "？").Replace("""", ChrW(&HFF02)).Replace("<", "＜").Replace(">", "＞").Replace("|", "｜")
+        For Each c As Char In IO.Path.GetInvalidFileNameChars()
+            ret = ret.Replace(c, "")
+        Next
+        Return ret
+    End Function
+
+End Module
