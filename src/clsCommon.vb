@@ -332,6 +332,8 @@ Public Module clsCommon
     Public bLiveLogOpenTime As Boolean = False
     Public commentListFormInstanceHandle As IntPtr = IntPtr.Zero
     Public commentPlayerConfigTabIndex As Integer = 0
+    ' 速度ボタンの文字画像。WPF の型にするとこのモジュールが WPF の無い所で読めなくなるので Object
+    Public speedBtnTextBmp As Object = Nothing
 
     Public youtubeInfo As New clsYoutubeInfo
     Public nicoLiveInfo As New clsNicoLiveInfo
