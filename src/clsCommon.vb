@@ -504,10 +504,12 @@ Public Module clsCommon
     ''' </summary>
     Public Sub getCurrentPosition(ByRef currentPosition As Long)
         Dim mainWindow As Object = System.Windows.Application.Current.MainWindow
-        If mainWindow Is Nothing OrElse mainWindow.ms Is Nothing Then Return
+        If mainWindow Is Nothing Then Return
+        ' COM のインターフェイスとして呼ぶ (遅延バインディングでは IDispatch になり呼べない)
+        Dim ms As DirectShowLib.IMediaSeeking = mainWindow.ms
+        If ms Is Nothing Then Return
         Dim pos As Long
-        mainWindow.ms.GetCurrentPosition(pos)
-        currentPosition = pos
+        If ms.GetCurrentPosition(pos) = 0 Then currentPosition = pos
     End Sub
 
     ''' <summary>

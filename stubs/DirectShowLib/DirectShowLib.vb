@@ -102,6 +102,7 @@ Namespace DirectShowLib
 
     Public Interface IMediaSeeking
         Function SetPositions(ByVal pCurrent As DsLong, ByVal dwCurrentFlags As AMSeekingSeekingFlags, ByVal pStop As DsLong, ByVal dwStopFlags As AMSeekingSeekingFlags) As Integer
+        Function GetCurrentPosition(ByRef pCurrent As Long) As Integer
     End Interface
 
     Public Interface IVideoWindow
@@ -186,6 +187,10 @@ Namespace DirectShowLib
         End Function
 
         Public Function SetPositions(pCurrent As DsLong, dwCurrentFlags As AMSeekingSeekingFlags, pStop As DsLong, dwStopFlags As AMSeekingSeekingFlags) As Integer Implements IMediaSeeking.SetPositions
+            Return E_NOTIMPL
+        End Function
+
+        Public Function GetCurrentPosition(ByRef pCurrent As Long) As Integer Implements IMediaSeeking.GetCurrentPosition
             Return E_NOTIMPL
         End Function
 
