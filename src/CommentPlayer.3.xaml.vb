@@ -8,9 +8,9 @@ Partial Public Class b
 
 
     Dim bSliderButtonDown As Boolean
-    Dim speedMenu As ContextMenu
-    Dim currentSpeedMenu As MenuItem
-    Dim speedXMenuList As List(Of MenuItem)
+    Dim speedMenu As New ContextMenu
+    Dim currentSpeedMenu As New MenuItem
+    Dim speedXMenuList As New List(Of MenuItem)
     Dim bMouseMove As Boolean
     Dim savePointCnt As Long
     ''' <summary>

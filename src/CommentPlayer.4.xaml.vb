@@ -15,38 +15,38 @@ Partial Public Class b
     Public bVolumeDisplay As Boolean
 
 
-    Private popupMenu As ContextMenu
-    Private ngUserMenu As MenuItem
-    Private ngCommentMenu As MenuItem
-    Private userCommentListMenu As MenuItem
-    Private commentDetailMenu As MenuItem
-    Private nicoruMenu As MenuItem
-    Private noActionMenu As MenuItem
-    Private repeatMenu As MenuItem
-    Private appCloseMenu As MenuItem
-    Private fullScreenCancelMenu As MenuItem
-    Private openBrowserMenu As MenuItem
-    Private tagMenu As MenuItem
-    Private openFolderMenu As MenuItem
-    Private trackSelectMenu As MenuItem
-    Private filterMenu As MenuItem
+    Private popupMenu As New ContextMenu
+    Private ngUserMenu As New MenuItem
+    Private ngCommentMenu As New MenuItem
+    Private userCommentListMenu As New MenuItem
+    Private commentDetailMenu As New MenuItem
+    Private nicoruMenu As New MenuItem
+    Private noActionMenu As New MenuItem
+    Private repeatMenu As New MenuItem
+    Private appCloseMenu As New MenuItem
+    Private fullScreenCancelMenu As New MenuItem
+    Private openBrowserMenu As New MenuItem
+    Private tagMenu As New MenuItem
+    Private openFolderMenu As New MenuItem
+    Private trackSelectMenu As New MenuItem
+    Private filterMenu As New MenuItem
 
-    Private commentDrawVideoSizeMenu As MenuItem
-    Private commentSiteSwitchSeparator As Separator
-    Private commentSiteSwitchMenu As MenuItem
-    Private commentDisplayLimitAllMenu As MenuItem
-    Private danmakuModeNoDisplayMenu As MenuItem
-    Private ngAllCancelMenu As MenuItem
-    Private commentDisplayAreaSettingModeMenu As MenuItem
-    Private commentDisplayLimit100Menu As MenuItem
-    Private commentDisplayLimit300Menu As MenuItem
-    Private commentDisplayLimit500Menu As MenuItem
-    Private commentDisplayLimit1000Menu As MenuItem
-    Private tsAspect169Menu As MenuItem
-    Private allAspect169Menu As MenuItem
-    Private zoomFitMenu As MenuItem
-    Private videoTransparentMenu As MenuItem
-    Private windowAspectFixedMenu As MenuItem
+    Private commentDrawVideoSizeMenu As New MenuItem
+    Private commentSiteSwitchSeparator As New Separator
+    Private commentSiteSwitchMenu As New MenuItem
+    Private commentDisplayLimitAllMenu As New MenuItem
+    Private danmakuModeNoDisplayMenu As New MenuItem
+    Private ngAllCancelMenu As New MenuItem
+    Private commentDisplayAreaSettingModeMenu As New MenuItem
+    Private commentDisplayLimit100Menu As New MenuItem
+    Private commentDisplayLimit300Menu As New MenuItem
+    Private commentDisplayLimit500Menu As New MenuItem
+    Private commentDisplayLimit1000Menu As New MenuItem
+    Private tsAspect169Menu As New MenuItem
+    Private allAspect169Menu As New MenuItem
+    Private zoomFitMenu As New MenuItem
+    Private videoTransparentMenu As New MenuItem
+    Private windowAspectFixedMenu As New MenuItem
 
     ''' <summary>
     ''' These are in device pixels and are set only by balanceConfig.

@@ -36,10 +36,10 @@ Partial Public Class b
 
     Private isPlayListAreaIn As Boolean
 
-    Private lblMinBtn As Label
-    Private lblMaxBtn As Label
-    Private lblCloseBtn As Label
-    Private txtComment As TextBox
+    Private lblMinBtn As New Label
+    Private lblMaxBtn As New Label
+    Private lblCloseBtn As New Label
+    Private txtComment As New TextBox
 
     Private isTimeControlHover As Boolean
     Private TimeControlLeaveTime As Long

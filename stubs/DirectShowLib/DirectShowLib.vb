@@ -102,6 +102,7 @@ Namespace DirectShowLib
 
     Public Interface IMediaSeeking
         Function SetPositions(ByVal pCurrent As DsLong, ByVal dwCurrentFlags As AMSeekingSeekingFlags, ByVal pStop As DsLong, ByVal dwStopFlags As AMSeekingSeekingFlags) As Integer
+        Function SetRate(ByVal dRate As Double) As Integer
     End Interface
 
     Public Interface IVideoWindow
@@ -114,6 +115,7 @@ Namespace DirectShowLib
 
     Public Interface IBasicVideo
         Function SetDestinationPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer
+        Function GetVideoSize(ByRef pWidth As Integer, ByRef pHeight As Integer) As Integer
     End Interface
 
     Public Interface IBasicAudio
@@ -189,6 +191,10 @@ Namespace DirectShowLib
             Return E_NOTIMPL
         End Function
 
+        Public Function SetRate(dRate As Double) As Integer Implements IMediaSeeking.SetRate
+            Return E_NOTIMPL
+        End Function
+
         Public Function put_WindowStyle(windowStyle As WindowStyle) As Integer Implements IVideoWindow.put_WindowStyle
             Return E_NOTIMPL
         End Function
@@ -210,6 +216,12 @@ Namespace DirectShowLib
         End Function
 
         Public Function SetDestinationPosition(left As Integer, top As Integer, width As Integer, height As Integer) As Integer Implements IBasicVideo.SetDestinationPosition
+            Return E_NOTIMPL
+        End Function
+
+        Public Function GetVideoSize(ByRef pWidth As Integer, ByRef pHeight As Integer) As Integer Implements IBasicVideo.GetVideoSize
+            pWidth = 0
+            pHeight = 0
             Return E_NOTIMPL
         End Function
 
