@@ -132,7 +132,7 @@ Partial Public Class b
         If clsCommon.playingMovieInfo.playingMovieFilePath Is Nothing Then Exit Sub
         Dim sfd As New Forms.SaveFileDialog()
         sfd.Filter = "ブックマークファイル (*.cbm)|*.cbm"
-        sfd.FileName = Path.GetFileNameWithoutExtension(clsCommon.playingMovieInfo.playingMovieFilePath) & ".cbm"
+        sfd.FileName = clsCommon.fileNameSanitize(Path.GetFileNameWithoutExtension(clsCommon.playingMovieInfo.playingMovieFilePath)) & ".cbm"
         If sfd.ShowDialog() <> Forms.DialogResult.OK Then Exit Sub
         Try
             saveBookmarkFile(sfd.FileName)
@@ -173,7 +173,7 @@ Partial Public Class b
         Try
             Directory.CreateDirectory(getBookmarkFavFolder())
             Dim t As TimeSpan = TimeSpan.FromSeconds(Math.Max(0, seekBarValue))
-            Dim cbm As String = getBookmarkFavFolder() & "\" & Path.GetFileNameWithoutExtension(clsCommon.playingMovieInfo.playingMovieFilePath) &
+            Dim cbm As String = getBookmarkFavFolder() & "\" & clsCommon.fileNameSanitize(Path.GetFileNameWithoutExtension(clsCommon.playingMovieInfo.playingMovieFilePath)) &
                 "_" & Math.Floor(t.TotalHours).ToString("00") & "-" & t.Minutes.ToString("00") & "-" & t.Seconds.ToString("00") & ".cbm"
             saveBookmarkFile(cbm)
             addBookmarkToFav(cbm)
