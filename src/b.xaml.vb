@@ -16,7 +16,7 @@ Imports System.Windows.Media.Animation
 Partial Public Class b
 	Inherits System.Windows.Window
 
-	Public mainWindow As a
+	Public mainWindow As MainWindow
 
 	Public Sub this_activate()
 		Dim activeID As Integer = GetWindowThreadProcessId(GetForegroundWindow(), System.IntPtr.Zero)

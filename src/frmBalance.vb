@@ -1,5 +1,5 @@
 Public Class frmBalance
-    Public fMain As frmMain
+    Public fMain As MainWindow
 
     Private Sub frmBalance_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.DialogResult = DialogResult.None

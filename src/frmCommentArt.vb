@@ -1,6 +1,6 @@
 Public Class frmCommentArt
     Public Shared _instance As frmCommentArt
-    Public mainWindow As winMain
+    Public mainWindow As MainWindow
     Public commentPlayer As winCommentPlayer
     Public bTopMost As Boolean = False
     Private mousePoint As System.Windows.Point

@@ -22,7 +22,7 @@ Public Class frmCommentPostHistory
         End Get
     End Property
 
-    Public mainWindow As frmMain
+    Public mainWindow As MainWindow
     Public bTopMost As Boolean = False
     Public bCommentReload As Boolean = False
 

@@ -82,7 +82,7 @@ Partial Public Class frmConfig
     ''' before that.
     ''' </summary>
     Public commentPlayer As CommentPlayerWindow
-    Public mainWindow As MainPlayerWindow
+    Public mainWindow As MainWindow
 
     ''' <summary>
     ''' These fields hold the values from before the user edits anything, so comparing them with the

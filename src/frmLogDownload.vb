@@ -40,7 +40,7 @@ Public Class frmLogDownload
     End Property
 
     Public commentPlayer As b
-    Public mainWindow As a
+    Public mainWindow As MainWindow
 
     ''' <summary>
     ''' btnConnect_Click clears this before a download; its wait loops poll it to stop early.

@@ -1,5 +1,5 @@
 Public Class frmSearchCommentList
-    Public mainWindow As frmMain
+    Public mainWindow As MainWindow
     Public commentPlayer As frmCommentPlayer
 
     Private selectComment As clsComment

@@ -5,7 +5,7 @@ Imports System.Threading
 ''' clsCommon.syncCommentList.
 ''' </summary>
 Public Class frmStatistics
-    Public mainWindow As frmMain
+    Public mainWindow As MainWindow
     Public commentPlayer As player
     Private userCommentList As New List(Of clsUserCommentCount)
     Private selectedUserComment As clsUserCommentCount

@@ -1,7 +1,7 @@
 Imports DirectShowLib
 Public Class frmTrackSelect
     Inherits System.Windows.Forms.Form
-    Public mainWindow As frmMain
+    Public mainWindow As MainWindow
 
     Private Sub frmAudioSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Fits the controls to the client area before the form first shows.

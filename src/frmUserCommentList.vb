@@ -3,7 +3,7 @@ Imports System.Threading
 
 Public Class frmUserCommentList
 
-    Public mainWindow As frmMain
+    Public mainWindow As MainWindow
     Public commentPlayer As frmCommentPlayer
 
     Public argUserId As String
