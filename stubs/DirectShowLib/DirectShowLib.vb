@@ -104,6 +104,7 @@ Namespace DirectShowLib
         Function SetPositions(ByVal pCurrent As DsLong, ByVal dwCurrentFlags As AMSeekingSeekingFlags, ByVal pStop As DsLong, ByVal dwStopFlags As AMSeekingSeekingFlags) As Integer
         Function GetCurrentPosition(ByRef pCurrent As Long) As Integer
         Function SetRate(ByVal dRate As Double) As Integer
+        Function GetDuration(ByRef pDuration As Long) As Integer
     End Interface
 
     Public Interface IVideoWindow
@@ -197,6 +198,10 @@ Namespace DirectShowLib
         End Function
 
         Public Function SetRate(dRate As Double) As Integer Implements IMediaSeeking.SetRate
+            Return E_NOTIMPL
+        End Function
+
+        Public Function GetDuration(ByRef pDuration As Long) As Integer Implements IMediaSeeking.GetDuration
             Return E_NOTIMPL
         End Function
 
