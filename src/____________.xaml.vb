@@ -235,8 +235,8 @@ Partial Public Class b
             If clsCommon.isKeyHit("再生速度を1倍にリセット", e) Then speed10x()
             If clsCommon.isKeyHit("-1秒コメントシフト", e) Then
                 If clsCommon.playingMovieInfo.playingMovieFilePath Is Nothing AndAlso clsCommon.playingMovieInfo.isCommentOnlyPlaying = False Then Return
-                ' This only adjusts the stored offset and does not call commentShift. The offset
-                ' takes effect in the next 30-second shift.
+                ' This only adjusts the pending offset and does not call commentShift; the drawing
+                ' loop adds it to logElapsedMilliseconds on its next frame.
                 targetLogElapsedMilliseconds -= 1000
             End If
             If clsCommon.isKeyHit("+1秒コメントシフト", e) Then

@@ -210,7 +210,7 @@ Partial Public Class b
             iOSx = 0
         End If
 
-        If (bForceRecompute OrElse clsCommon.logElapsedMilliseconds <> clsCommon.logElapsedMillisecondsForForceGraph) AndAlso clsCommon.playingMovieInfo.movieTimeMax > 0 Then
+        If (bForceRecompute OrElse (clsCommon.logElapsedMilliseconds <> clsCommon.logElapsedMillisecondsForForceGraph AndAlso Not isCommentPause)) AndAlso clsCommon.playingMovieInfo.movieTimeMax > 0 Then
             If isComputeForceProcessing Then
                 bComputeForceCancel = True
             Else

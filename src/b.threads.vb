@@ -11,11 +11,6 @@ Partial Public Class b
     Private bClosing As Boolean
 
     ''' <summary>
-    ''' 棒読みちゃんと連携 (context menu): comments on screen are read aloud by BouyomiChan.
-    ''' </summary>
-    Private BOUYOMICHAN_CONNECT As Boolean
-
-    ''' <summary>
     ''' Taken around the downloads of YouTube emoji, stickers, icons and badges, so two draw
     ''' threads never write the same file at once.
     ''' </summary>

@@ -614,4 +614,176 @@ Public Module clsCommon
     End Sub
 #End If
 
+#Region "コメント描画の補助"
+    ''' <summary>
+    ''' Threads that download comments (hima, youtube...); kept so they can be waited for or
+    ''' stopped when the movie changes.
+    ''' </summary>
+    Public getCommentThreadList As New List(Of System.Threading.Thread)
+
+    ''' <summary>
+    ''' Rates of the currencies against the euro, filled from the exchange rates API. Nothing until
+    ''' then, and getAmountJpy leaves foreign amounts at 0.
+    ''' </summary>
+    Public exchangeRates As ExcangeRatesJson.exchageRates = Nothing
+
+    ''' <summary>
+    ''' Splits comment.mail into comment.cmds (half- or full-width spaces) and sets the position,
+    ''' size, font and display time flags the commands name. commandRemoveList drops commands,
+    ''' ngCommandList makes the comment NG. With bReanalyse the flags are cleared first, so a
+    ''' comment whose mail changed is read again from scratch.
+    ''' </summary>
+    Public Sub analyseCommentCommand(ByVal comment As clsComment, ByVal bReanalyse As Boolean)
+        If bReanalyse Then
+            comment.cmds.Clear()
+            comment.isUe = False : comment.isShita = False : comment.isNaka = False
+            comment.isBig = False : comment.isSmall = False : comment.isMedium = False
+            comment.isFull = False : comment.isEnder = False : comment.IsInvisible = False
+            comment.isGothic = False : comment.isMincho = False : comment.isDefont = False
+            comment.isLeft = False : comment.isRight = False
+        End If
+        If comment.mail Is Nothing Then Exit Sub
+        For Each c As String In comment.mail.Replace("　", " ").Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim cmd As String = c.ToLower()
+            If commandRemoveList.Contains(cmd) Then Continue For
+            If ngCommandList.Contains(cmd) Then comment.isNg = True
+            comment.cmds.Add(cmd)
+            Select Case cmd
+                Case "ue" : comment.isUe = True
+                Case "shita" : comment.isShita = True
+                Case "naka" : comment.isNaka = True
+                Case "big" : comment.isBig = True
+                Case "small" : comment.isSmall = True
+                Case "medium" : comment.isMedium = True
+                Case "full" : comment.isFull = True
+                Case "ender" : comment.isEnder = True
+                Case "invisible" : comment.IsInvisible = True
+                Case "gothic" : comment.isGothic = True
+                Case "mincho" : comment.isMincho = True
+                Case "defont" : comment.isDefont = True
+                Case "left" : comment.isLeft = True
+                Case "right" : comment.isRight = True
+                Case Else
+                    ' @5 or ＠5: the comment stays that many seconds.
+                    If (cmd.StartsWith("@") OrElse cmd.StartsWith("＠")) AndAlso IsNumeric(cmd.Substring(1)) Then
+                        comment.displayTime = CInt(CDbl(cmd.Substring(1)) * 1000)
+                    End If
+            End Select
+        Next
+        ' Top wins over bottom and both over scrolling, as on niconico.
+        If comment.isUe Then comment.isShita = False
+    End Sub
+
+    ''' <summary>
+    ''' How long the comment stays: permanent and BSP comments keep the time they were given,
+    ''' an @ command keeps its own, top and bottom comments get FIX_COMMENT_DISPLAY_TIME and the
+    ''' rest COMMENT_DISPLAY_TIME (seconds).
+    ''' </summary>
+    Public Sub setCommentDisplayTime(ByVal comment As clsComment)
+        If comment.isPerm OrElse comment.isBSP Then Exit Sub
+        For Each cmd As String In comment.cmds
+            If (cmd.StartsWith("@") OrElse cmd.StartsWith("＠")) AndAlso IsNumeric(cmd.Substring(1)) Then Exit Sub
+        Next
+        If comment.isUe OrElse comment.isShita Then
+            comment.displayTime = CInt(FIX_COMMENT_DISPLAY_TIME * 1000)
+        Else
+            comment.displayTime = CInt(COMMENT_DISPLAY_TIME * 1000)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Colour of a paid message by its yen amount, in YouTube's tiers (blue under 200 yen up to
+    ''' red from 10,000). New members are green; other comments keep their own colour.
+    ''' </summary>
+    Public Function getSuperChatColor(ByVal comment As clsComment) As Color
+        If comment.isNewSponsor Then Return Color.FromArgb(255, 15, 157, 88)
+        If Not comment.isSuperChat Then Return comment.colorRGB
+        Dim jpy As Double = comment.amount
+        If jpy >= 10000 Then Return Color.FromArgb(255, 230, 33, 23)
+        If jpy >= 5000 Then Return Color.FromArgb(255, 233, 30, 99)
+        If jpy >= 2000 Then Return Color.FromArgb(255, 245, 124, 0)
+        If jpy >= 1000 Then Return Color.FromArgb(255, 255, 202, 40)
+        If jpy >= 500 Then Return Color.FromArgb(255, 29, 233, 182)
+        If jpy >= 200 Then Return Color.FromArgb(255, 0, 229, 255)
+        Return Color.FromArgb(255, 30, 136, 229)
+    End Function
+
+    ''' <summary>
+    ''' Alpha of the nicoru highlight: 32 for one nicoru and 32 more for each further one, so the
+    ''' colour deepens with the count. Callers clamp it to 255.
+    ''' </summary>
+    Public Function getNicoruColorAlpha(ByVal nicoru As Integer) As Integer
+        If nicoru <= 0 Then Return 0
+        Return nicoru * 32
+    End Function
+
+    ''' <summary>
+    ''' Lays col2 over col1 with alpha (0-255) and returns the opaque mix, e.g. white over black
+    ''' at 128 gives (128, 128, 128).
+    ''' </summary>
+    Public Function colorBrend(ByVal col1 As Color, ByVal col2 As Color, ByVal alpha As Integer) As Color
+        If alpha < 0 Then alpha = 0
+        If alpha > 255 Then alpha = 255
+        Dim r As Integer = (col1.R * (255 - alpha) + col2.R * alpha) \ 255
+        Dim g As Integer = (col1.G * (255 - alpha) + col2.G * alpha) \ 255
+        Dim b As Integer = (col1.B * (255 - alpha) + col2.B * alpha) \ 255
+        Return Color.FromArgb(255, r, g, b)
+    End Function
+
+    ''' <summary>
+    ''' Removes the control characters XML 1.0 does not allow (all below U+0020 except tab, LF and
+    ''' CR), so a comment log holding them still loads.
+    ''' </summary>
+    Public Function removeControlMoji(ByVal text As String) As String
+        If text Is Nothing Then Return Nothing
+        Dim sb As New System.Text.StringBuilder(text.Length)
+        For Each c As Char In text
+            If AscW(c) < &H20 AndAlso c <> vbTab AndAlso c <> vbLf AndAlso c <> vbCr Then Continue For
+            sb.Append(c)
+        Next
+        Return sb.ToString()
+    End Function
+
+    ''' <summary>
+    ''' Sets comment.amount to the paid amount in yen, read from amountText ("￥1,000", "$5.00",
+    ''' "CA$2.00", "SGD 5.00"...). Foreign currencies go through exchangeRates (euro based);
+    ''' without rates, or for an unknown currency, amount stays 0.
+    ''' </summary>
+    Public Sub getAmountJpy(ByVal comment As clsComment)
+        comment.amount = 0
+        If comment.amountText Is Nothing Then Exit Sub
+        Dim text As String = comment.amountText.Trim()
+        Dim m = System.Text.RegularExpressions.Regex.Match(text, "[0-9][0-9,]*(\.[0-9]+)?")
+        If Not m.Success Then Exit Sub
+        Dim value As Double = CDbl(m.Value.Replace(",", ""))
+        Dim symbol As String = (text.Substring(0, m.Index) & text.Substring(m.Index + m.Length)).Trim()
+        Dim code As String
+        Select Case symbol
+            Case "￥", "¥", "JPY", "円" : comment.amount = value : Exit Sub
+            Case "$" : code = "USD"
+            Case "CA$" : code = "CAD"
+            Case "A$" : code = "AUD"
+            Case "HK$" : code = "HKD"
+            Case "NZ$" : code = "NZD"
+            Case "MX$" : code = "MXN"
+            Case "R$" : code = "BRL"
+            Case "€" : code = "EUR"
+            Case "£" : code = "GBP"
+            Case "₩" : code = "KRW"
+            Case "₹" : code = "INR"
+            Case "₱" : code = "PHP"
+            Case "₪" : code = "ILS"
+            Case Else : code = symbol.ToUpper()
+        End Select
+        If exchangeRates Is Nothing OrElse exchangeRates.rates Is Nothing Then Exit Sub
+        Dim rate As Double = 1
+        If code <> "EUR" Then
+            Dim f = GetType(ExcangeRatesJson.rates).GetField(code)
+            If f Is Nothing Then Exit Sub
+            rate = CDbl(f.GetValue(exchangeRates.rates))
+        End If
+        comment.amount = value / rate * exchangeRates.rates.JPY
+    End Sub
+#End Region
+
 End Module
