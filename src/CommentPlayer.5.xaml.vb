@@ -36,10 +36,10 @@ Partial Public Class b
 
     Private isPlayListAreaIn As Boolean
 
-    Private lblMinBtn As Label
-    Private lblMaxBtn As Label
-    Private lblCloseBtn As Label
-    Private txtComment As TextBox
+    Private lblMinBtn As New Label
+    Private lblMaxBtn As New Label
+    Private lblCloseBtn As New Label
+    Private txtComment As New TextBox
 
     Private isTimeControlHover As Boolean
     Private TimeControlLeaveTime As Long
@@ -248,7 +248,7 @@ Partial Public Class b
                         currentPositionMilliseconds = (seekBarValue - skipSecondsPrev) * 1000
                     End If
 
-                    If bPlaying = PLAY_STAT.PlayStatStop Then 'Stop
+                    If bPlaying = PLAY_STAT.PLAYING Then
                         ' Both branches zero sw, because the full position is now held in
                         ' currentPositionMilliseconds. The branches differ only in whether sw
                         ' keeps running.
@@ -299,7 +299,7 @@ Partial Public Class b
                         currentPositionMilliseconds = (seekBarValue + skipSecondsNext) * 1000
                     End If
 
-                    If bPlaying = PLAY_STAT.PlayStatStop Then 'Stop
+                    If bPlaying = PLAY_STAT.PLAYING Then
                         sw.Restart()
                     Else
                         sw.Reset()
@@ -423,7 +423,7 @@ Partial Public Class b
 
                 End If
 
-                If bPlaying = PLAY_STAT.PlayStatStop Then 'Stop
+                If bPlaying = PLAY_STAT.PLAYING Then
                     sw.Restart()
                 Else
                     sw.Reset()

@@ -81,8 +81,8 @@ Partial Public Class frmConfig
     ''' dialog assigns them. Any member reached through them fails with NullReferenceException
     ''' before that.
     ''' </summary>
-    Public commentPlayer As CommentPlayerWindow
-    Public mainWindow As MainPlayerWindow
+    Public commentPlayer As b
+    Public mainWindow As MainWindow
 
     ''' <summary>
     ''' These fields hold the values from before the user edits anything, so comparing them with the

@@ -5,8 +5,8 @@ Imports System.Threading
 ''' clsCommon.syncCommentList.
 ''' </summary>
 Public Class frmStatistics
-    Public mainWindow As frmMain
-    Public commentPlayer As player
+    Public mainWindow As MainWindow
+    Public commentPlayer As b
     Private userCommentList As New List(Of clsUserCommentCount)
     Private selectedUserComment As clsUserCommentCount
     Private selectedModeratorComment As clsComment

@@ -3,8 +3,8 @@ Imports System.Threading
 
 Public Class frmUserCommentList
 
-    Public mainWindow As frmMain
-    Public commentPlayer As frmCommentPlayer
+    Public mainWindow As MainWindow
+    Public commentPlayer As b
 
     Public argUserId As String
 
