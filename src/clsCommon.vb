@@ -553,7 +553,40 @@ Public Module clsCommon
     End Function
 
 #If WHOLE_TREE Then
-    ' MainWindow's members: compiled with the window cluster until MainWindow joins the build.
+    ' Members that need MainWindow or a type that holds it: compiled with the window cluster until
+    ' MainWindow joins the build.
+
+    ''' <summary>
+    ''' The file now playing; the main window creates it for each file it loads.
+    ''' </summary>
+    Public playingMovieInfo As clsPlayingMovieInfo = Nothing
+
+    ''' <summary>
+    ''' Keeps a seek position (100-ns units) inside the playing file: not before 0 or the A-B
+    ''' repeat start, not past the end or the A-B repeat end. The end is known only once
+    ''' movieTimeMax is set.
+    ''' </summary>
+    Public Sub limitCurrentPostion(ByRef position As Long)
+        Dim minPos As Long = 0
+        Dim maxPos As Long = Long.MaxValue
+        If playingMovieInfo IsNot Nothing Then
+            If playingMovieInfo.movieTimeMax > 0 Then maxPos = CLng(playingMovieInfo.movieTimeMax * 10000000)
+            If playingMovieInfo.bABRepeatStart Then minPos = CLng(playingMovieInfo.ABRepeatStartTime * 10000000)
+            If playingMovieInfo.bABRepeatEnd Then maxPos = Math.Min(maxPos, CLng(playingMovieInfo.ABRepeatEndTime * 10000000))
+        End If
+        If position > maxPos Then position = maxPos
+        If position < minPos Then position = minPos
+    End Sub
+
+    ''' <summary>
+    ''' With COMMENT_SHIFT_KEEP_FLAG the playing file's comment shift is kept for the next time it
+    ''' is played (saved with the settings as the comment-shift side file).
+    ''' </summary>
+    Public Sub saveCommentShiftValue()
+        If COMMENT_SHIFT_KEEP_FLAG AndAlso playingMovieInfo IsNot Nothing AndAlso playingMovieInfo.playingMovieFilePath IsNot Nothing Then
+            dicCommentShift(playingMovieInfo.playingMovieFilePath) = logElapsedMilliseconds
+        End If
+    End Sub
 
     ''' <summary>
     ''' The receiving end of the single-copy hand-over (Application.App.Main's IpcClient); the main
