@@ -819,4 +819,566 @@ Public Module clsCommon
     End Sub
 #End Region
 
+    ' network
+#Region "通信"
+    ''' <summary>
+    ''' The niconico / himawari video whose comments are shown; replaced for every new video.
+    ''' </summary>
+    Public nicoInfo As New clsNicoInfo
+    Public himaInfo As New clsHimaInfo
+    ''' <summary>
+    ''' Jikkyo channels in the order of frmLogDownload's channel combo box.
+    ''' </summary>
+    Public channelNameList As New List(Of clsChannel)
+
+    ''' <summary>
+    ''' The session id the current userSessionCookie was made from, so a new id makes a new cookie.
+    ''' </summary>
+    Private loginSessionId As String = Nothing
+
+    Public Function getNicoIdFromStringCore(ByVal str As String) As String
+        Return clsDownloadUtil.getNicoIdFromString(str)
+    End Function
+
+    ''' <summary>
+    ''' Takes the niconico id out of a URL or file name into nicoInfo (id and watch URL). False
+    ''' when there is none; nicoInfo is then left as it was.
+    ''' </summary>
+    Public Function getNicoIdFromString(ByVal uri As String) As Boolean
+        Dim id As String = getNicoIdFromStringCore(uri)
+        If id Is Nothing OrElse id.Length = 0 Then Return False
+        nicoInfo.id = id
+        nicoInfo.connectUrl = "https://www.nicovideo.jp/watch/" & id
+        Return True
+    End Function
+
+    Public Function getNicoNicoUserAgent() As String
+        Return appFileName & "/" & GetType(clsCommon).Assembly.GetName().Version.ToString()
+    End Function
+
+    ''' <summary>
+    ''' YouTube answers the watch page and the chat API only to a browser.
+    ''' </summary>
+    Public Function getYoutubeUserAgent() As String
+        Return "Mozilla/5.0 (Windows NT 10.0; Win64; x64) AppleWebKit/537.36 (KHTML, like Gecko) Chrome/120.0.0.0 Safari/537.36"
+    End Function
+
+    ''' <summary>
+    ''' The YouTube cookies taken from the WebView2 login ("A=1;B=2;"); empty when not logged in.
+    ''' </summary>
+    Public Function getYoutubeSessionCookieContainer() As CookieContainer
+        Dim cc As New CookieContainer
+        If YOUTUBE_USER_SESSION_ID_WEBVIEW2 Is Nothing Then Return cc
+        For Each pair As String In YOUTUBE_USER_SESSION_ID_WEBVIEW2.Split(";"c)
+            Dim idx As Integer = pair.IndexOf("="c)
+            If idx <= 0 Then Continue For
+            Try
+                cc.Add(New Cookie(pair.Substring(0, idx).Trim(), pair.Substring(idx + 1).Trim(), "/", ".youtube.com"))
+            Catch ex As Exception
+                ' a value the Cookie class refuses is left out
+            End Try
+        Next
+        Return cc
+    End Function
+
+    ''' <summary>
+    ''' The YouTube cookies written by frmWebView2LoginYoutube, one per line.
+    ''' </summary>
+    Public Function getYoutubeCookieFilePath() As String
+        Return CONFIG_FOLDER & "\" & appFileName & "_youtube_cookie.txt"
+    End Function
+
+    ''' <summary>
+    ''' Makes userSessionCookie by LOGIN_TYPE: "webview2" uses the session taken by the WebView2
+    ''' login, "tool" logs in with LOGIN_MAIL_ADDR / LOGIN_PASSWORD (the session is kept in
+    ''' NICO_USER_SESSION_ID and logged in again when it has expired), anything else does not log
+    ''' in. userSessionCookie stays Nothing when there is no session; isPremiumAccount follows the
+    ''' account.
+    ''' </summary>
+    Public Sub login()
+        If OFFLINE_MODE Then Return
+        Try
+            Dim sessionId As String = Nothing
+            Select Case LOGIN_TYPE
+                Case "webview2"
+                    sessionId = NICO_USER_SESSION_ID_WEBVIEW2
+                Case "tool"
+                    sessionId = NICO_USER_SESSION_ID
+                Case Else
+                    userSessionCookie = Nothing
+                    loginSessionId = Nothing
+                    Return
+            End Select
+            If userSessionCookie IsNot Nothing AndAlso sessionId IsNot Nothing AndAlso sessionId = loginSessionId Then Return
+
+            Dim authFlag As Integer = 0
+            If sessionId IsNot Nothing AndAlso sessionId.Length > 0 Then
+                authFlag = getNicoAuthFlag(createNicoSessionCookie(sessionId))
+            End If
+            If authFlag = 0 AndAlso LOGIN_TYPE = "tool" AndAlso LOGIN_MAIL_ADDR IsNot Nothing AndAlso LOGIN_MAIL_ADDR.Length > 0 Then
+                sessionId = nicoMailLogin(LOGIN_MAIL_ADDR, LOGIN_PASSWORD)
+                NICO_USER_SESSION_ID = If(sessionId, "")
+                If sessionId IsNot Nothing Then authFlag = getNicoAuthFlag(createNicoSessionCookie(sessionId))
+            End If
+            If authFlag = 0 Then
+                userSessionCookie = Nothing
+                loginSessionId = Nothing
+                Return
+            End If
+            userSessionCookie = createNicoSessionCookie(sessionId)
+            loginSessionId = sessionId
+            ' x-niconico-authflag: 1 一般会員, 3 プレミアム会員
+            isPremiumAccount = (authFlag = 3)
+        Catch ex As Exception
+            userSessionCookie = Nothing
+            loginSessionId = Nothing
+        End Try
+    End Sub
+
+    Private Function createNicoSessionCookie(ByVal sessionId As String) As CookieContainer
+        Dim cc As New CookieContainer
+        cc.Add(New Cookie("user_session", sessionId, "/", ".nicovideo.jp"))
+        Return cc
+    End Function
+
+    ''' <summary>
+    ''' The site's x-niconico-authflag for this session: 0 when it is not logged in.
+    ''' </summary>
+    Private Function getNicoAuthFlag(ByVal cc As CookieContainer) As Integer
+        Dim req As HttpWebRequest = CType(WebRequest.Create("https://www.nicovideo.jp/"), HttpWebRequest)
+        req.UserAgent = getNicoNicoUserAgent()
+        req.CookieContainer = cc
+        req.Timeout = 20000
+        Using res As HttpWebResponse = CType(req.GetResponse(), HttpWebResponse)
+            Dim flag As Integer = 0
+            Integer.TryParse(res.Headers("x-niconico-authflag"), flag)
+            Return flag
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Logs in with mail address and password; the user_session cookie's value, or Nothing.
+    ''' </summary>
+    Private Function nicoMailLogin(ByVal mail As String, ByVal password As String) As String
+        Dim cc As New CookieContainer
+        Dim body As Byte() = System.Text.Encoding.ASCII.GetBytes("mail_tel=" & Uri.EscapeDataString(mail) & "&password=" & Uri.EscapeDataString(If(password, "")))
+        Dim req As HttpWebRequest = CType(WebRequest.Create("https://account.nicovideo.jp/login/redirector?site=niconico"), HttpWebRequest)
+        req.Method = "POST"
+        req.ContentType = "application/x-www-form-urlencoded"
+        req.UserAgent = getNicoNicoUserAgent()
+        req.CookieContainer = cc
+        req.ContentLength = body.Length
+        req.Timeout = 20000
+        Using st As IO.Stream = req.GetRequestStream()
+            st.Write(body, 0, body.Length)
+        End Using
+        req.GetResponse().Close()
+        For Each c As Cookie In cc.GetCookies(New Uri("https://www.nicovideo.jp/"))
+            If c.Name = "user_session" AndAlso c.Value.StartsWith("user_session_") Then Return c.Value
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' niconico API request with the session cookie; the JSON answer, also for an error status
+    ''' (the API puts meta.status into the body).
+    ''' </summary>
+    Private Function nvApiRequest(ByVal method As String, ByVal url As String, ByVal json As String) As String
+        Dim req As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
+        req.Method = method
+        req.UserAgent = getNicoNicoUserAgent()
+        req.CookieContainer = userSessionCookie
+        req.Headers.Add("x-frontend-id", "6")
+        req.Headers.Add("X-Frontend-Version", "0")
+        If json IsNot Nothing Then
+            Dim body As Byte() = System.Text.Encoding.UTF8.GetBytes(json)
+            req.ContentType = "application/json"
+            req.ContentLength = body.Length
+            Using st As IO.Stream = req.GetRequestStream()
+                st.Write(body, 0, body.Length)
+            End Using
+        End If
+        Dim res As WebResponse
+        Try
+            res = req.GetResponse()
+        Catch ex As WebException When ex.Response IsNot Nothing
+            res = ex.Response
+        End Try
+        Using sr As New IO.StreamReader(res.GetResponseStream(), System.Text.Encoding.UTF8)
+            Dim ret As String = sr.ReadToEnd()
+            res.Close()
+            Return ret
+        End Using
+    End Function
+
+    Private Function toJson(ByVal o As Object) As String
+        Using ms As New IO.MemoryStream()
+            Dim ser As New System.Runtime.Serialization.Json.DataContractJsonSerializer(o.GetType())
+            ser.WriteObject(ms, o)
+            Return System.Text.Encoding.UTF8.GetString(ms.ToArray())
+        End Using
+    End Function
+
+    Private Function fromJson(Of T)(ByVal json As String) As T
+        Using ms As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(json))
+            Return CType(New System.Runtime.Serialization.Json.DataContractJsonSerializer(GetType(T)).ReadObject(ms), T)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' ニコる: takes a nicoru key for the comment's thread and fork, posts the nicoru and puts the
+    ''' new count on the comment (its image is made again so the nicoru colour shows). Runs on its
+    ''' own thread (ParameterizedThreadStart with a clsNicoruPostArg).
+    ''' </summary>
+    Public Sub nicoruPost(ByVal o As Object)
+        Dim arg As clsNicoruPostArg = CType(o, clsNicoruPostArg)
+        If arg Is Nothing OrElse arg.comment Is Nothing Then Return
+        Try
+            login()
+            If userSessionCookie Is Nothing Then
+                MsgBox("ログインできません。", MsgBoxStyle.Critical, "エラー")
+                Return
+            End If
+            Dim df As New clsDownloadFile
+            df.id = nicoInfo.id
+            clsDownloadUtil.pageAccess(df, False)
+            If df.nvCommentData.server Is Nothing Then
+                MsgBox("コメントサーバーの情報を取得できません。", MsgBoxStyle.Critical, "エラー")
+                Return
+            End If
+            Dim fork As String = "main"
+            If arg.comment.fork = "1" Then fork = "owner"
+            If arg.comment.fork = "2" Then fork = "easy"
+
+            Dim key As Nicoru1.nicoruKey = fromJson(Of Nicoru1.nicoruKey)(nvApiRequest("GET", "https://nvapi.nicovideo.jp/v1/comment/keys/nicoru?threadId=" & arg.comment.thread & "&fork=" & fork, Nothing))
+            If key.data Is Nothing Then
+                MsgBox("ニコれませんでした。(" & key.meta.status & ")", MsgBoxStyle.Critical, "エラー")
+                Return
+            End If
+            Dim post As New Nicoru2.PostNicoru
+            post.videoId = nicoInfo.id
+            post.fork = fork
+            post.no = CInt(arg.comment.no)
+            post.content = arg.comment.rawComment
+            post.nicoruKey = key.data.nicoruKey
+            Dim res As Nicoru3.NicoruResponse = fromJson(Of Nicoru3.NicoruResponse)(nvApiRequest("POST", df.nvCommentData.server & "/v1/threads/" & arg.comment.thread & "/nicorus", toJson(post)))
+            If res.data Is Nothing Then
+                MsgBox("ニコれませんでした。(" & res.meta.status & ")", MsgBoxStyle.Critical, "エラー")
+                Return
+            End If
+            arg.comment.nicoru = res.data.nicoruCount
+            arg.comment.imgSrc = Nothing
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "エラー")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills exchangeRates (euro based, the ECB rates) for getAmountJpy, once per run; on a
+    ''' failure it stays Nothing and foreign amounts count as 0.
+    ''' </summary>
+    Public Sub callExchangeRatesApi()
+        If exchangeRates IsNot Nothing OrElse OFFLINE_MODE Then Return
+        Try
+            Dim req As HttpWebRequest = CType(WebRequest.Create("https://api.frankfurter.app/latest"), HttpWebRequest)
+            req.UserAgent = getNicoNicoUserAgent()
+            req.Timeout = 10000
+            Using res As WebResponse = req.GetResponse()
+                Using sr As New IO.StreamReader(res.GetResponseStream(), System.Text.Encoding.UTF8)
+                    exchangeRates = fromJson(Of ExcangeRatesJson.exchageRates)(sr.ReadToEnd())
+                End Using
+            End Using
+        Catch ex As Exception
+            exchangeRates = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' niconico channel id of a Jikkyo channel (jk1 → ch2646436); an unknown code is returned as
+    ''' it is.
+    ''' </summary>
+    Public Function getChIdFromJkId(ByVal jkId As String) As String
+        Select Case jkId
+            Case "jk1" : Return "ch2646436"
+            Case "jk2" : Return "ch2646437"
+            Case "jk4" : Return "ch2646438"
+            Case "jk5" : Return "ch2646439"
+            Case "jk6" : Return "ch2646440"
+            Case "jk7" : Return "ch2646441"
+            Case "jk8" : Return "ch2646442"
+            Case "jk9" : Return "ch2646485"
+            Case "jk211" : Return "ch2646846"
+            Case "jk101" : Return "ch2647992"
+        End Select
+        Return jkId
+    End Function
+
+    ''' <summary>
+    ''' Reads a Jikkyo log URL (…/log/jk1/20240706213000-20240706220000, minutes-only times too):
+    ''' the channel's index in channelList and the start and end. False, with all three reset,
+    ''' when the URL has no such part or names a channel not in the list.
+    ''' </summary>
+    Public Function getNicoJikkyoInfo(ByVal url As String, ByRef sTime As DateTime, ByRef eTime As DateTime, ByRef chNo As Integer, ByVal channelList As List(Of clsChannel)) As Boolean
+        sTime = Nothing
+        eTime = Nothing
+        chNo = -1
+        If url Is Nothing Then Return False
+        Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(url, "/(jk[0-9]+)/([0-9]{14}|[0-9]{12})-([0-9]{14}|[0-9]{12})")
+        If Not m.Success Then Return False
+        For i As Integer = 0 To channelList.Count - 1
+            If channelList(i).video = m.Groups(1).Value Then
+                chNo = i
+                Exit For
+            End If
+        Next
+        If chNo < 0 Then Return False
+        For Each g As Integer In {2, 3}
+            Dim s As String = m.Groups(g).Value
+            Dim d As DateTime = DateTime.ParseExact(s, If(s.Length = 14, "yyyyMMddHHmmss", "yyyyMMddHHmm"), System.Globalization.DateTimeFormatInfo.InvariantInfo)
+            If g = 2 Then sTime = d Else eTime = d
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Unix time of the start of a .ts recording: its first TOT/TDT (broadcast clock, JST) less
+    ''' the PCR time from the first packet to it.
+    ''' </summary>
+    Public Function getTOT(ByVal filePath As String, ByRef unixTOT As Long) As Boolean
+        Dim sid As Integer
+        Dim tot As DateTime
+        Dim offset As Double
+        If Not scanTsClock(filePath, False, sid, tot, offset) Then Return False
+        unixTOT = New DateTimeOffset(tot, TimeSpan.FromHours(9)).AddSeconds(-offset).ToUnixTimeSeconds()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Start of a .ts recording as local time, and its service id (the first program of the PAT;
+    ''' 0 when none is found).
+    ''' </summary>
+    Public Function getTOTStart(ByVal filePath As String, ByRef sid As Integer, ByRef st As DateTime) As Boolean
+        Dim tot As DateTime
+        Dim offset As Double
+        If Not scanTsClock(filePath, False, sid, tot, offset) Then Return False
+        st = New DateTimeOffset(tot, TimeSpan.FromHours(9)).AddSeconds(-offset).LocalDateTime
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' End of a .ts recording as local time: its last TOT/TDT plus the PCR time after it.
+    ''' </summary>
+    Public Function getTOTEnd(ByVal filePath As String, ByRef et As DateTime) As Boolean
+        Dim sid As Integer
+        Dim tot As DateTime
+        Dim offset As Double
+        If Not scanTsClock(filePath, True, sid, tot, offset) Then Return False
+        et = New DateTimeOffset(tot, TimeSpan.FromHours(9)).AddSeconds(offset).LocalDateTime
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads the first (or, with fromEnd, the last) 64 MB of a 188-byte-packet transport stream
+    ''' for the TOT/TDT on PID 0x14. offset is the PCR time in seconds from the first packet to
+    ''' that TOT, or with fromEnd from that TOT to the last packet; 0 without PCR.
+    ''' </summary>
+    Private Function scanTsClock(ByVal filePath As String, ByVal fromEnd As Boolean, ByRef sid As Integer, ByRef tot As DateTime, ByRef offset As Double) As Boolean
+        Const PACKET_SIZE As Integer = 188
+        Const SCAN_SIZE As Long = 64L * 1024 * 1024
+        Dim buf As Byte()
+        Try
+            Using fs As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+                Dim start As Long = 0
+                If fromEnd Then start = Math.Max(0, fs.Length - SCAN_SIZE)
+                fs.Position = start
+                ReDim buf(CInt(Math.Min(SCAN_SIZE, fs.Length - start)) - 1)
+                Dim read As Integer = 0
+                While read < buf.Length
+                    Dim n As Integer = fs.Read(buf, read, buf.Length - read)
+                    If n <= 0 Then Exit While
+                    read += n
+                End While
+            End Using
+        Catch ex As Exception
+            Return False
+        End Try
+
+        Dim sync As Integer = 0
+        While sync + PACKET_SIZE * 2 < buf.Length AndAlso Not (buf(sync) = &H47 AndAlso buf(sync + PACKET_SIZE) = &H47 AndAlso buf(sync + PACKET_SIZE * 2) = &H47)
+            sync += 1
+        End While
+        Dim pcrPid As Integer = -1
+        Dim firstPcr As Long = -1
+        Dim lastPcr As Long = -1
+        Dim totPcr As Long = -1
+        Dim found As Boolean = False
+        sid = 0
+        For p As Integer = sync To buf.Length - PACKET_SIZE Step PACKET_SIZE
+            If buf(p) <> &H47 Then Continue For
+            Dim pid As Integer = ((CInt(buf(p + 1)) And &H1F) << 8) Or buf(p + 2)
+            Dim unitStart As Boolean = (buf(p + 1) And &H40) <> 0
+            Dim afc As Integer = (buf(p + 3) >> 4) And 3
+            Dim payload As Integer = p + 4
+            If afc = 2 OrElse afc = 3 Then
+                Dim afLength As Integer = buf(p + 4)
+                If afLength > 0 AndAlso (buf(p + 5) And &H10) <> 0 AndAlso (pcrPid = -1 OrElse pcrPid = pid) Then
+                    pcrPid = pid
+                    ' PCR base, 90 kHz
+                    lastPcr = (CLng(buf(p + 6)) << 25) Or (CLng(buf(p + 7)) << 17) Or (CLng(buf(p + 8)) << 9) Or (CLng(buf(p + 9)) << 1) Or (CLng(buf(p + 10)) >> 7)
+                    If firstPcr < 0 Then firstPcr = lastPcr
+                End If
+                payload = p + 5 + afLength
+            End If
+            If afc = 2 OrElse Not unitStart OrElse payload >= p + PACKET_SIZE Then Continue For
+            Dim sec As Integer = payload + 1 + buf(payload)
+            If sec + 8 > p + PACKET_SIZE Then Continue For
+            If pid = 0 AndAlso sid = 0 AndAlso buf(sec) = 0 Then
+                Dim sectionEnd As Integer = Math.Min(sec + 3 + (((CInt(buf(sec + 1)) And &HF) << 8) Or buf(sec + 2)) - 4, p + PACKET_SIZE)
+                For q As Integer = sec + 8 To sectionEnd - 4 Step 4
+                    Dim programNumber As Integer = (CInt(buf(q)) << 8) Or buf(q + 1)
+                    If programNumber <> 0 Then
+                        sid = programNumber
+                        Exit For
+                    End If
+                Next
+            End If
+            If pid = &H14 AndAlso (buf(sec) = &H70 OrElse buf(sec) = &H73) Then
+                Dim mjd As Integer = (CInt(buf(sec + 3)) << 8) Or buf(sec + 4)
+                tot = New DateTime(1858, 11, 17).AddDays(mjd).AddHours(fromBcd(buf(sec + 5))).AddMinutes(fromBcd(buf(sec + 6))).AddSeconds(fromBcd(buf(sec + 7)))
+                totPcr = lastPcr
+                found = True
+                If Not fromEnd Then Exit For
+            End If
+        Next
+        If Not found Then Return False
+        Dim diff As Long = 0
+        If fromEnd Then
+            If totPcr >= 0 Then diff = lastPcr - totPcr
+        ElseIf totPcr >= 0 Then
+            diff = totPcr - firstPcr
+        End If
+        ' the 33-bit PCR base wraps after about 26.5 hours
+        If diff < 0 Then diff += (1L << 33)
+        offset = diff / 90000.0
+        Return True
+    End Function
+
+    Private Function fromBcd(ByVal b As Byte) As Integer
+        Return (b >> 4) * 10 + (b And &HF)
+    End Function
+#If WHOLE_TREE Then
+    ''' <summary>
+    ''' Posts txtComment's text with txtCommand's commands to the niconico video's default thread,
+    ''' at txtVpos (milliseconds) when given, else at the play position. With COMMENT_184 it posts
+    ''' as 184 and, with NICO_184_AUTO_OFF, again without 184 when that is refused. A posted
+    ''' comment is shown at once, goes into the post history (saveCommentPostHistory) and the
+    ''' text boxes are emptied.
+    ''' </summary>
+    Public Sub nicoCommentPost(ByVal mainWindow As MainWindow, ByVal player As b, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
+        login()
+        If userSessionCookie Is Nothing Then
+            MsgBox("ログインできません。", MsgBoxStyle.Critical, "エラー")
+            Return
+        End If
+        Dim df As New clsDownloadFile
+        df.id = nicoInfo.id
+        If Not clsDownloadUtil.pageAccess(df, False) OrElse df.comment_thread_id Is Nothing OrElse df.nvCommentData.server Is Nothing Then
+            MsgBox("コメントサーバーの情報を取得できません。", MsgBoxStyle.Critical, "エラー")
+            Return
+        End If
+
+        Dim vposMs As Long
+        If txtVpos IsNot Nothing AndAlso IsNumeric(txtVpos.Text) Then
+            vposMs = CLng(txtVpos.Text)
+        ElseIf playingMovieInfo IsNot Nothing AndAlso playingMovieInfo.playingMovieFilePath IsNot Nothing Then
+            Dim pos As Long
+            getCurrentPosition(pos)
+            vposMs = pos \ 10000
+        Else
+            vposMs = CLng(currentPositionMilliseconds + sw.ElapsedMilliseconds * SPEED)
+        End If
+        Dim commands As New List(Of String)
+        For Each c As String In txtCommand.Text.Replace("　", " ").Split(" "c)
+            If c.Length > 0 Then commands.Add(c)
+        Next
+        If (COMMENT_184 OrElse df.comment_is_184_forced) AndAlso Not commands.Contains("184") Then commands.Add("184")
+
+        Dim res As String = postNicoComment(df, txtComment.Text, vposMs, commands)
+        If getNvStatus(res) <> 201 AndAlso NICO_184_AUTO_OFF AndAlso commands.Contains("184") AndAlso Not df.comment_is_184_forced Then
+            commands.Remove("184")
+            res = postNicoComment(df, txtComment.Text, vposMs, commands)
+        End If
+        If getNvStatus(res) <> 201 Then
+            MsgBox("コメントを投稿できませんでした。(" & getNvStatus(res) & ")", MsgBoxStyle.Critical, "エラー")
+            Return
+        End If
+
+        ' 投稿したコメントをすぐに表示する
+        Dim no As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(res, """no"":([0-9]+)")
+        Dim xml As New XmlDocument
+        xml.LoadXml("<?xml version=""1.0"" encoding=""UTF-8"" ?><packet></packet>")
+        Dim chat As XmlElement = xml.CreateElement("chat")
+        chat.SetAttribute("thread", df.comment_thread_id)
+        chat.SetAttribute("no", If(no.Success, no.Groups(1).Value, ""))
+        chat.SetAttribute("vpos", vposMs \ 10)
+        chat.SetAttribute("date", getUnixTime(DateTime.Now))
+        chat.SetAttribute("mail", String.Join(" ", commands))
+        chat.SetAttribute("user_id", df.comment_user_id)
+        chat.SetAttribute("premium", If(isPremiumAccount, "1", "0"))
+        chat.SetAttribute("anonymity", If(commands.Contains("184"), "1", "0"))
+        chat.SetAttribute("is_my_post", "True")
+        chat.AppendChild(xml.CreateTextNode(txtComment.Text))
+        xml.DocumentElement.AppendChild(chat)
+        player.loadCommentXml(xml.OuterXml, 0, True, False, False, Long.MaxValue, False, False)
+        player.RefreshCommentList()
+        player.commentListSort()
+        If frmCommentList.isInstance Then frmCommentList.Instance.bCommentReload = True
+
+        If saveCommentPostHistory Then
+            Dim h As New clsCommentPostHistory
+            h.siteName = "ニコニコ動画"
+            If playingMovieInfo IsNot Nothing Then h.filePath = playingMovieInfo.playingMovieFilePath
+            h.comment = txtComment.Text
+            h.vpos = vposMs \ 10
+            h.postDate = getUnixTime(DateTime.Now)
+            commentPostHistoryList.Add(h)
+            clsConfig.saveCommentPostHistory()
+            If frmCommentPostHistory.isInstance Then frmCommentPostHistory.Instance.bCommentReload = True
+        End If
+
+        txtComment.Text = ""
+        If wpfTextBox IsNot Nothing Then wpfTextBox.Text = ""
+    End Sub
+
+    ''' <summary>
+    ''' A post key for the thread, then the comment; the API's JSON answer.
+    ''' </summary>
+    Private Function postNicoComment(ByVal df As clsDownloadFile, ByVal text As String, ByVal vposMs As Long, ByVal commands As List(Of String)) As String
+        Dim key As NvComment2.PostKey = fromJson(Of NvComment2.PostKey)(nvApiRequest("GET", "https://nvapi.nicovideo.jp/v1/comment/keys/post?threadId=" & df.comment_thread_id, Nothing))
+        If key.data Is Nothing Then Return "{""meta"":{""status"":" & key.meta.status & "}}"
+        Dim post As New NvComment3.PostComment
+        post.videoId = df.id
+        post.commands.AddRange(commands)
+        post.body = text
+        post.vposMs = vposMs
+        post.postKey = key.data.postKey
+        Return nvApiRequest("POST", df.nvCommentData.server & "/v1/threads/" & df.comment_thread_id & "/comments", toJson(post))
+    End Function
+
+    Private Function getNvStatus(ByVal json As String) As Integer
+        Try
+            Return fromJson(Of NvComment2.PostKey)(json).meta.status
+        Catch ex As Exception
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' ひまわり動画: its comment download (getHimaComment) is empty, and no post is made either.
+    ''' </summary>
+    Public Sub himaCommentPost(ByVal mainWindow As MainWindow, ByVal player As b, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
+    End Sub
+#End If
+#End Region
+
 End Module

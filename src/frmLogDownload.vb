@@ -57,7 +57,6 @@ Public Class frmLogDownload
     ''' file list.
     ''' </summary>
     Private bDropUrl As Boolean = False
-    Private bClosing As Boolean = False
 
     ''' <summary>
     ''' Service id taken from a recording's clock data. Once non-zero, the next download stores the
@@ -119,7 +118,8 @@ Public Class frmLogDownload
     ''' reopens with the last choices.
     ''' </summary>
     Private Sub frmLog_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        bClosing = True
+        ' ends the wait loops of a download still running
+        bCancel = True
 
         ' Stored as an index, so it maps back to the same channel only while channelNameList keeps
         ' its order.
@@ -700,7 +700,7 @@ Public Class frmLogDownload
                         Exit While
                     End If
                 End If
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End While
 
             ' The comment socket is only created after the view socket delivers a room message, so
@@ -713,7 +713,7 @@ Public Class frmLogDownload
                         Exit While
                     End If
                 End If
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
             End While
 
             If Not bCancel Then
@@ -726,7 +726,7 @@ Public Class frmLogDownload
                 If bCancel OrElse connectInfo.bDisconnect Then
                     Exit While
                 End If
-                Application.DoEvents()
+                System.Windows.Forms.Application.DoEvents()
                 Threading.Thread.Sleep(1)
             End While
         Catch ex As Exception
@@ -967,10 +967,11 @@ Public Class frmLogDownload
     End Sub
 
     ''' <summary>
-    ''' Closing is left to Timer1 through bWindowClose; bCancel is not changed here.
+    ''' Closing is left to Timer1 through bWindowClose; bCancel stops a download in progress.
     ''' </summary>
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
         Me.DialogResult = DialogResult.Cancel
+        bCancel = True
         bWindowClose = True
     End Sub
 
