@@ -552,4 +552,66 @@ Public Module clsCommon
         Return ret
     End Function
 
+#If WHOLE_TREE Then
+    ' MainWindow's members: compiled with the window cluster until MainWindow joins the build.
+
+    ''' <summary>
+    ''' The receiving end of the single-copy hand-over (Application.App.Main's IpcClient); the main
+    ''' window creates it and hands its fileList to b.ipcVideoLoad.
+    ''' </summary>
+    Public ipcServer As IpcServer = Nothing
+
+    ''' <summary>
+    ''' 動画ファイルを開く: the chosen files replace the playlist and go to the main window as a
+    ''' play-start request. False when the dialog is cancelled.
+    ''' </summary>
+    Public Function openVideoFile(mainWindow As MainWindow) As Boolean
+        Dim ofd As New System.Windows.Forms.OpenFileDialog()
+        ofd.Title = "動画ファイルを開く"
+        ofd.Filter = "すべてのファイル(*.*)|*.*"
+        ofd.Multiselect = True
+        If ofd.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return False
+        bookmarkHistoryAdd(mainWindow)
+        seqPlayFlg = False
+        seqPlayList.Clear()
+        If frmPlayList.isInstance Then frmPlayList.Instance.bDrawPlayingFileList = True
+        mainWindow.bStreamingStopFlag = True
+        mainWindow.playStartFiles = New List(Of String)(ofd.FileNames)
+        mainWindow.bPlayStart = True
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Before another file is opened: with HISTORY_PLAYING_TIME_RESTORE (最近使ったファイルを
+    ''' ブックマーク形式で保存する) the playing state is written as a .cbm in the history folder and
+    ''' that file goes into the history, so the history reopens it at the same place.
+    ''' </summary>
+    Public Sub bookmarkHistoryAdd(mainWindow As MainWindow)
+        If Not HISTORY_PLAYING_TIME_RESTORE OrElse mainWindow Is Nothing Then Return
+        If playingMovieInfo Is Nothing OrElse playingMovieInfo.playingMovieFilePath Is Nothing Then Return
+        Try
+            Dim ps As clsPlayStatus = mainWindow.createPlayStatus()
+            Dim folder As String = CONFIG_FOLDER & "\" & appFileName & "_history"
+            IO.Directory.CreateDirectory(folder)
+            Dim cbmPath As String = folder & "\" & fileNameSanitize(ps.playingMovieFilePath.Split("\"c, "/"c).Last()) & ".cbm"
+            Dim sz As New System.Xml.Serialization.XmlSerializer(GetType(clsPlayStatus))
+            Using fs As New IO.FileStream(cbmPath, IO.FileMode.Create)
+                sz.Serialize(fs, ps)
+            End Using
+            If frmPlayList.isInstance Then
+                frmPlayList.Instance.bookmarkToHistoryFilePath = cbmPath
+            Else
+                SyncLock syncPlayListHistory
+                    If playListHistory.Count = 0 OrElse playListHistory(playListHistory.Count - 1).movieFilePath <> cbmPath Then
+                        Dim pl As New clsPlayList
+                        pl.movieFilePath = cbmPath
+                        playListHistory.Add(pl)
+                    End If
+                End SyncLock
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+#End If
+
 End Module
