@@ -614,4 +614,21 @@ Public Module clsCommon
     End Sub
 #End If
 
+    ' frmPlayList
+    ''' <summary>
+    ''' CREATE_PLAY_LIST_SORT_TYPE の値: 設定画面 cbCreatePlayListSortType の並び (0 ソート無し, 1 ファイル名,
+    ''' 2 ニコニコ動画ID, 3 シャッフル) のとおり
+    ''' </summary>
+    Public Enum SORT_TYPE
+        SORT_BY_FILE_NAME = 1
+        SORT_BY_NICOID = 2
+        SORT_BY_RANDOM = 3
+    End Enum
+#If WHOLE_TREE Then
+    ''' <summary>
+    ''' 再生中の動画の情報: the main window replaces it for each file it opens.
+    ''' </summary>
+    Public playingMovieInfo As clsPlayingMovieInfo = Nothing
+#End If
+
 End Module

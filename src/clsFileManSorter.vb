@@ -38,8 +38,8 @@ Public Class clsFileManSorter
         End If
 
         If Me.bNicoIdSort = True Then
-            Dim nicoId1 As String = commeon.clsCommon.getNicoIdFromStringCore(str1)
-            Dim nicoId2 As String = commeon.clsCommon.getNicoIdFromStringCore(str2)
+            Dim nicoId1 As String = clsDownloadUtil.getNicoIdFromString(str1)
+            Dim nicoId2 As String = clsDownloadUtil.getNicoIdFromString(str2)
             ' An empty ID keeps the prefixed text. A found ID replaces it, prefix included.
             If nicoId1.Length > 0 Then
                 str1 = nicoId1

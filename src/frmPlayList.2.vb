@@ -488,7 +488,7 @@ Partial Public Class frmPlayList
                 clsCommon.playListBookmark.Insert(index, clsCommon.playListBookmark(oldIndex).Clone())
                 lvBookmark.Items.Insert(index, CType(dragItem.Clone(), ListViewItem))
 
-                Application.DoEvents()
+                Windows.Forms.Application.DoEvents()
 
                 ' Inserting above the original pushes it down one place. Example: oldIndex 5,
                 ' index 2: the copy goes in at 2, the original moves to 6 and is removed there,

@@ -450,7 +450,7 @@ Partial Public Class frmPlayList
 
         Dim hit As Boolean = False
         Dim n As Integer = 0
-        For Each plBK As clsPlayList In clsCommon.playListBookmark
+        For Each plBK As clsPlayList In clsCommon.playListHistory
             If n + 1 = clsCommon.playListHistory.Count AndAlso plBK.movieFilePath = movieFilePath Then
                 hit = True
                 Exit For
@@ -659,7 +659,7 @@ Partial Public Class frmPlayList
                 ' that row n keeps matching playListHistory(n), which every handler here relies
                 ' on.
                 lvHistory.Items.Insert(targetIndex, DirectCast(itemList.Clone(), ListViewItem))
-                Application.DoEvents()
+                Windows.Forms.Application.DoEvents()
 
                 ' Moving row 5 to target 2 puts the copy at 2 and pushes the original to 6, so row
                 ' 6 is removed and row 2 selected. Moving row 1 to target 4 puts the copy at 4,

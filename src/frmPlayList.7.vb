@@ -449,7 +449,7 @@ Partial Public Class frmPlayList
                     End If
                 End If
 
-                Application.DoEvents()
+                Windows.Forms.Application.DoEvents()
                 If movingIndex > selectedIndex Then
                     clsCommon.seqPlayList.RemoveAt(movingIndex + 1)
                     lvPlayingFileListItems.RemoveAt(movingIndex + 1)

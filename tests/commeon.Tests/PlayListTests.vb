@@ -1,0 +1,65 @@
+Imports System.IO
+Imports System.Xml
+Imports System.Xml.Serialization
+Imports Xunit
+Imports commeon
+
+''' <summary>
+''' The playlist window's data: the playing list sorted by clsFileNameSorter (the sort menus and
+''' buttons of frmPlayList and b), and the .cbm bookmark (clsPlayStatus) it opens and imports.
+''' </summary>
+Public Class PlayListTests
+
+    Private Shared Function playList(ParamArray files As String()) As clsPlayList()
+        Return files.Select(Function(f) New clsPlayList With {.movieFilePath = "/movie/" & f}).ToArray()
+    End Function
+
+    Private Shared Function names(list As clsPlayList()) As String()
+        Return list.Select(Function(p) Path.GetFileName(p.movieFilePath)).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' A .cbm bookmark: clsPlayStatus with its playing list, written and read back with the
+    ''' XmlSerializer and reader settings the bookmark code uses.
+    ''' </summary>
+    <Fact>
+    Public Sub BookmarkFileKeepsThePlayingListAndPosition()
+        Dim ps As New clsPlayStatus
+        ps.seqPlayFlg = True
+        ps.playingMovieFilePath = "/movie/b.mp4"
+        ps.playingTime = 123.5
+        ps.bABRepeatStart = True
+        ps.ABRepeatStartTime = 10.25
+        For Each pl In playList("a.mp4", "b.mp4", "c.mp4")
+            ps.seqPlayList.Add(pl)
+        Next
+        ps.seqPlayList(0).bPlayed = True
+        ps.seqPlayList(1).bPlayed = True
+
+        Dim cbm = Path.Combine(Path.GetTempPath(), "commeon_" & Guid.NewGuid().ToString("N") & ".cbm")
+        Try
+            Dim sz As New XmlSerializer(GetType(clsPlayStatus))
+            Using fs As New FileStream(cbm, FileMode.Create)
+                sz.Serialize(fs, ps)
+            End Using
+            Dim xrs As New XmlReaderSettings()
+            xrs.DtdProcessing = DtdProcessing.Prohibit
+            xrs.XmlResolver = Nothing
+            Dim back As clsPlayStatus
+            Using fs As New FileStream(cbm, FileMode.Open, FileAccess.Read)
+                back = CType(sz.Deserialize(XmlReader.Create(fs, xrs)), clsPlayStatus)
+            End Using
+
+            Assert.True(back.seqPlayFlg)
+            Assert.Equal("/movie/b.mp4", back.playingMovieFilePath)
+            Assert.Equal(123.5, back.playingTime)
+            Assert.True(back.bABRepeatStart)
+            Assert.False(back.bABRepeatEnd)
+            Assert.Equal(10.25, back.ABRepeatStartTime)
+            Assert.Equal({"/movie/a.mp4", "/movie/b.mp4", "/movie/c.mp4"}, back.seqPlayList.Select(Function(p) p.movieFilePath).ToArray())
+            Assert.Equal({True, True, False}, back.seqPlayList.Select(Function(p) p.bPlayed).ToArray())
+        Finally
+            File.Delete(cbm)
+        End Try
+    End Sub
+End Class
