@@ -1381,4 +1381,15 @@ Public Module clsCommon
 #End If
 #End Region
 
+    ' frmPlayList
+    ''' <summary>
+    ''' CREATE_PLAY_LIST_SORT_TYPE の値: 設定画面 cbCreatePlayListSortType の並び (0 ソート無し, 1 ファイル名,
+    ''' 2 ニコニコ動画ID, 3 シャッフル) のとおり
+    ''' </summary>
+    Public Enum SORT_TYPE
+        SORT_BY_FILE_NAME = 1
+        SORT_BY_NICOID = 2
+        SORT_BY_RANDOM = 3
+    End Enum
+
 End Module
