@@ -93,7 +93,14 @@ Partial Public Class b
         clsCommon.himaInfo.groupId = f.groupId
         clsCommon.himaInfo.startPos = f.startPos
         clsCommon.himaInfo.limit = f.commentLimit
-        startCommentThread(Sub(o) getHimaComment(), Nothing)
+        ' getHimaComment does not give saveMessageCnt back itself
+        startCommentThread(Sub(o)
+                               Try
+                                   getHimaComment()
+                               Finally
+                                   mainWindow.saveMessageCnt = 0
+                               End Try
+                           End Sub, Nothing)
     End Sub
 
     ''' <summary>

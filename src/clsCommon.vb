@@ -907,6 +907,7 @@ Public Module clsCommon
                 Case Else
                     userSessionCookie = Nothing
                     loginSessionId = Nothing
+                    isPremiumAccount = False
                     Return
             End Select
             If userSessionCookie IsNot Nothing AndAlso sessionId IsNot Nothing AndAlso sessionId = loginSessionId Then Return
@@ -923,6 +924,7 @@ Public Module clsCommon
             If authFlag = 0 Then
                 userSessionCookie = Nothing
                 loginSessionId = Nothing
+                isPremiumAccount = False
                 Return
             End If
             userSessionCookie = createNicoSessionCookie(sessionId)
