@@ -3,8 +3,8 @@ Imports System.Collections
 ''' Orders clsComment by one column of the comment lists (frmCommentList, frmSearchCommentList,
 ''' frmUserCommentList), which lay out: 0 none, 1 time (vpos), 2 comment, 3 comment no, 4 user id
 ''' (or nickname), 5 premium, 6 locale, 7 score, 8 post date, 9 fork, 10 nicoru, 11 command, 12
-''' deleted, 13 count. Numbers compare as numbers; equal keys fall back to vpos, so rows keep
-''' their time order inside one key.
+''' deleted, 13 count. The number columns compare by value; equal keys fall back to vpos, so rows
+''' keep their time order inside one key.
 ''' </summary>
 Public Class clsCommentListSorter
     Implements IComparer
@@ -19,7 +19,7 @@ Public Class clsCommentListSorter
             Case 2
                 result = compareText(c1.comment, c2.comment)
             Case 3
-                result = compareText(c1.no, c2.no)
+                result = toNumber(c1.no).CompareTo(toNumber(c2.no))
             Case 4
                 result = compareText(getUserName(c1.userId), getUserName(c2.userId))
             Case 5
@@ -27,9 +27,9 @@ Public Class clsCommentListSorter
             Case 6
                 result = compareText(c1.locale, c2.locale)
             Case 7
-                result = compareText(c1.score, c2.score)
+                result = toNumber(c1.score).CompareTo(toNumber(c2.score))
             Case 8
-                result = compareText(c1.postDate, c2.postDate)
+                result = toNumber(c1.postDate).CompareTo(toNumber(c2.postDate))
             Case 9
                 result = compareText(c1.fork, c2.fork)
             Case 10
@@ -61,17 +61,23 @@ Public Class clsCommentListSorter
     End Function
 
     ''' <summary>
-    ''' Two numbers (comment no, score, unix post date) compare by value, so "9" comes before "10";
-    ''' other text compares as text. Nothing counts as empty.
+    ''' Nothing counts as empty.
     ''' </summary>
     Private Function compareText(ByVal s1 As String, ByVal s2 As String) As Integer
         If s1 Is Nothing Then s1 = ""
         If s2 Is Nothing Then s2 = ""
-        Dim d1 As Double
-        Dim d2 As Double
-        If Double.TryParse(s1, d1) AndAlso Double.TryParse(s2, d2) Then
-            Return d1.CompareTo(d2)
-        End If
         Return String.Compare(s1, s2, StringComparison.CurrentCulture)
+    End Function
+
+    ''' <summary>
+    ''' Comment no, score and unix post date by value, so "9" comes before "10"; an empty or
+    ''' other value sorts before every number.
+    ''' </summary>
+    Private Function toNumber(ByVal s As String) As Double
+        Dim d As Double
+        If Double.TryParse(s, d) Then
+            Return d
+        End If
+        Return Double.NegativeInfinity
     End Function
 End Class
