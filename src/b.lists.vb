@@ -54,7 +54,7 @@ Partial Public Class b
     End Sub
 
     ''' <summary>
-    ''' Called by the drawing loop with the comment time now (ms, as vpos * 10 counts): sets
+    ''' Called by the drawing loop (drawComments) with the comment time now (ms, as vpos * 10 counts): sets
     ''' ensureCommentIndex to the last comment of commentList (in time order) whose time has come,
     ''' and when that changes posts WM_USER+5 so the list highlights the row and scrolls to it.
     ''' </summary>

@@ -306,6 +306,7 @@ Partial Public Class b
         Dim dt As Long = 0
         If prevCommentTime <> Long.MinValue Then dt = now - prevCommentTime
         prevCommentTime = now
+        commentListEnsure(now)
 
         Dim shown As New List(Of clsComment)
         Dim lockTaken As Boolean = False
