@@ -41,7 +41,8 @@ Public Class frmNgComment
     End Sub
 
     Private Sub deleteItems(lv As ListView)
-        For Each item As ListViewItem In lv.SelectedItems
+        ' A copy, since removing an item changes SelectedItems.
+        For Each item As ListViewItem In lv.SelectedItems.Cast(Of ListViewItem).ToArray()
             lv.Items.Remove(item)
         Next
     End Sub
