@@ -89,7 +89,13 @@ Partial Public Class b
     Private Sub Slider1_MouseLeave(sender As Object, e As MouseEventArgs) Handles Slider1.MouseLeave
         bSliderEnter = False
         ' -1 clears the preview's saved position when the cursor leaves the bar.
-        If clsCommon.playingMovieInfo.seekBarPreview IsNot Nothing Then clsCommon.playingMovieInfo.seekBarPreview.saveSliderPos = -1
+        Dim preview As clsSeekBarPreview = clsCommon.playingMovieInfo.seekBarPreview
+        If preview IsNot Nothing Then
+            preview.saveSliderPos = -1
+            ' The preview is shown by its next seek.
+            preview.pause()
+            preview.picVideoHost.Visibility = Visibility.Hidden
+        End If
 
     End Sub
     Private Sub Slider1_MouseMove(sender As Object, e As MouseEventArgs) Handles Slider1.MouseMove

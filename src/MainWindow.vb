@@ -68,9 +68,12 @@ Partial Public Class MainWindow
     Private appliedVolume As Integer = Integer.MinValue
     Private endStopwatch As New Stopwatch()
     Private bAppClosing As Boolean = False
+    ' シークプレビューの置き場所: over the video, under the comment player.
+    Private previewCanvas As New System.Windows.Controls.Canvas()
 
     Public Sub New()
         InitializeComponent()
+        CType(Me.Content, System.Windows.Controls.Grid).Children.Add(previewCanvas)
         ' The shared state that holds WPF-typed objects is created here, not in clsCommon.
         If clsCommon.playingMovieInfo Is Nothing Then clsCommon.playingMovieInfo = New clsPlayingMovieInfo()
         If clsCommon.commentList Is Nothing Then clsCommon.commentList = New List(Of clsComment)
@@ -426,6 +429,7 @@ Partial Public Class MainWindow
 
             windowMoveAdjust(True, False, False, False, False)
             mc.Pause()
+            seekBarPreviewLoad(filePath)
             Return True
         Catch ex As Exception
             clsCommon.playingMovieInfo.errMsg = ex.Message
@@ -433,6 +437,30 @@ Partial Public Class MainWindow
             Return False
         End Try
     End Function
+
+    ''' <summary>
+    ''' シークプレビュー: a silent second graph of the same file, hidden until the comment player
+    ''' seeks it while the mouse is over the seek bar. A file it cannot play gets no preview.
+    ''' </summary>
+    Private Sub seekBarPreviewLoad(filePath As String)
+        If Not clsCommon.USE_SEEK_BAR_PREVIEW Then Return
+        Dim preview As New clsSeekBarPreview()
+        preview.mainWindow = Me
+        preview.filePath = filePath
+        preview.videoAspect = videoAspect
+        preview.picVideo = New System.Windows.Forms.PictureBox()
+        preview.picVideo.BackColor = System.Drawing.Color.Black
+        preview.picVideoHost = New System.Windows.Forms.Integration.WindowsFormsHost()
+        preview.picVideoHost.Child = preview.picVideo
+        preview.picVideoHost.Visibility = System.Windows.Visibility.Hidden
+        previewCanvas.Children.Add(preview.picVideoHost)
+        If preview.videoLoad() Then
+            clsCommon.playingMovieInfo.seekBarPreview = preview
+        Else
+            previewCanvas.Children.Remove(preview.picVideoHost)
+            preview.picVideoHost.Dispose()
+        End If
+    End Sub
 
     Private Sub seekTo(position As Long)
         If ms Is Nothing Then Return
@@ -645,6 +673,13 @@ Partial Public Class MainWindow
     ''' back before the release.
     ''' </summary>
     Public Sub cleanUp()
+        Dim preview As clsSeekBarPreview = clsCommon.playingMovieInfo.seekBarPreview
+        If preview IsNot Nothing Then
+            clsCommon.playingMovieInfo.seekBarPreview = Nothing
+            preview.cleanUp()
+            previewCanvas.Children.Remove(preview.picVideoHost)
+            preview.picVideoHost.Dispose()
+        End If
         Try
             If mc IsNot Nothing Then mc.Stop()
             If vw IsNot Nothing AndAlso EVRCtrl Is Nothing Then

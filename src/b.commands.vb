@@ -287,6 +287,10 @@ Partial Public Class b
         Dim f As New frmCommentFileOpen()
         f.mainWindow = mainWindow
         f.commentPlayer = Me
+        ' The dialog's StartPosition is Manual: it is placed over this window.
+        Dim c As System.Drawing.Point = dialogCenter()
+        f.Left = c.X - f.Width \ 2
+        f.Top = c.Y - f.Height \ 2
         f.ShowDialog()
         If f.returnVideoUrl IsNot Nothing AndAlso mainWindow IsNot Nothing Then
             clsCommon.bookmarkHistoryAdd(mainWindow)

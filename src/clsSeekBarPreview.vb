@@ -184,6 +184,7 @@ Public Class clsSeekBarPreview
             ' and aspect 0.5625 give left = x - 106.7 and top = y - 120.
             System.Windows.Controls.Canvas.SetLeft(picVideoHost, x - clsCommon.SEEK_PREVIEW_WINDOW_SIZE / dpiScale / videoAspect / 2)
             System.Windows.Controls.Canvas.SetTop(picVideoHost, y - clsCommon.SEEK_PREVIEW_WINDOW_SIZE / dpiScale)
+            picVideoHost.Visibility = System.Windows.Visibility.Visible
 
             ' At size 180 and aspect 0.5625, this is 320 by 180 pixels.
             picVideo.Size = New System.Drawing.Size(clsCommon.SEEK_PREVIEW_WINDOW_SIZE / videoAspect, clsCommon.SEEK_PREVIEW_WINDOW_SIZE)

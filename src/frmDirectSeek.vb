@@ -51,6 +51,9 @@ Public Class frmDirectSeek
                 ' Converted back to milliseconds, so 900,000,000 becomes 90,000.
                 currentPositionMilliseconds = CLng(setValue / 1000 / 1000 / 10 * 1000)
             Else
+                ' The drawing loop recomputes seekBarValue from currentPositionMilliseconds, so the
+                ' comment clock is what moves.
+                currentPositionMilliseconds = seekSecond * 1000L
                 commentPlayer.seekBarValue = seekSecond
             End If
 

@@ -33,7 +33,7 @@ Public Class frmFileDetail
         Try
 
             ' A nicovideo id takes precedence; the "id=" lookup runs only when none is found.
-            Dim nicoid As String = clsCommon.getNicoIdFromStringCore(txtFileName.Text)
+            Dim nicoid As String = clsDownloadUtil.getNicoIdFromString(txtFileName.Text)
 
             If nicoid.Length > 0 Then
                 txtUrl.Text = "http://www.nicovideo.jp/watch/" & nicoid

@@ -279,7 +279,7 @@ Public Class frmMovieCut
             ' The wait loop runs on the UI thread, so pumping messages here is what delivers the
             ' Exited and output callbacks and the Abort click. Without it, isProcessExited and
             ' bAbort would never change.
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(16)
         Loop
 

@@ -432,6 +432,7 @@ Public Class frmStatistics
                 ' Comment-only playback takes the offset in seconds, without the 100-nanosecond
                 ' scaling.
                 Dim currentpos As Double = CType(item.Tag, clsOwnerDrawItem).comment.vpos / 100 - clsCommon.logElapsedMilliseconds / 1000
+                clsCommon.currentPositionMilliseconds = CLng(currentpos * 1000)
                 commentPlayer.seekBarValue = currentpos
             End If
 

@@ -175,7 +175,7 @@ Public Class frmToGif
                 p.Kill()
                 Return False
             End If
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(16)
         Loop
 
