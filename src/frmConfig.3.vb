@@ -173,6 +173,7 @@ Partial Public Class frmConfig
             clsCommon.COMMENT_AA_FONT_ITALIC = cbAAItalic.Checked
             clsCommon.COMMENT_FONT_SIZE_RATE = CInt(txtFontSizeRate.Text)
             clsCommon.BIG_SMALL_FACTOR = CDbl(txtBigSmallFactor.Text)
+            clsCommon.PLAYLIST_FONT = playListFont
 
             clsCommon.defaultColor = lblDefaultCommentColor.BackColor
             clsCommon.defaultColorRandom = cbDefaultColorRandom.Checked
