@@ -19,6 +19,39 @@ Public Class PlayListTests
     End Function
 
     ''' <summary>
+    ''' The playing list sorted the way frmPlayList.playingListSort does, in either direction: names
+    ''' regardless of case, digit runs by their value (a2 before a10).
+    ''' </summary>
+    <Theory>
+    <InlineData(True, "a2.mp4,a10.mp4,B1.mp4,sm9 x.mp4")>
+    <InlineData(False, "sm9 x.mp4,B1.mp4,a10.mp4,a2.mp4")>
+    Public Sub PlayingListSortsByFileName(ascending As Boolean, expected As String)
+        Dim arr = playList("B1.mp4", "sm9 x.mp4", "a10.mp4", "a2.mp4")
+        Dim sorter As New clsFileNameSorter
+        sorter.bFileNameSortAscending = ascending
+        Array.Sort(arr, sorter)
+        Assert.Equal(expected.Split(","c), names(arr))
+    End Sub
+
+    ''' <summary>
+    ''' By nico id the id alone counts (sm9 before sm10 whatever the title); a name without an id
+    ''' is compared by its name.
+    ''' </summary>
+    <Theory>
+    <InlineData(True, "[sm9] zz.mp4,b [sm10].mp4,c so5.mp4,zz.mp4")>
+    <InlineData(False, "zz.mp4,c so5.mp4,b [sm10].mp4,[sm9] zz.mp4")>
+    Public Sub PlayingListSortsByNicoId(ascending As Boolean, expected As String)
+        Dim arr = playList("b [sm10].mp4", "zz.mp4", "c so5.mp4", "[sm9] zz.mp4")
+        Dim sorter As New clsFileNameSorter
+        sorter.bNicoIdSort = True
+        sorter.bNicoIdSortAscending = ascending
+        ' The file name direction does not apply to the id sort.
+        sorter.bFileNameSortAscending = Not ascending
+        Array.Sort(arr, sorter)
+        Assert.Equal(expected.Split(","c), names(arr))
+    End Sub
+
+    ''' <summary>
     ''' A .cbm bookmark: clsPlayStatus with its playing list, written and read back with the
     ''' XmlSerializer and reader settings the bookmark code uses.
     ''' </summary>
