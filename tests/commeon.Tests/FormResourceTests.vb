@@ -6,6 +6,9 @@ Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Xunit
 
+' Mono's GDI+ is not thread-safe: forms created by two test classes at once crash the test host.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Each form's designer reads its icon and images with ComponentResourceManager(GetType(frmX)) from
 ''' commeon.frmX.resources (src/frmX.resx); frmCommentArt and frmCommentList read My.Resources.
