@@ -794,6 +794,16 @@ Partial Public Class MainWindow
     Private Sub MainWindow_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         bAppClosing = True
         playTimer.Stop()
+        ' The list windows copy their state into clsCommon as they close, so they close before the
+        ' save; bWindowClose keeps their DISPLAY setting for the next start.
+        If frmPlayList.isInstance Then
+            frmPlayList.Instance.bWindowClose = True
+            frmPlayList.Instance.Invoke(Sub() frmPlayList.Instance.Close())
+        End If
+        If frmCommentList.isInstance Then
+            frmCommentList.Instance.bWindowClose = True
+            frmCommentList.Instance.Invoke(Sub() frmCommentList.Instance.Close())
+        End If
         Try
             saveConfig(False)
         Catch ex As Exception

@@ -341,4 +341,14 @@ Partial Public Class b
         End If
     End Sub
 
+    ''' <summary>
+    ''' 枠なし: with the frame removed and no resize border, the window keeps no native resize
+    ''' border either; it resizes itself from its edges (CommentPlayer.3.xaml.vb MouseMove).
+    ''' </summary>
+    Private Sub removeFrame()
+        If bWindowFramRemove AndAlso bWindowResizeBorder = False Then
+            Me.ResizeMode = ResizeMode.NoResize
+        End If
+    End Sub
+
 End Class

@@ -35,7 +35,10 @@ Partial Public Class b
         isCommentListFormCreating = False
         ' Load left bWindowMove set: this docks the new list beside the window at once.
         postCommentListWindowMove()
+        clsCommon.COMMENT_LIST_DISPLAY = True
         System.Windows.Forms.Application.Run(f)
+        ' Run returns when the list closes: by the user, or by the main window at the end.
+        If Not f.bWindowClose Then clsCommon.COMMENT_LIST_DISPLAY = False
     End Sub
 
     ''' <summary>

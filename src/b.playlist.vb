@@ -39,8 +39,8 @@ Partial Public Class b
         isPlayListFormCreating = False
         clsCommon.PLAY_LIST_DISPLAY = True
         System.Windows.Forms.Application.Run(f)
-        ' Run returns when the user closes the window; at the application's end it does not.
-        clsCommon.PLAY_LIST_DISPLAY = False
+        ' Run returns when the window closes: by the user, or by the main window at the end.
+        If Not f.bWindowClose Then clsCommon.PLAY_LIST_DISPLAY = False
     End Sub
 
 End Class

@@ -49,7 +49,7 @@ Partial Public Class b
         End If
         mainWindow.bStreamingStopFlag = True
         mainWindow.bPlayStart = True
-        mainWindow.playStartFiles = ipcServer.RemoteObject.fileList
+        mainWindow.playStartFiles = clsCommon.ipcServer.RemoteObject.fileList
     End Sub
 
 End Class

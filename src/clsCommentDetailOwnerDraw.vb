@@ -40,7 +40,7 @@ Public Class clsCommentDetailOwnerDraw
 
                         ' A missing file only sets the flag here. The decision to draw text only
                         ' is made after all parts have been looked at.
-                        If IO.File.Exists(imageFolderYoutube + "\" + row.emojiId.Replace("/", "_") + ".png") Then
+                        If System.IO.File.Exists(imageFolderYoutube + "\" + row.emojiId.Replace("/", "_") + ".png") Then
                             Dim emojiImage As System.Drawing.Image = System.Drawing.Image.FromFile(imageFolderYoutube + "\" + row.emojiId.Replace("/", "_") + ".png")
 
                             Dim clsDto As New clsYoutubeEmojiImage
@@ -127,7 +127,7 @@ Public Class clsCommentDetailOwnerDraw
 
                     'スパチャステッカー
                     Dim imageFolderYoutube As String = clsCommon.CONFIG_FOLDER + "\" + clsCommon.appFileName + "_sticker_youtube"
-                    If IO.File.Exists(imageFolderYoutube + "\" + comment.youtubeStickerUrl.Replace("/", "_") + ".png") Then
+                    If System.IO.File.Exists(imageFolderYoutube + "\" + comment.youtubeStickerUrl.Replace("/", "_") + ".png") Then
                         Dim stickerImage As System.Drawing.Image = System.Drawing.Image.FromFile(imageFolderYoutube + "\" + comment.youtubeStickerUrl.Replace("/", "_") + ".png")
 
                         Dim clsDto As New clsYoutubeEmojiImage

@@ -552,9 +552,6 @@ Public Module clsCommon
         Return ret
     End Function
 
-#If WHOLE_TREE Then
-    ' Members that need MainWindow or a type that holds it: compiled with the window cluster until
-    ' MainWindow joins the build.
 
     ''' <summary>
     ''' The file now playing; the main window creates it for each file it loads.
@@ -645,7 +642,6 @@ Public Module clsCommon
         Catch ex As Exception
         End Try
     End Sub
-#End If
 
 #Region "コメント描画の補助"
     ''' <summary>
@@ -1268,7 +1264,6 @@ Public Module clsCommon
     Private Function fromBcd(ByVal b As Byte) As Integer
         Return (b >> 4) * 10 + (b And &HF)
     End Function
-#If WHOLE_TREE Then
     ''' <summary>
     ''' Posts txtComment's text with txtCommand's commands to the niconico video's default thread,
     ''' at txtVpos (milliseconds) when given, else at the play position. With COMMENT_184 it posts
@@ -1380,7 +1375,6 @@ Public Module clsCommon
     ''' </summary>
     Public Sub himaCommentPost(ByVal mainWindow As MainWindow, ByVal player As b, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
     End Sub
-#End If
 #End Region
 
     ' frmPlayList
