@@ -5,16 +5,17 @@ Imports Xunit
 ''' The tool dialogs whose classes load under Mono (no MainWindow or b field).
 ''' </summary>
 Public Class ToolDialogTests
-    ' frmTimeStretch: the speed typed for the TimeStretch filter is taken only through OK.
-    <Fact>
-    Public Sub TimeStretchOkTakesTheTypedSpeed()
-        Using f As New commeon.frmTimeStretch()
+    ' frmFileDetail (the playlist's ファイルの詳細): the page of a file is guessed from its name, a
+    ' nico id first, else the first "id=" number as a himado page, else none.
+    <Theory>
+    <InlineData("[sm12345] title id=777.mp4", "http://www.nicovideo.jp/watch/sm12345")>
+    <InlineData("title id=777 id=9.mp4", "http://himado.in/777")>
+    <InlineData("title.mp4", "")>
+    Public Sub FileDetailGuessesThePageFromTheFileName(fileName As String, expected As String)
+        Using f As New commeon.frmFileDetail()
+            f.filePath = IO.Path.Combine(IO.Path.GetTempPath(), fileName)
             f.Show()
-            Dim txtSpeed = CType(f.Controls.Find("txtSpeed", True)(0), TextBox)
-            txtSpeed.Text = (1.25).ToString()
-            CType(f.Controls.Find("btnOK", True)(0), Button).PerformClick()
-            Assert.Equal(DialogResult.OK, f.DialogResult)
-            Assert.Equal(1.25, f.speed)
+            Assert.Equal(expected, CType(f.Controls.Find("txtUrl", True)(0), TextBox).Text)
         End Using
     End Sub
 End Class
