@@ -493,9 +493,8 @@ Partial Public Class b
 #End Region
 
 #Region "縁文字を生成"
-    Private waitCallbackFuchi As New WaitCallback(AddressOf direct2DMojiDrawThread)
     ''' <summary>
-    ''' Same queue-then-draw pattern as kageMoji, using waitCallbackFuchi.
+    ''' Same queue-then-draw pattern as kageMoji, using waitCallbackDirect2D.
     ''' </summary>
     Private Sub fuchiMoji(ByVal drawingContext As DrawingContext, ByVal x As Double, ByVal y As Double, ByRef comment As clsComment)
         If comment.imgSrc Is Nothing AndAlso Not comment.bDrawing Then
@@ -503,7 +502,7 @@ Partial Public Class b
             comment.windowWidth = Me.ActualWidth
             comment.windowHeight = commentDrawHeight
 
-            ThreadPool.QueueUserWorkItem(waitCallbackFuchi, comment)
+            ThreadPool.QueueUserWorkItem(waitCallbackDirect2D, comment)
         End If
 
         If comment.imgSrc IsNot Nothing AndAlso Not comment.bDrawing AndAlso bCommentBtn = False Then

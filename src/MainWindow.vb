@@ -76,10 +76,6 @@ Partial Public Class MainWindow
         CType(Me.Content, System.Windows.Controls.Grid).Children.Add(previewCanvas)
         ' The shared state that holds WPF-typed objects is created here, not in clsCommon.
         If clsCommon.playingMovieInfo Is Nothing Then clsCommon.playingMovieInfo = New clsPlayingMovieInfo()
-        If clsCommon.commentList Is Nothing Then clsCommon.commentList = New List(Of clsComment)
-        If clsCommon.bspCommentList Is Nothing Then clsCommon.bspCommentList = New List(Of clsComment)
-        If clsCommon.deletedCommentList Is Nothing Then clsCommon.deletedCommentList = New List(Of clsComment)
-        If clsCommon.nicoDefaultColorList Is Nothing Then clsCommon.nicoDefaultColorList = New List(Of clsComment)
         If clsCommon.commentHash Is Nothing Then clsCommon.commentHash = New clsComment(clsCommon.COMMENT_ROWS) {}
         Me.Left = clsConfig.main_window_left
         Me.Top = clsConfig.main_window_top
@@ -93,7 +89,6 @@ Partial Public Class MainWindow
         'コメントプレイヤーを作成して動画の上に重ねる
         commentPlayer = New b()
         commentPlayer.mainWindow = Me
-        commentPlayer.fpsTimer = New Stopwatch()
         commentPlayer.Left = Me.Left
         commentPlayer.Top = Me.Top
         commentPlayer.Width = Me.Width
@@ -401,13 +396,7 @@ Partial Public Class MainWindow
 
             ' 動画のアスペクト比: the settings can force 16:9, else the picture's own size.
             Dim videoWidth As Integer = 0, videoHeight As Integer = 0
-            If EVRCtrl IsNot Nothing Then
-                Dim size As System.Drawing.Size, arSize As System.Drawing.Size
-                EVRCtrl.GetNativeVideoSize(size, arSize)
-                videoWidth = size.Width : videoHeight = size.Height
-            Else
-                bv.GetVideoSize(videoWidth, videoHeight)
-            End If
+            getVideoSize(videoWidth, videoHeight)
             If clsCommon.ALL_FILE_AUTO_ASPECT OrElse (clsCommon.TS_FILE_AUTO_ASPECT AndAlso filePath.ToLower().EndsWith(".ts")) Then
                 videoAspect = 9 / 16
             ElseIf videoWidth > 0 AndAlso videoHeight > 0 Then
@@ -436,6 +425,21 @@ Partial Public Class MainWindow
             cleanUp()
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The playing video's size in pixels, from the EVR's display control or else the graph's
+    ''' IBasicVideo; False when there is none.
+    ''' </summary>
+    Public Function getVideoSize(ByRef videoWidth As Integer, ByRef videoHeight As Integer) As Boolean
+        If EVRCtrl IsNot Nothing Then
+            Dim size As System.Drawing.Size, arSize As System.Drawing.Size
+            EVRCtrl.GetNativeVideoSize(size, arSize)
+            videoWidth = size.Width : videoHeight = size.Height
+        ElseIf bv IsNot Nothing Then
+            bv.GetVideoSize(videoWidth, videoHeight)
+        End If
+        Return videoWidth > 0
     End Function
 
     ''' <summary>
@@ -611,26 +615,13 @@ Partial Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' M3U(.m3u8 is UTF-8, .m3u has a BOM or is Shift_JIS) のファイルを連続再生する: the rules of
-    ''' frmPlayList.addM3uFile; '#' lines are comments and relative paths start at the list's folder.
+    ''' M3U(.m3u8 is UTF-8, .m3u has a BOM or is Shift_JIS) のファイルを連続再生する, read by
+    ''' frmPlayList.addM3uFile.
     ''' </summary>
     Public Sub m3uOpenCore(filePath As String)
         Try
-            Dim encoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
-            If IO.Path.GetExtension(filePath).ToLower() = ".m3u8" Then encoding = System.Text.Encoding.UTF8
-            Dim text As String
-            Using reader As New IO.StreamReader(filePath, encoding, True)
-                text = reader.ReadToEnd()
-            End Using
             Dim entries As New List(Of clsPlayList)
-            For Each line As String In Split(text, vbCrLf)
-                If line.Trim().Length = 0 OrElse line.IndexOf("#") = 0 Then Continue For
-                If Not IO.Path.IsPathRooted(line) Then line = IO.Path.GetDirectoryName(filePath) & "\" & line
-                If Not IO.File.Exists(line) Then Continue For
-                Dim pl As New clsPlayList
-                pl.movieFilePath = line
-                entries.Add(pl)
-            Next
+            frmPlayList.addM3uFile(filePath, entries, New System.Windows.Forms.ListView())
             SyncLock clsCommon.syncPlayNext
                 clsCommon.seqPlayList.Clear()
                 clsCommon.seqPlayList.AddRange(entries)

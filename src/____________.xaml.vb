@@ -80,20 +80,7 @@ Partial Public Class b
             If clsCommon.isKeyHit(".tsファイルのTOT情報の日時を元にvposを再計算する", e) Then adjustTOT()
             If clsCommon.isKeyHit("フルスクリーン解除", e) Then cancelFullScreen()
             If clsCommon.isKeyHit("フルスクリーン化/解除", e) Then fullScreenSwitch()
-            If clsCommon.isKeyHit("動画を透明化", e) Then
-                ' While the video window is hidden, this window takes the taskbar entry so the
-                ' player is still listed in the taskbar. It gives it up again when the video is
-                ' shown.
-                If mainWindow.Visibility = Windows.Visibility.Visible Then
-                    mainWindow.Visibility = Windows.Visibility.Hidden
-                    clsCommon.VIDEO_TRANSPARENT = True
-                    Me.ShowInTaskbar = True
-                Else
-                    mainWindow.Visibility = Windows.Visibility.Visible
-                    clsCommon.VIDEO_TRANSPARENT = False
-                    Me.ShowInTaskbar = False
-                End If
-            End If
+            If clsCommon.isKeyHit("動画を透明化", e) Then videoTransparent()
             If clsCommon.isKeyHit("コメント検索ウィンドウ表示", e) Then commentPlayer.searchComment()
             If clsCommon.isKeyHit("コメント投稿ウィンドウ表示", e) Then commentPost()
             If clsCommon.isKeyHit("コメントリスト表示", e) Then openCommentList()

@@ -111,17 +111,8 @@ Partial Public Class b
     ''' and the A-B repeat.
     ''' </summary>
     Private Sub saveBookmarkFile(ByVal filePath As String)
-        Dim ps As New clsPlayStatus
-        ps.playingMovieFilePath = clsCommon.playingMovieInfo.playingMovieFilePath
+        Dim ps As clsPlayStatus = mainWindow.createPlayStatus()
         ps.playingTime = seekBarValue
-        ps.seqPlayFlg = clsCommon.seqPlayFlg
-        For Each pl In clsCommon.seqPlayList
-            ps.seqPlayList.Add(pl.Clone())
-        Next
-        ps.bABRepeatStart = clsCommon.playingMovieInfo.bABRepeatStart
-        ps.bABRepeatEnd = clsCommon.playingMovieInfo.bABRepeatEnd
-        ps.ABRepeatStartTime = clsCommon.playingMovieInfo.ABRepeatStartTime
-        ps.ABRepeatEndTime = clsCommon.playingMovieInfo.ABRepeatEndTime
         Dim serializer As New XmlSerializer(GetType(clsPlayStatus))
         Using fs As New FileStream(filePath, FileMode.Create)
             serializer.Serialize(fs, ps)

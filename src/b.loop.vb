@@ -780,10 +780,7 @@ Partial Public Class b
             drawLabel(dc, TimeSpan.FromSeconds(t).ToString("hh\:mm\:ss"), left + sliderPos - 28, top - 22, 12, Brushes.White)
             If clsCommon.USE_SEEK_BAR_PREVIEW AndAlso preview IsNot Nothing AndAlso preview.saveSliderPos <> sliderPos Then
                 preview.seek(t, sliderPos, left + sliderPos, top)
-                If preview.picVideoHost IsNot Nothing Then preview.picVideoHost.Visibility = Visibility.Visible
             End If
-        ElseIf preview IsNot Nothing AndAlso preview.picVideoHost IsNot Nothing AndAlso preview.picVideoHost.Visibility = Visibility.Visible Then
-            preview.picVideoHost.Visibility = Visibility.Collapsed
         End If
         If clsCommon.playingMovieInfo.bABRepeatStart AndAlso clsCommon.playingMovieInfo.movieTimeMax > 0 Then
             Dim x As Double = left + w * clsCommon.playingMovieInfo.ABRepeatStartTime / clsCommon.playingMovieInfo.movieTimeMax

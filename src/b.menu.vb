@@ -117,44 +117,6 @@ Partial Public Class b
 
 #Region "サイズ・位置"
     ''' <summary>
-    ''' The size of the playing video in pixels, from the graph's IBasicVideo or, when the video
-    ''' goes through the EVR, from its display control.
-    ''' </summary>
-    Private Function getVideoSize(ByRef videoWidth As Integer, ByRef videoHeight As Integer) As Boolean
-        If mainWindow Is Nothing OrElse mainWindow.gb Is Nothing Then Return False
-        Try
-            Dim bv As DirectShowLib.IBasicVideo = TryCast(mainWindow.gb, DirectShowLib.IBasicVideo)
-            If bv IsNot Nothing AndAlso bv.GetVideoSize(videoWidth, videoHeight) = 0 AndAlso videoWidth > 0 Then Return True
-        Catch ex As Exception
-        End Try
-        Try
-            Dim MR_VIDEO_RENDER_SERVICE As Guid = New Guid(&H1092A86CUI, &HAB1AUS, &H459AUS, &HA3, &H36, &H83, &H1F, &HBC, &H4D, &H11, &HFF)
-            Dim IID_IMFVideoDisplayControl As Guid = New Guid("a490b1e4-ab84-4d31-a1b2-181e03b1077a")
-            Dim ppEnum As DirectShowLib.IEnumFilters = Nothing
-            If mainWindow.gb.EnumFilters(ppEnum) <> 0 Then Return False
-            Dim pps(0) As DirectShowLib.IBaseFilter
-            Dim found As Boolean = False
-            While found = False AndAlso ppEnum.Next(1, pps, IntPtr.Zero) = 0
-                Dim gs = TryCast(pps(0), MediaFoundation.IMFGetService)
-                Dim rt As Object = Nothing
-                If gs IsNot Nothing AndAlso gs.GetService(MR_VIDEO_RENDER_SERVICE, IID_IMFVideoDisplayControl, rt) = 0 Then
-                    Dim sz, arSz As System.Drawing.Size
-                    If CType(rt, DSInterfaces.IMFVideoDisplayControl).GetNativeVideoSize(sz, arSz) = 0 AndAlso sz.Width > 0 Then
-                        videoWidth = sz.Width
-                        videoHeight = sz.Height
-                        found = True
-                    End If
-                End If
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(pps(0))
-            End While
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(ppEnum)
-            Return found
-        Catch ex As Exception
-            Return False
-        End Try
-    End Function
-
-    ''' <summary>
     ''' Sizes the window so the picture area is videoWidth x videoHeight (DIP). With the control
     ''' panel outside the picture, the caption and the panel are added to the height.
     ''' </summary>
@@ -171,7 +133,7 @@ Partial Public Class b
     ''' </summary>
     Private Sub zoomRate(ByVal rate As Double)
         Dim w, h As Integer
-        If Not getVideoSize(w, h) Then Exit Sub
+        If Not mainWindow.getVideoSize(w, h) Then Exit Sub
         cancelFullScreen()
         Dim videoWidth As Double = w * rate / windowDpi
         If mainWindow.videoAspect > 0 Then
@@ -279,8 +241,8 @@ Partial Public Class b
     End Sub
 
     ''' <summary>
-    ''' The same switch as the 動画を透明化 key: while the video window is hidden, this window
-    ''' takes the taskbar entry.
+    ''' 動画を透明化 (the menu and the key): while the video window is hidden, this window takes
+    ''' the taskbar entry so the player is still listed in the taskbar.
     ''' </summary>
     Private Sub videoTransparent()
         If mainWindow Is Nothing Then Exit Sub

@@ -832,16 +832,12 @@ Public Module clsCommon
     ''' </summary>
     Private loginSessionId As String = Nothing
 
-    Public Function getNicoIdFromStringCore(ByVal str As String) As String
-        Return clsDownloadUtil.getNicoIdFromString(str)
-    End Function
-
     ''' <summary>
     ''' Takes the niconico id out of a URL or file name into nicoInfo (id and watch URL). False
     ''' when there is none; nicoInfo is then left as it was.
     ''' </summary>
     Public Function getNicoIdFromString(ByVal uri As String) As Boolean
-        Dim id As String = getNicoIdFromStringCore(uri)
+        Dim id As String = clsDownloadUtil.getNicoIdFromString(uri)
         If id Is Nothing OrElse id.Length = 0 Then Return False
         nicoInfo.id = id
         nicoInfo.connectUrl = "https://www.nicovideo.jp/watch/" & id

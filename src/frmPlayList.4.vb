@@ -34,7 +34,7 @@ Partial Public Class frmPlayList
   End Sub
 
   'M3U形式（相対パス対応版）のプレイリストを取り込む
-  Private Sub addM3uFile(file As String, ByRef playList As List(Of clsPlayList), ByRef lvList As ListView)
+  Friend Shared Sub addM3uFile(file As String, ByRef playList As List(Of clsPlayList), ByRef lvList As ListView)
     Dim encoding As System.Text.Encoding = Nothing
     ' A .m3u8 file is always read as UTF-8, whatever its first bytes. Other files are checked for
     ' a BOM and read as Shift_JIS when none is found.
@@ -86,7 +86,7 @@ Partial Public Class frmPlayList
   End Sub
 
   'BOMを見てテキストファイルの種類を判定する
-  Public Function DetectEncodingFromBOM(ByVal bytes As Byte()) As System.Text.Encoding
+  Public Shared Function DetectEncodingFromBOM(ByVal bytes As Byte()) As System.Text.Encoding
     ' Returns Nothing for input under 2 bytes or with no recognised BOM, and callers then fall
     ' back to Shift_JIS. The length checks are staged so a 2-byte file can still match a 2-byte
     ' BOM.
