@@ -533,6 +533,7 @@ Partial Public Class b
         ' arguments, so that handler must not use sender or e.
         mainWindow.WindowState = WindowState
         mainWindow.MainWindow_StateChanged(Nothing, Nothing)
+        postCommentListWindowMove()
     End Sub
 
     Private Sub CommentPlayer_LocationChanged(sender As Object, e As EventArgs) Handles Me.LocationChanged
@@ -544,6 +545,7 @@ Partial Public Class b
         mainWindow.Left = Me.Left
         mainWindow.Top = Me.Top
         mainWindow.MainWindow_LocationChanged(Nothing, Nothing)
+        postCommentListWindowMove()
     End Sub
 
     Private Sub CommentPlayer_SizeChanged(sender As Object, e As SizeChangedEventArgs) Handles Me.SizeChanged
@@ -557,6 +559,7 @@ Partial Public Class b
         mainWindow.Height = Me.Height
 
         mainWindow.MainWindow_SizeChanged(Nothing, Nothing)
+        postCommentListWindowMove()
         ' The video is refitted to its aspect ratio only when the fixed-aspect setting is on.
         If WINDOW_ASPECT_FIXED = True Then
             zoomVideoAspect()

@@ -81,6 +81,7 @@ Partial Public Class MainWindow
         If clsCommon.deletedCommentList Is Nothing Then clsCommon.deletedCommentList = New List(Of clsComment)
         If clsCommon.nicoDefaultColorList Is Nothing Then clsCommon.nicoDefaultColorList = New List(Of clsComment)
         If clsCommon.commentHash Is Nothing Then clsCommon.commentHash = New clsComment(clsCommon.COMMENT_ROWS) {}
+        clsCommon.mainWindowObject = Me
         Me.Left = clsConfig.main_window_left
         Me.Top = clsConfig.main_window_top
         Me.Width = clsConfig.main_window_width

@@ -42,18 +42,15 @@ Partial Public Class b
     End Sub
 
     ''' <summary>
-    ''' WM_USER+1: the list docks again beside the main window (commentListWindowPos). The main
-    ''' window's handlers, called from this window's own, update winLeft... and set bWindowMove;
-    ''' the message is posted, so the list reads them after they are set.
+    ''' WM_USER+1: the list docks again beside the main window (commentListWindowPos).
+    ''' CommentPlayer_LocationChanged/SizeChanged/StateChanged post it after the main window's
+    ''' handlers have stored winLeft... and set bWindowMove, since the list's thread may read
+    ''' them as soon as it is posted.
     ''' </summary>
     Private Sub postCommentListWindowMove()
         If frmCommentList.isInstance Then
             PostMessage(commentListFormInstanceHandle, 1025UI, IntPtr.Zero, IntPtr.Zero)
         End If
-    End Sub
-
-    Private Sub commentListWindowMove(sender As Object, e As EventArgs) Handles Me.LocationChanged, Me.SizeChanged, Me.StateChanged
-        postCommentListWindowMove()
     End Sub
 
     ''' <summary>

@@ -3,8 +3,8 @@ Imports System.Collections
 ''' Orders clsComment by one column of the comment lists (frmCommentList, frmSearchCommentList,
 ''' frmUserCommentList), which lay out: 0 none, 1 time (vpos), 2 comment, 3 comment no, 4 user id
 ''' (or nickname), 5 premium, 6 locale, 7 score, 8 post date, 9 fork, 10 nicoru, 11 command, 12
-''' deleted, 13 count. The number columns compare by value; equal keys fall back to vpos, so rows
-''' keep their time order inside one key.
+''' deleted, 13 count. The number columns compare by value; equal keys fall back to commentList's
+''' order (clsVposSorter: vpos, then comment no), so rows keep their time order inside one key.
 ''' </summary>
 Public Class clsCommentListSorter
     Implements IComparer
@@ -42,7 +42,7 @@ Public Class clsCommentListSorter
                 result = c1.commentCount.CompareTo(c2.commentCount)
         End Select
         If result = 0 Then
-            result = c1.vpos.CompareTo(c2.vpos)
+            result = New clsVposSorter().Compare(c1, c2)
         End If
         If desc Then
             result = -result

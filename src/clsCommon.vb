@@ -499,15 +499,23 @@ Public Module clsCommon
     End Function
 
     ''' <summary>
-    ''' The main window's current play position in DirectShow units (100 ns). Leaves the value
-    ''' as it is when there is no media seeking interface.
+    ''' The main window (MainWindow sets it when created), read by getCurrentPosition from any
+    ''' thread. Object, so that this module loads where WPF is missing.
+    ''' </summary>
+    Public mainWindowObject As Object = Nothing
+
+    ''' <summary>
+    ''' The main window's current play position in DirectShow units (100 ns); with no media
+    ''' seeking interface (comment-only play) the comment clock.
     ''' </summary>
     Public Sub getCurrentPosition(ByRef currentPosition As Long)
-        Dim mainWindow As Object = System.Windows.Application.Current.MainWindow
-        If mainWindow Is Nothing Then Return
+        Dim ms As DirectShowLib.IMediaSeeking = Nothing
         ' COM のインターフェイスとして呼ぶ (遅延バインディングでは IDispatch になり呼べない)
-        Dim ms As DirectShowLib.IMediaSeeking = mainWindow.ms
-        If ms Is Nothing Then Return
+        If mainWindowObject IsNot Nothing Then ms = mainWindowObject.ms
+        If ms Is Nothing Then
+            currentPosition = CLng((currentPositionMilliseconds + sw.ElapsedMilliseconds * SPEED) * 10000)
+            Return
+        End If
         Dim pos As Long
         If ms.GetCurrentPosition(pos) = 0 Then currentPosition = pos
     End Sub
@@ -1025,8 +1033,9 @@ Public Module clsCommon
 
     ''' <summary>
     ''' ニコる: takes a nicoru key for the comment's thread and fork, posts the nicoru and puts the
-    ''' new count on the comment (its image is made again so the nicoru colour shows). Runs on its
-    ''' own thread (ParameterizedThreadStart with a clsNicoruPostArg).
+    ''' new count on the comment (its image is made again so the nicoru colour shows, the open
+    ''' comment list reloads). Runs on its own thread (ParameterizedThreadStart with a
+    ''' clsNicoruPostArg).
     ''' </summary>
     Public Sub nicoruPost(ByVal o As Object)
         Dim arg As clsNicoruPostArg = CType(o, clsNicoruPostArg)
@@ -1066,6 +1075,7 @@ Public Module clsCommon
             End If
             arg.comment.nicoru = res.data.nicoruCount
             arg.comment.imgSrc = Nothing
+            If frmCommentList.isInstance Then frmCommentList.Instance.bCommentReload = True
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "エラー")
         End Try

@@ -155,6 +155,7 @@ Public Class frmCommentEdit
         End If
         SyncLock clsCommon.syncCommentList
             comment.comment = txtComment.Text
+            comment.rawComment = txtComment.Text
             If comment.mail <> txtCommand.Text Then
                 comment.mail = txtCommand.Text
                 clsCommon.analyseCommentCommand(comment, True)

@@ -141,4 +141,17 @@ Public Class SettingsTests
         Assert.Equal("a b  c", clsCommon.getValidString("a" & vbLf & "b" & vbCrLf & "c"))
         Assert.Equal("a／b：c？.mp4", clsCommon.fileNameSanitize("a/b:c?.mp4"))
     End Sub
+
+    ''' <summary>
+    ''' With no main window's media seeking (comment-only play) the play position is the comment
+    ''' clock in 100 ns units, so a comment file merged in does not restart it at 0:00.
+    ''' </summary>
+    <Fact>
+    Public Sub CommentOnlyPositionIsTheCommentClock()
+        clsCommon.currentPositionMilliseconds = 12000
+        clsCommon.sw.Reset()
+        Dim pos As Long = -1
+        clsCommon.getCurrentPosition(pos)
+        Assert.Equal(120000000L, pos)
+    End Sub
 End Class
