@@ -77,6 +77,7 @@ Partial Public Class MainWindow
         ' The shared state that holds WPF-typed objects is created here, not in clsCommon.
         If clsCommon.playingMovieInfo Is Nothing Then clsCommon.playingMovieInfo = New clsPlayingMovieInfo()
         If clsCommon.commentHash Is Nothing Then clsCommon.commentHash = New clsComment(clsCommon.COMMENT_ROWS) {}
+        clsCommon.mainWindowObject = Me
         Me.Left = clsConfig.main_window_left
         Me.Top = clsConfig.main_window_top
         Me.Width = clsConfig.main_window_width
