@@ -3,8 +3,8 @@ Imports System.Windows
 
 ''' <summary>
 ''' The comment player's comment download entry points: the コメント取得 menu, its keys and the
-''' niconico log dialogs. Downloads run on background threads while saveMessageCnt is -1, so a
-''' second request waits until the first is done.
+''' niconico log dialogs. Downloads run on background threads while saveMessageCnt is -1, and a
+''' second request meanwhile starts nothing (startCommentThread returns False).
 ''' </summary>
 Partial Public Class b
     Inherits Window

@@ -727,6 +727,9 @@ Public Module clsCommon
     Public Function getSuperChatColor(ByVal comment As clsComment) As Color
         If comment.isNewSponsor Then Return Color.FromArgb(255, 15, 157, 88)
         If Not comment.isSuperChat Then Return comment.colorRGB
+        ' The amount is worked out here, so the lists need not wait for the statistics window.
+        callExchangeRatesApi()
+        getAmountJpy(comment)
         Dim jpy As Double = comment.amount
         If jpy >= 10000 Then Return Color.FromArgb(255, 230, 33, 23)
         If jpy >= 5000 Then Return Color.FromArgb(255, 233, 30, 99)
@@ -776,7 +779,7 @@ Public Module clsCommon
     ''' <summary>
     ''' Sets comment.amount to the paid amount in yen, read from amountText ("￥1,000", "$5.00",
     ''' "CA$2.00", "SGD 5.00"...). Foreign currencies go through exchangeRates (euro based);
-    ''' without rates, or for an unknown currency, amount stays 0.
+    ''' without rates, or for an unknown currency or one the reply gives no rate for, amount stays 0.
     ''' </summary>
     Public Sub getAmountJpy(ByVal comment As clsComment)
         comment.amount = 0
@@ -811,7 +814,7 @@ Public Module clsCommon
             If f Is Nothing Then Exit Sub
             rate = CDbl(f.GetValue(exchangeRates.rates))
         End If
-        comment.amount = value / rate * exchangeRates.rates.JPY
+        If rate > 0 Then comment.amount = value / rate * exchangeRates.rates.JPY
     End Sub
 #End Region
 
@@ -1073,7 +1076,7 @@ Public Module clsCommon
 
     ''' <summary>
     ''' Fills exchangeRates (euro based, the ECB rates) for getAmountJpy, once per run; on a
-    ''' failure it stays Nothing and foreign amounts count as 0.
+    ''' failure it holds no rates, foreign amounts count as 0 and frmStatistics says so.
     ''' </summary>
     Public Sub callExchangeRatesApi()
         If exchangeRates IsNot Nothing OrElse OFFLINE_MODE Then Return
@@ -1087,7 +1090,7 @@ Public Module clsCommon
                 End Using
             End Using
         Catch ex As Exception
-            exchangeRates = Nothing
+            exchangeRates = New ExcangeRatesJson.exchageRates
         End Try
     End Sub
 

@@ -750,6 +750,8 @@ Public Class frmLogDownload
             End Try
             bNiconamaCommentDownloading = False
         End Try
+        ' A cancelled download loads nothing; Timer1 or the closing itself closes the window.
+        If bCancel Then Return
 
         Dim nl As New List(Of Xml.XmlNode)
         For Each element As Xml.XmlElement In destDoc.SelectSingleNode("packet")

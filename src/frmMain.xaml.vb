@@ -209,6 +209,8 @@ Partial Public Class b
 
     Private Sub urlDropCommentLoad(ByVal uri As String)
         If clsCommon.OFFLINE_MODE Then Exit Sub ' オフラインモード時は何もしない
+        ' While a load runs no fetch can start, so the list is kept.
+        If mainWindow.saveMessageCnt < 0 Then Exit Sub
         ' The site branches are independent, and a URL matching none does nothing. Each branch
         ' first replaces all four site info objects, so no id from the previous site remains.
         If uri.StartsWith("http://www.nicovideo.jp/watch/") OrElse uri.StartsWith("https://www.nicovideo.jp/watch/") Then
@@ -234,8 +236,7 @@ Partial Public Class b
                 mouseWheelStartElapsedMilliseconds = fpsTimer.ElapsedMilliseconds
                 If frmCommentList.isInstance Then frmCommentList.Instance.bCommentReload = True
                 If frmCommentEdit.isInstance Then frmCommentEdit.Instance.bCommentReload = True
-                ' Nico comments are fetched on this thread. The other sites use background threads
-                ' and only when no load is running.
+                ' Like the other sites, on a background thread.
                 getNewComment()
                 ' With no movie file, comment-only playback starts at 0 and is marked as playing.
                 If clsCommon.playingMovieInfo.playingMovieFilePath Is Nothing Then

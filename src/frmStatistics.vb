@@ -59,6 +59,8 @@ Public Class frmStatistics
 
         ' Called before the first reload, which converts paid amounts with getAmountJpy.
         clsCommon.callExchangeRatesApi()
+        ' Without rates foreign paid amounts count as 0; the unit beside the total says so.
+        If clsCommon.exchangeRates Is Nothing OrElse clsCommon.exchangeRates.rates Is Nothing Then Label12.Text = "円（為替レートを取得できず、外貨は含まず）"
 
         reload()
     End Sub

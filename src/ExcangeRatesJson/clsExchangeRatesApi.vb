@@ -6,8 +6,8 @@ Public Class exchageRates
     Public rates As rates
 End Class
 ''' <summary>
-''' One field per currency code. A code missing from the reply leaves 0, and dividing by that rate
-''' gives Infinity rather than an error.
+''' One field per currency code. A code missing from the reply leaves 0, and getAmountJpy then
+''' leaves the amount at 0.
 ''' </summary>
 Public Class rates
     Public CAD As Double
