@@ -199,6 +199,7 @@ Partial Public Class b
 
         '速度変更メニューをセット
         currentSpeedMenu.Header = "現在の速度"
+        AddHandler currentSpeedMenu.Click, AddressOf speedInput
 
         speedMenu.Items.Add(currentSpeedMenu)
 

@@ -58,6 +58,18 @@ Partial Public Class b
         speedChange(CDbl(CType(sender, MenuItem).Tag))
     End Sub
 
+    ''' <summary>
+    ''' 「現在 x倍」: the speed the user types in frmTimeStretch.
+    ''' </summary>
+    Private Sub speedInput(sender As Object, e As RoutedEventArgs)
+        Dim f As New frmTimeStretch()
+        ' The dialog's StartPosition is Manual: it is placed over this window.
+        Dim c As System.Drawing.Point = dialogCenter()
+        f.Left = c.X - f.Width \ 2
+        f.Top = c.Y - f.Height \ 2
+        If f.ShowDialog() = System.Windows.Forms.DialogResult.OK Then speedChange(f.speed)
+    End Sub
+
     Private Sub speed10x()
         speedChange(1.0)
     End Sub

@@ -1,8 +1,9 @@
 ' Stand-in for DirectShowLib (DirectShowLib-2005.dll), the .NET wrapper of Windows DirectShow.
 ' The wrapper is not served from NuGet and DirectShow's COM parts exist only on Windows, so this
 ' assembly carries only the types and members commeon calls, under the same assembly name and
-' namespace, so the project builds and runs here. FilterGraph plays nothing: every call returns
-' E_NOTIMPL, so the callers' error paths run. On Windows the real DLL takes its place.
+' namespace, so the project builds and runs here. FilterGraph decodes and shows nothing: it keeps
+' the graph's state, position, rate, volume and balance, and reads the duration and picture size
+' of the file it renders with TagLib#. On Windows the real DLL takes its place.
 Imports System.Runtime.InteropServices
 Imports System.Runtime.InteropServices.ComTypes
 
@@ -45,7 +46,7 @@ Namespace DirectShowLib
     ''' A 64-bit position in 100-nanosecond units, passed by reference to IMediaSeeking.
     ''' </summary>
     Public Class DsLong
-        Private Value As Long
+        Friend Value As Long
 
         Public Sub New(ByVal Value As Long)
             Me.Value = Value
@@ -81,6 +82,11 @@ Namespace DirectShowLib
 
     Public Interface IBaseFilter
         Function QueryFilterInfo(ByRef pInfo As FilterInfo) As Integer
+        ''' <summary>
+        ''' The graph calls this on AddFilter and, with Nothing, on RemoveFilter (the real one takes
+        ''' IFilterGraph, which IGraphBuilder extends).
+        ''' </summary>
+        Function JoinFilterGraph(ByVal pGraph As IGraphBuilder, ByVal pName As String) As Integer
     End Interface
 
     Public Interface IEnumFilters
@@ -152,20 +158,53 @@ Namespace DirectShowLib
     End Interface
 
     ''' <summary>
-    ''' The filter graph manager. Without DirectShow it renders nothing: each call returns
-    ''' E_NOTIMPL and leaves its out values empty.
+    ''' The filter graph manager. RenderFile takes a file TagLib# reads as audio or video and fails
+    ''' with DirectShow's error for a missing or unreadable one; the position moves with the clock at
+    ''' the rate while running and stops at the duration; the video window calls return E_NOTIMPL.
     ''' </summary>
     Public Class FilterGraph
         Implements IGraphBuilder, IMediaControl, IMediaSeeking, IVideoWindow, IBasicVideo, IBasicAudio
 
+        Private Const S_OK As Integer = 0
         Private Const E_NOTIMPL As Integer = &H80004001
+        ' HRESULT_FROM_WIN32(ERROR_FILE_NOT_FOUND)
+        Private Const E_FILE_NOT_FOUND As Integer = &H80070002
+        Private Const VFW_E_UNSUPPORTED_STREAM As Integer = &H8004022F
+
+        Private Enum FilterState
+            Stopped
+            Paused
+            Running
+        End Enum
+
+        Private state As FilterState = FilterState.Stopped
+        ' position (100 ns units) is where clock started; duration and the picture size come from RenderFile.
+        Private position As Long
+        Private clock As New Diagnostics.Stopwatch()
+        Private rate As Double = 1.0
+        Private duration As Long
+        Private videoWidth As Integer
+        Private videoHeight As Integer
+        Private volume As Integer
+        Private balance As Integer
+
+        Private Function currentPosition() As Long
+            Return Math.Min(duration, position + If(state = FilterState.Running, CLng(clock.Elapsed.Ticks * rate), 0L))
+        End Function
+
+        Private Function setState(ByVal newState As FilterState) As Integer
+            position = currentPosition()
+            clock.Restart()
+            state = newState
+            Return S_OK
+        End Function
 
         Public Function AddFilter(pFilter As IBaseFilter, pName As String) As Integer Implements IGraphBuilder.AddFilter
-            Return E_NOTIMPL
+            Return pFilter.JoinFilterGraph(Me, pName)
         End Function
 
         Public Function RemoveFilter(pFilter As IBaseFilter) As Integer Implements IGraphBuilder.RemoveFilter
-            Return E_NOTIMPL
+            Return pFilter.JoinFilterGraph(Nothing, Nothing)
         End Function
 
         Public Function EnumFilters(ByRef ppEnum As IEnumFilters) As Integer Implements IGraphBuilder.EnumFilters
@@ -174,35 +213,52 @@ Namespace DirectShowLib
         End Function
 
         Public Function Run() As Integer Implements IMediaControl.Run
-            Return E_NOTIMPL
+            Return setState(FilterState.Running)
         End Function
 
         Public Function Pause() As Integer Implements IMediaControl.Pause
-            Return E_NOTIMPL
+            Return setState(FilterState.Paused)
         End Function
 
         Public Function [Stop]() As Integer Implements IMediaControl.Stop
-            Return E_NOTIMPL
+            Return setState(FilterState.Stopped)
         End Function
 
         Public Function RenderFile(strFilename As String) As Integer Implements IMediaControl.RenderFile
-            Return E_NOTIMPL
+            If Not IO.File.Exists(strFilename) Then Return E_FILE_NOT_FOUND
+            Try
+                Using media As TagLib.File = TagLib.File.Create(strFilename)
+                    If (media.Properties.MediaTypes And (TagLib.MediaTypes.Audio Or TagLib.MediaTypes.Video)) = 0 Then Return VFW_E_UNSUPPORTED_STREAM
+                    duration = media.Properties.Duration.Ticks
+                    videoWidth = media.Properties.VideoWidth
+                    videoHeight = media.Properties.VideoHeight
+                End Using
+            Catch ex As Exception
+                Return VFW_E_UNSUPPORTED_STREAM
+            End Try
+            Return S_OK
         End Function
 
         Public Function SetPositions(pCurrent As DsLong, dwCurrentFlags As AMSeekingSeekingFlags, pStop As DsLong, dwStopFlags As AMSeekingSeekingFlags) As Integer Implements IMediaSeeking.SetPositions
-            Return E_NOTIMPL
+            position = pCurrent.Value
+            clock.Restart()
+            Return S_OK
         End Function
 
         Public Function GetCurrentPosition(ByRef pCurrent As Long) As Integer Implements IMediaSeeking.GetCurrentPosition
-            Return E_NOTIMPL
+            pCurrent = currentPosition()
+            Return S_OK
         End Function
 
         Public Function SetRate(dRate As Double) As Integer Implements IMediaSeeking.SetRate
-            Return E_NOTIMPL
+            setState(state)
+            rate = dRate
+            Return S_OK
         End Function
 
         Public Function GetDuration(ByRef pDuration As Long) As Integer Implements IMediaSeeking.GetDuration
-            Return E_NOTIMPL
+            pDuration = duration
+            Return S_OK
         End Function
 
         Public Function put_WindowStyle(windowStyle As WindowStyle) As Integer Implements IVideoWindow.put_WindowStyle
@@ -230,22 +286,24 @@ Namespace DirectShowLib
         End Function
 
         Public Function GetVideoSize(ByRef pWidth As Integer, ByRef pHeight As Integer) As Integer Implements IBasicVideo.GetVideoSize
-            pWidth = 0
-            pHeight = 0
-            Return E_NOTIMPL
+            pWidth = videoWidth
+            pHeight = videoHeight
+            Return S_OK
         End Function
 
         Public Function put_Volume(lVolume As Integer) As Integer Implements IBasicAudio.put_Volume
-            Return E_NOTIMPL
+            volume = lVolume
+            Return S_OK
         End Function
 
         Public Function put_Balance(lBalance As Integer) As Integer Implements IBasicAudio.put_Balance
-            Return E_NOTIMPL
+            balance = lBalance
+            Return S_OK
         End Function
 
         Public Function get_Balance(ByRef plBalance As Integer) As Integer Implements IBasicAudio.get_Balance
-            plBalance = 0
-            Return E_NOTIMPL
+            plBalance = balance
+            Return S_OK
         End Function
     End Class
 
