@@ -130,7 +130,7 @@ Partial Public Class b
     ''' <summary>
     ''' フルスクリーン解除
     ''' </summary>
-    Private Sub cancelFullScreen()
+    Public Sub cancelFullScreen()
         Dim visible = Me.mainWindow.Visibility
         ' Does nothing unless maximized, and restores the same border as fullScreenSwitch.
         If Me.WindowState = WindowState.Maximized Then

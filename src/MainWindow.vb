@@ -51,6 +51,11 @@ Partial Public Class MainWindow
     ''' Height divided by width of the picture: 3/4 for 4:3, 9/16 for 16:9.
     ''' </summary>
     Public videoAspect As Double = 9 / 16
+    ''' <summary>
+    ''' Where windowMoveAdjust put the picture in this window (DIP); COMMENT_DRAW_VIDEO_SIZE keeps
+    ''' the comments inside its height.
+    ''' </summary>
+    Public videoRect As System.Windows.Rect
 
     ' Copies of this window's place for the other windows' threads; winDpi is device pixels per DIP.
     Public winDpi As Double = 1
@@ -202,6 +207,7 @@ Partial Public Class MainWindow
             Me.Close()
             Return
         End If
+        If clsCommon.fullScreenCancel Then commentPlayer.cancelFullScreen()
         commentPlayer.playPause()
     End Sub
 
@@ -738,7 +744,8 @@ Partial Public Class MainWindow
                 Dim areaWidth As Double = area.ActualWidth * winDpi
                 Dim areaHeight As Double = area.ActualHeight * winDpi
                 Dim w As Double = areaWidth, h As Double = areaWidth * videoAspect
-                If h > areaHeight Then
+                ' ZOOM_FIT (黒縁が無くなるように): the picture covers the area instead of fitting in it.
+                If (h > areaHeight) Xor clsCommon.ZOOM_FIT Then
                     h = areaHeight
                     w = areaHeight / videoAspect
                 End If
@@ -747,6 +754,7 @@ Partial Public Class MainWindow
                 If w < 1 Then w = 1
                 If h < 1 Then h = 1
                 Dim r As New System.Drawing.Rectangle(CInt((areaWidth - w) / 2 + zoomX * winDpi), CInt((areaHeight - h) / 2 + zoomY * winDpi), CInt(w), CInt(h))
+                videoRect = New System.Windows.Rect(r.Left / winDpi, r.Top / winDpi, r.Width / winDpi, r.Height / winDpi)
                 If EVRCtrl IsNot Nothing Then
                     EVRCtrl.SetVideoPosition(Nothing, DirectShowLib.DsRect.FromRectangle(r))
                 ElseIf vw IsNot Nothing Then
@@ -780,6 +788,8 @@ Partial Public Class MainWindow
 
     ' The comment player calls these with Nothing after copying its own place here.
     Public Sub MainWindow_StateChanged(sender As Object, e As EventArgs) Handles Me.StateChanged
+        ' Restored from the taskbar, the comment player follows (it is not in the taskbar itself).
+        If commentPlayer IsNot Nothing Then commentPlayer.WindowState = Me.WindowState
         windowMoveAdjust(True, True, True, True, True)
     End Sub
 

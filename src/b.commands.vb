@@ -36,6 +36,7 @@ Partial Public Class b
             clsCommon.currentPositionMilliseconds += CType(clsCommon.sw.ElapsedMilliseconds * clsCommon.SPEED, Long)
         End If
         clsCommon.SPEED = newSpeed
+        clsCommon.speedBtnTextBmp = Nothing
         If bPlaying = PLAY_STAT.PLAYING Then
             clsCommon.sw.Restart()
         Else

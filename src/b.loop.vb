@@ -135,15 +135,21 @@ Partial Public Class b
             Dim height As Double = Me.ActualHeight
             If width <= 0 OrElse height <= 0 Then Exit Sub
 
+            ' The Image shows the drawing's bounds: clipped to the window, comments leaving it do
+            ' not shift the layer.
+            commentDrawing.ClipGeometry = New RectangleGeometry(New Rect(0, 0, width, height))
             Using dc As DrawingContext = commentDrawing.Open()
-                ' A transparent rectangle over the whole window keeps the image's origin at 0,0.
-                dc.DrawRectangle(Brushes.Transparent, Nothing, New Rect(0, 0, width, height))
+                ' A rectangle over the whole window keeps the image's origin at 0,0; alpha 1, not 0,
+                ' so the layered window takes the mouse and drops on empty areas too.
+                dc.DrawRectangle(New SolidColorBrush(Color.FromArgb(1, 0, 0, 0)), Nothing, New Rect(0, 0, width, height))
                 drawComments(dc, width)
                 drawOverlays(dc, width, height)
             End Using
         Catch ex As Exception
         Finally
             bRendering = False
+            ' A right-click waits for drawComments' hit test; a failed frame ends the wait too.
+            clsCommon.bSelectComment = False
         End Try
     End Sub
 
@@ -168,6 +174,12 @@ Partial Public Class b
             bottom += CONTROL_PANEL_HEIGHT
         End If
         commentDrawHeight = Math.Max(1, Me.ActualHeight - topMargin - bottom)
+        If clsCommon.COMMENT_DRAW_VIDEO_SIZE AndAlso mainWindow IsNot Nothing Then
+            ' Only the rows of the picture (as the main window placed it), not the black bars.
+            Dim videoTop As Double = Math.Max(topMargin, mainWindow.videoRect.Top)
+            commentDrawHeight = Math.Max(1, Math.Min(topMargin + commentDrawHeight, mainWindow.videoRect.Bottom) - videoTop)
+            topMargin = videoTop
+        End If
         ' Comment sizes follow the area, so a new size redraws every comment once it settles.
         If Math.Abs(prevCommentDrawHeight - commentDrawHeight) > 1 OrElse Math.Abs(prevWindowWidthForComment - Me.ActualWidth) > 1 Then
             If prevCommentDrawHeight > 0 Then
@@ -321,7 +333,7 @@ Partial Public Class b
                     ' Parts are sorted by vpos; a part starting after now holds nothing to show.
                     If part.commentList.Count = 0 Then Continue For
                     If part.startVpos * 10 > now Then Exit For
-                    If part.commentList(part.commentList.Count - 1).vpos * 10 + 30000 < now Then Continue For
+                    If part.commentList(part.commentList.Count - 1).vpos * 10 + clsCommon.longestDisplayTime < now Then Continue For
                     For Each cmt As clsComment In part.commentList
                         If cmt.complete Then Continue For
                         Dim start As Long = cmt.vpos * 10
@@ -640,10 +652,15 @@ Partial Public Class b
             End If
         End If
         slVolume.Visibility = If(bVolumeDisplay, Visibility.Visible, Visibility.Hidden)
+        ' The slider holds -volume (0 is full): it follows the keys, the wheel and the drag.
+        slVolume.Value = -clsCommon.volume
         lblTime.Content = getTimeText()
     End Sub
 
     Private Function getTimeText() As String
+        ' T key: the time of day the comments now shown were posted (minPostDate is that of vpos 0);
+        ' a day is added for a video started before midnight, and hh drops it.
+        If clsCommon.bPostDateDisplay Then Return TimeSpan.FromMilliseconds(86400000 + clsCommon.minPostDate + seekBarValue * 1000 + clsCommon.logElapsedMilliseconds).ToString("hh\:mm\:ss")
         Dim cur As TimeSpan = TimeSpan.FromSeconds(Math.Max(0, seekBarValue))
         Dim max As TimeSpan = TimeSpan.FromSeconds(Math.Max(0, clsCommon.playingMovieInfo.movieTimeMax))
         Return cur.ToString("hh\:mm\:ss") & " / " & max.ToString("hh\:mm\:ss")
@@ -678,6 +695,15 @@ Partial Public Class b
 
         If bControlPanelVisible OrElse clsCommon.COMMENT_GRAPH_ALWAYS_DISPLAY Then
             drawSeekBar(dc)
+        End If
+
+        ' btnSpeed has no content: the speed is drawn over it (speedChange drops the image).
+        If btnSpeed.Visibility = Visibility.Visible Then
+            If clsCommon.speedBtnTextBmp Is Nothing Then clsCommon.speedBtnTextBmp = renderText("x" & clsCommon.SPEED.ToString("0.0#"), btnSpeed.Height * 0.4)
+            Dim speedBmp As RenderTargetBitmap = clsCommon.speedBtnTextBmp
+            dc.PushOpacity(btnSpeed.Opacity)
+            dc.DrawImage(speedBmp, New Rect(Canvas.GetLeft(btnSpeed) + (btnSpeed.Width - speedBmp.Width) / 2, Canvas.GetTop(btnSpeed) + (btnSpeed.Height - speedBmp.Height) / 2, speedBmp.Width, speedBmp.Height))
+            dc.Pop()
         End If
 
         If clsCommon.FPS_DISPLAY Then

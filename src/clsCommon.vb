@@ -298,6 +298,11 @@ Public Module clsCommon
     Public nicoDefaultColorList As List(Of clsComment)
     Public deletedCommentList As List(Of clsComment)
     Public partCommentList As New List(Of clsPartCommentList)
+    ''' <summary>
+    ''' The longest display time (ms) a comment was given, at least 30 s: the drawing loop skips a
+    ''' part whose last comment started longer ago.
+    ''' </summary>
+    Public longestDisplayTime As Integer = 30000
     Public replaceCommentList As New List(Of clsReplaceComment)
     Public reverseCommentList As New List(Of clsReverseComment)
     ''' <summary>
@@ -696,6 +701,7 @@ Public Module clsCommon
                     ' @5 or ＠5: the comment stays that many seconds.
                     If (cmd.StartsWith("@") OrElse cmd.StartsWith("＠")) AndAlso IsNumeric(cmd.Substring(1)) Then
                         comment.displayTime = CInt(CDbl(cmd.Substring(1)) * 1000)
+                        longestDisplayTime = Math.Max(longestDisplayTime, comment.displayTime)
                     End If
             End Select
         Next
@@ -718,6 +724,7 @@ Public Module clsCommon
         Else
             comment.displayTime = CInt(COMMENT_DISPLAY_TIME * 1000)
         End If
+        longestDisplayTime = Math.Max(longestDisplayTime, comment.displayTime)
     End Sub
 
     ''' <summary>
