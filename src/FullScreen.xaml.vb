@@ -356,8 +356,8 @@ Partial Public Class b
     End Sub
 
     ''' <summary>
-    ''' Explicit font flags come first, then comment art (gothic), then multi-line text (AA font),
-    ''' then the normal comment font.
+    ''' Explicit font flags come first, then ue/shita comments in MS P Gothic (ueShitaMSPGothic),
+    ''' then comment art (gothic), then multi-line text (AA font), then the normal comment font.
     ''' </summary>
     Private Function getDrawFont(ByRef comment As clsComment) As String
         If comment.isGothic Then
@@ -365,6 +365,8 @@ Partial Public Class b
         ElseIf comment.isMincho Then
             Return clsCommon.MINCHO_FONT_NAME
         ElseIf comment.isDefont Then
+            Return clsCommon.DEFONT_FONT_NAME
+        ElseIf clsCommon.ueShitaMSPGothic AndAlso (comment.isUe OrElse comment.isShita) Then
             Return clsCommon.DEFONT_FONT_NAME
         ElseIf comment.isCommentArtFont Then
             Return clsCommon.GOTHIC_FONT_NAME

@@ -51,6 +51,8 @@ Partial Public Class MainWindow
     ''' Height divided by width of the picture: 3/4 for 4:3, 9/16 for 16:9.
     ''' </summary>
     Public videoAspect As Double = 9 / 16
+    ' 動画表示サイズ: the picture as windowMoveAdjust last placed it, in device pixels.
+    Public videoDisplaySize As System.Drawing.Size
 
     ' Copies of this window's place for the other windows' threads; winDpi is device pixels per DIP.
     Public winDpi As Double = 1
@@ -68,6 +70,8 @@ Partial Public Class MainWindow
     Private appliedVolume As Integer = Integer.MinValue
     Private endStopwatch As New Stopwatch()
     Private bAppClosing As Boolean = False
+    ' ES_SYSTEM_REQUIRED (1) Or ES_DISPLAY_REQUIRED (2) without ES_CONTINUOUS resets the idle timers once.
+    Private Declare Function SetThreadExecutionState Lib "kernel32.dll" (ByVal esFlags As UInteger) As UInteger
     ' シークプレビューの置き場所: over the video, under the comment player.
     Private previewCanvas As New System.Windows.Controls.Canvas()
 
@@ -147,6 +151,8 @@ Partial Public Class MainWindow
             End If
             saveVolumeCnt += 1
             If saveVolumeCnt = VOLUME_SAVE_TICKS Then saveConfig(False)
+            ' 動画再生中はディスプレイの省電力またはスクリーンセーバー起動を抑止する
+            If clsCommon.bRestraintScreenSaver AndAlso commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then SetThreadExecutionState(3UI)
 
             If clsCommon.ipcServer IsNot Nothing AndAlso clsCommon.ipcServer.RemoteObject.bNewVideoOpen Then
                 clsCommon.ipcServer.RemoteObject.bNewVideoOpen = False
@@ -453,7 +459,20 @@ Partial Public Class MainWindow
         preview.picVideoHost = New System.Windows.Forms.Integration.WindowsFormsHost()
         preview.picVideoHost.Child = preview.picVideo
         preview.picVideoHost.Visibility = System.Windows.Visibility.Hidden
-        previewCanvas.Children.Add(preview.picVideoHost)
+        If clsCommon.SEEK_PREVIEW_TOP_MOST Then
+            ' プレビューウィンドウを最前面に表示する: a popup above the comment player, open while the
+            ' preview is visible, at the place seek gives the preview on the canvas.
+            Dim popup As New System.Windows.Controls.Primitives.Popup With {.Child = preview.picVideoHost, .PlacementTarget = Me, .Placement = System.Windows.Controls.Primitives.PlacementMode.Relative}
+            popup.SetBinding(System.Windows.Controls.Primitives.Popup.HorizontalOffsetProperty, New System.Windows.Data.Binding With {.Source = preview.picVideoHost, .Path = New System.Windows.PropertyPath(System.Windows.Controls.Canvas.LeftProperty)})
+            popup.SetBinding(System.Windows.Controls.Primitives.Popup.VerticalOffsetProperty, New System.Windows.Data.Binding With {.Source = preview.picVideoHost, .Path = New System.Windows.PropertyPath(System.Windows.Controls.Canvas.TopProperty)})
+            Dim shown As New System.Windows.DataTrigger With {.Binding = New System.Windows.Data.Binding("Visibility") With {.Source = preview.picVideoHost}, .Value = System.Windows.Visibility.Visible}
+            shown.Setters.Add(New System.Windows.Setter(System.Windows.Controls.Primitives.Popup.IsOpenProperty, True))
+            Dim style As New System.Windows.Style(GetType(System.Windows.Controls.Primitives.Popup))
+            style.Triggers.Add(shown)
+            popup.Style = style
+        Else
+            previewCanvas.Children.Add(preview.picVideoHost)
+        End If
         If preview.videoLoad() Then
             clsCommon.playingMovieInfo.seekBarPreview = preview
         Else
@@ -677,6 +696,8 @@ Partial Public Class MainWindow
         If preview IsNot Nothing Then
             clsCommon.playingMovieInfo.seekBarPreview = Nothing
             preview.cleanUp()
+            ' Collapsed also closes the popup of SEEK_PREVIEW_TOP_MOST.
+            preview.picVideoHost.Visibility = System.Windows.Visibility.Collapsed
             previewCanvas.Children.Remove(preview.picVideoHost)
             preview.picVideoHost.Dispose()
         End If
@@ -747,6 +768,7 @@ Partial Public Class MainWindow
                 If w < 1 Then w = 1
                 If h < 1 Then h = 1
                 Dim r As New System.Drawing.Rectangle(CInt((areaWidth - w) / 2 + zoomX * winDpi), CInt((areaHeight - h) / 2 + zoomY * winDpi), CInt(w), CInt(h))
+                videoDisplaySize = r.Size
                 If EVRCtrl IsNot Nothing Then
                     EVRCtrl.SetVideoPosition(Nothing, DirectShowLib.DsRect.FromRectangle(r))
                 ElseIf vw IsNot Nothing Then
@@ -804,6 +826,8 @@ Partial Public Class MainWindow
             frmCommentList.Instance.bWindowClose = True
             frmCommentList.Instance.Invoke(Sub() frmCommentList.Instance.Close())
         End If
+        ' アプリケーション終了時にニックネームリストをクリアする
+        If clsCommon.APP_END_NICK_NAME_CLEAR Then clsCommon.nickNameList.Clear()
         Try
             saveConfig(False)
         Catch ex As Exception
@@ -894,8 +918,8 @@ Partial Public Class MainWindow
         clsConfig.part_comment_count = clsCommon.PART_COMMENT_COUNT
         clsConfig.comment_font_name = clsCommon.COMMENT_FONT
         clsConfig.comment_aa_font_name = clsCommon.COMMENT_AA_FONT
-        clsConfig.list_view_font_bold = clsCommon.LIST_VIEW_FONT_BOLD
-        clsConfig.list_view_font_italic = clsCommon.LIST_VIEW_FONT_ITALIC
+        clsConfig.list_view_font_bold = clsCommon.LIST_VIEW_FONT.Bold
+        clsConfig.list_view_font_italic = clsCommon.LIST_VIEW_FONT.Italic
         clsConfig.login_mail_addr = clsCommon.LOGIN_MAIL_ADDR
         clsConfig.login_type = clsCommon.LOGIN_TYPE
         clsConfig.login_cookie_folder = clsCommon.LOGIN_COOKIE_FOLDER

@@ -680,8 +680,18 @@ Partial Public Class b
             drawSeekBar(dc)
         End If
 
+        ' The own frame's caption bar, shown with its buttons: the title in TITLE_BAR_FONT_SIZE.
+        If bWindowFramRemove AndAlso lblCloseBtn.Visibility = Visibility.Visible Then
+            Dim title As FormattedText = makeText(mainWindow.Title, clsCommon.TITLE_BAR_FONT_SIZE, Brushes.White)
+            dc.DrawText(title, New Point(5, (CAPTION_HEIGHT - title.Height) / 2))
+        End If
+
         If clsCommon.FPS_DISPLAY Then
             drawLabel(dc, "FPS " & fpsValue, width - 70, topMargin + 5, 12, Brushes.White)
+        End If
+
+        If clsCommon.VIDEO_DISPLAY_SIZE Then
+            drawLabel(dc, "動画 " & mainWindow.videoDisplaySize.Width & "x" & mainWindow.videoDisplaySize.Height, width - 130, topMargin + 25, 12, Brushes.White)
         End If
 
         If clsCommon.COMME_DISPLAY Then
@@ -796,11 +806,12 @@ Partial Public Class b
     End Sub
 
     ''' <summary>
-    ''' The info block (thumbnail, title, counters) shown while the mouse is in the top left.
+    ''' The info block (thumbnail, title, counters) shown while the mouse is in the top left
+    ''' (thumbnail_display_left_top).
     ''' </summary>
     Private Sub drawThumbBlock(ByVal dc As DrawingContext, ByVal mouse As Point)
         bMouseLeftTop = Me.IsMouseOver AndAlso mouse.X < 200 AndAlso mouse.Y < CAPTION_HEIGHT + 60 AndAlso mouse.Y > CAPTION_HEIGHT
-        bThumbDisplay = bMouseLeftTop AndAlso thumbInfoBmp IsNot Nothing
+        bThumbDisplay = clsCommon.thumbnail_display_left_top AndAlso bMouseLeftTop AndAlso thumbInfoBmp IsNot Nothing
         If Not bThumbDisplay Then Exit Sub
 
         Dim title As String = Nothing, counter As String = Nothing, thumbPath As String = Nothing
@@ -840,11 +851,11 @@ Partial Public Class b
     End Sub
 
     ''' <summary>
-    ''' The track list above the time label while the time is hovered and for a second after;
-    ''' trackInfoRows and the row under the mouse feed the track choice on click.
+    ''' The track list above the time label (TRACK_INFO_VIEW) while the time is hovered and for a
+    ''' second after; trackInfoRows and the row under the mouse feed the track choice on click.
     ''' </summary>
     Private Sub drawTrackInfo(ByVal dc As DrawingContext, ByVal width As Double, ByVal mouse As Point, ByVal now As Long)
-        If Not (isTimeControlHover OrElse (TimeControlLeaveTime > 0 AndAlso now < TimeControlLeaveTime + 1000)) Then
+        If Not clsCommon.TRACK_INFO_VIEW OrElse Not (isTimeControlHover OrElse (TimeControlLeaveTime > 0 AndAlso now < TimeControlLeaveTime + 1000)) Then
             trackInfoSelectRowIndex = -1
             Exit Sub
         End If

@@ -2256,7 +2256,8 @@ Public Class clsConfig
             Dim play_list_historyListNode As Xml.XmlElement
             play_list_historyListNode = doc.CreateElement("play_list_history")
             node.AppendChild(play_list_historyListNode)
-            For Each play_list As clsPlayList In playListHistory
+            ' 保存件数の制限: the newest entries are at the end of the history.
+            For Each play_list As clsPlayList In playListHistory.Skip(If(history_save_limit, playListHistory.Count - history_save_limit_count, 0))
                 Dim _play_list As Xml.XmlElement
                 _play_list = doc.CreateElement("play_list")
                 ' Only the file path is written per entry, the same single attribute load reads.
@@ -2268,7 +2269,8 @@ Public Class clsConfig
             Dim search_history_historyListNode As Xml.XmlElement
             search_history_historyListNode = doc.CreateElement("search_history_history")
             node.AppendChild(search_history_historyListNode)
-            For Each search_history As String In searchHistoryHistory
+            ' The newest search terms are at the top; search_history_save_count of them are kept.
+            For Each search_history As String In searchHistoryHistory.Take(search_history_save_count)
                 Dim _search_history As Xml.XmlElement
                 _search_history = doc.CreateElement("search_history")
                 _search_history.SetAttribute("keyword", search_history)
@@ -2278,7 +2280,7 @@ Public Class clsConfig
             Dim search_bookmark_historyListNode As Xml.XmlElement
             search_bookmark_historyListNode = doc.CreateElement("search_bookmark_history")
             node.AppendChild(search_bookmark_historyListNode)
-            For Each search_bookmark As String In searchBookmarkHistory
+            For Each search_bookmark As String In searchBookmarkHistory.Take(search_history_save_count)
                 Dim _search_bookmark As Xml.XmlElement
                 _search_bookmark = doc.CreateElement("search_bookmark")
                 _search_bookmark.SetAttribute("keyword", search_bookmark)
@@ -2288,7 +2290,7 @@ Public Class clsConfig
             Dim search_mylist_historyListNode As Xml.XmlElement
             search_mylist_historyListNode = doc.CreateElement("search_mylist_history")
             node.AppendChild(search_mylist_historyListNode)
-            For Each search_mylist As String In searchMyListHistory
+            For Each search_mylist As String In searchMyListHistory.Take(search_history_save_count)
                 Dim _search_mylist As Xml.XmlElement
                 _search_mylist = doc.CreateElement("search_mylist")
                 _search_mylist.SetAttribute("keyword", search_mylist)

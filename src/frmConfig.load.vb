@@ -227,10 +227,11 @@ Partial Public Class frmConfig
         playListFont = clsCommon.PLAYLIST_FONT
         lblFontName.Text = playListFont.FontFamily.Name & " " & playListFont.Size
 
-        ' フィルタ: OK reads the form's own lists, so they are copies of the shared ones.
+        ' フィルタ: OK reads the form's own lists, so they are copies of the shared ones; the seek
+        ' preview filters are copied one by one, since its dialog's OK sets their checked.
         addFilterList = New List(Of clsAddFilter)(clsCommon.addFilterList)
         allFilterList = New List(Of clsAddFilter)
-        seekPreviewFilterList = New List(Of clsAddFilter)(clsCommon.seekPreviewFilterList)
+        seekPreviewFilterList = clsCommon.seekPreviewFilterList.Select(Function(af) New clsAddFilter With {.clsid = af.clsid, .filterName = af.filterName, .checked = af.checked}).ToList()
         seekPreviewRenderer = clsCommon.SEEK_PREVIEW_EVR_RENDERING
         enumDevice()
         ' Sorted before lvAllFilter is filled, so a row's index is its index in allFilterList.

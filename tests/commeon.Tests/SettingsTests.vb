@@ -105,6 +105,45 @@ Public Class SettingsTests
         Assert.Equal("C:\movie\d.mp4", clsCommon.playStatus.seqPlayList.Single().movieFilePath)
     End Sub
 
+    ''' <summary>
+    ''' save keeps the newest history_save_limit_count files of the history (the last ones) while
+    ''' history_save_limit is on, all of them while it is off, and the first (newest)
+    ''' search_history_save_count terms of each search history.
+    ''' </summary>
+    <Fact>
+    Public Sub SaveCutsTheHistoriesToTheirLimits()
+        clsConfig.load()
+        Dim searches = {clsConfig.searchHistoryHistory, clsConfig.searchBookmarkHistory, clsConfig.searchMyListHistory}
+        For Each f In {"a", "b", "c"}
+            clsConfig.playListHistory.Add(New clsPlayList With {.movieFilePath = f})
+        Next
+        For Each l In searches
+            l.Clear()
+            l.AddRange({"new", "old"})
+        Next
+        clsConfig.history_save_limit = True
+        clsConfig.history_save_limit_count = 2
+        clsConfig.search_history_save_count = 1
+        Dim saveAndLoad = Function()
+                              Assert.True(clsConfig.save())
+                              clsConfig.playListHistory.Clear()
+                              For Each l In searches
+                                  l.Clear()
+                              Next
+                              Assert.True(clsConfig.load())
+                              Return clsConfig.playListHistory.Select(Function(p) p.movieFilePath).ToArray()
+                          End Function
+
+        Assert.Equal({"b", "c"}, saveAndLoad())
+        For Each l In searches
+            Assert.Equal({"new"}, l.ToArray())
+        Next
+
+        clsConfig.history_save_limit = False
+        clsConfig.playListHistory.Add(New clsPlayList With {.movieFilePath = "d"})
+        Assert.Equal({"b", "c", "d"}, saveAndLoad())
+    End Sub
+
     <Fact>
     Public Sub InitKeyBindKeepsLoadedBindingsAndGivesEveryOtherCommandAFreeKey()
         clsCommon.keyBindList.Add(New clsKeyBind("一時停止/再生", True, True, 101))
