@@ -93,7 +93,7 @@ Partial Public Class b
     ''' <summary>
     ''' フルスクリーンにする
     ''' </summary>
-    Private Sub fullScreen()
+    Public Sub fullScreen()
         Dim visible = Me.mainWindow.Visibility
         If Me.WindowState <> WindowState.Maximized Then
             ' Both windows lose their border before maximizing, so the maximized window has no

@@ -162,7 +162,11 @@ Partial Public Class MainWindow
                 Dim files As List(Of String) = playStartFiles
                 playStartFiles = Nothing
                 bPlayStart = False
-                loadVideoAndComment(files, False)
+                Try
+                    loadVideoAndComment(files, False)
+                Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical)
+                End Try
             End If
 
             checkVideoEnd()
@@ -182,6 +186,13 @@ Partial Public Class MainWindow
         Dim pos As Long, duration As Long
         ms.GetCurrentPosition(pos)
         ms.GetDuration(duration)
+        ' 区間リピート: past the B point play goes back to A (seekTo keeps 0 inside the repeat).
+        If clsCommon.playingMovieInfo.bABRepeatEnd AndAlso pos >= clsCommon.playingMovieInfo.ABRepeatEndTime * 10000000 Then
+            seekTo(0)
+            clsCommon.sw.Restart()
+            commentPlayer.commentPositionReset()
+            Return
+        End If
         If duration <= 0 OrElse pos < duration Then
             endStopwatch.Reset()
             Return
@@ -197,6 +208,7 @@ Partial Public Class MainWindow
             seekTo(0)
             clsCommon.currentPositionMilliseconds = 0
             clsCommon.sw.Restart()
+            commentPlayer.commentPositionReset()
             Return
         ElseIf clsCommon.playListEnd = 2 Then
             Me.Close()
@@ -237,9 +249,26 @@ Partial Public Class MainWindow
         If Not commentOnly AndAlso movieFiles.Count = 1 Then movieFile = movieFiles(0)
         If movieFile Is Nothing AndAlso commentFiles.Count = 0 Then Return
 
+        ' 前の動画のコメント取得を止める: their Finally gives saveMessageCnt back before this load.
+        For Each th As System.Threading.Thread In clsCommon.getCommentThreadList
+            th.Abort()
+            th.Join()
+        Next
+        clsCommon.getCommentThreadList.Clear()
         cleanUp()
         clsCommon.playingMovieInfo = New clsPlayingMovieInfo()
+        ' 前の動画のid: replaced before the comments load, which take an id only while it is empty.
+        clsCommon.youtubeInfo = New clsYoutubeInfo
+        clsCommon.nicoLiveInfo = New clsNicoLiveInfo
+        clsCommon.nicoInfo = New clsNicoInfo
+        clsCommon.himaInfo = New clsHimaInfo
+        If movieFile IsNot Nothing Then
+            clsCommon.nicoInfo.nicoFilePath = movieFile
+            clsCommon.nicoInfo.id = clsDownloadUtil.getNicoIdFromString(IO.Path.GetFileName(movieFile))
+            clsCommon.youtubeInfo.id = clsDownloadUtil.getYoutubeIdFromString(IO.Path.GetFileName(movieFile))
+        End If
         commentPlayer.bThumbInfoBmpRedraw = True
+        If clsCommon.SPEED_RESET Then clsCommon.SPEED = 1.0
         If movieFile IsNot Nothing Then
             If Not videoLoad(movieFile) Then
                 clsCommon.playingMovieInfo.errMsg = "再生できませんでした。" & movieFile
@@ -250,14 +279,15 @@ Partial Public Class MainWindow
             commentPlayer.addPlayListHistory(movieFile)
             Me.Title = IO.Path.GetFileName(movieFile) & " - commeon"
             ' 前回の再生位置 (history, bookmark or the restored session) and its A-B repeat.
-            If clsCommon.playStatus.playingMovieFilePath = movieFile Then
-                clsCommon.playingMovieInfo.bABRepeatStart = clsCommon.playStatus.bABRepeatStart
-                clsCommon.playingMovieInfo.bABRepeatEnd = clsCommon.playStatus.bABRepeatEnd
-                clsCommon.playingMovieInfo.ABRepeatStartTime = clsCommon.playStatus.ABRepeatStartTime
-                clsCommon.playingMovieInfo.ABRepeatEndTime = clsCommon.playStatus.ABRepeatEndTime
+            Dim ps As clsPlayStatus = clsCommon.takePlayStatus(movieFile)
+            Dim startPos As Long = 0
+            If ps IsNot Nothing Then
+                clsCommon.playingMovieInfo.bABRepeatStart = ps.bABRepeatStart
+                clsCommon.playingMovieInfo.bABRepeatEnd = ps.bABRepeatEnd
+                clsCommon.playingMovieInfo.ABRepeatStartTime = ps.ABRepeatStartTime
+                clsCommon.playingMovieInfo.ABRepeatEndTime = ps.ABRepeatEndTime
+                startPos = CLng(ps.playingTime * 1000 * 1000 * 10)
             End If
-            Dim startPos As Long = CLng(clsCommon.playStatus.playingTime * 1000 * 1000 * 10)
-            clsCommon.playStatus.playingTime = 0
             seekTo(startPos)
             clsCommon.currentPositionMilliseconds = startPos / 1000 / 10
             mc.Run()
@@ -281,6 +311,9 @@ Partial Public Class MainWindow
             clsCommon.currentPositionMilliseconds = 0
         End If
 
+        ' 動画の長さに合わせたコメント取得件数 (GET_NICO_COMMENT_COUNT 件/分) for GET_NICO_COMMENT_ADJUST.
+        clsCommon.nicoInfo.initialCommentDownloadCnt = CInt(clsCommon.GET_NICO_COMMENT_COUNT * clsCommon.playingMovieInfo.movieTimeMax / 60)
+        clsCommon.restoreCommentShiftValue(movieFile)
         loadComments(commentFiles)
 
         commentPlayer.seekBarValue = clsCommon.currentPositionMilliseconds / 1000.0
@@ -290,16 +323,11 @@ Partial Public Class MainWindow
         imp.Source = New System.Windows.Media.Imaging.BitmapImage(New Uri("Resources/pause.ico", UriKind.Relative))
         commentPlayer.btnPlay.Content = imp
         commentPlayer.bPlaying = b.PLAY_STAT.PLAYING
+        If clsCommon.PLAY_START_FULL_SCREEN Then commentPlayer.fullScreen()
 
         ' コメントファイルが無い(or 設定で常に)ときはサイトから取得する
         If movieFile IsNot Nothing AndAlso Not clsCommon.OFFLINE_MODE AndAlso
             (commentFiles.Count = 0 OrElse Not clsCommon.bCommentFileExistsNoAutoGet) Then
-            clsCommon.youtubeInfo = New clsYoutubeInfo
-            clsCommon.nicoLiveInfo = New clsNicoLiveInfo
-            clsCommon.nicoInfo = New clsNicoInfo
-            clsCommon.himaInfo = New clsHimaInfo
-            clsCommon.nicoInfo.nicoFilePath = movieFile
-            clsCommon.nicoInfo.id = clsDownloadUtil.getNicoIdFromString(IO.Path.GetFileName(movieFile))
             saveMessageCnt = -1
             loadingMessage = "loading..."
             clsCommon.newCommentCnt = 0
@@ -392,6 +420,8 @@ Partial Public Class MainWindow
                 cleanUp()
                 Return False
             End If
+            ' The comment clock runs at SPEED, so the new graph does too (1.0 where it can't).
+            If ms.SetRate(clsCommon.SPEED) < 0 Then clsCommon.SPEED = 1.0
 
             If EVRCtrl Is Nothing Then
                 vw.put_Owner(hWnd)
@@ -601,6 +631,7 @@ Partial Public Class MainWindow
             End SyncLock
             If frmPlayList.isInstance Then frmPlayList.Instance.bDrawPlayingFileList = True
             clsCommon.playStatus = ps
+            clsCommon.bPlayStatusWaiting = True
             If ps.playingMovieFilePath Is Nothing Then Return
             bStreamingStopFlag = True
             playStartFiles = New List(Of String) From {ps.playingMovieFilePath}
@@ -836,7 +867,7 @@ Partial Public Class MainWindow
             clsConfig.main_window_width = CInt(Me.Width)
             clsConfig.main_window_height = CInt(Me.Height)
         End If
-        clsCommon.playStatus = createPlayStatus()
+        clsCommon.savePlayStatus(createPlayStatus())
         clsConfig.speed = clsCommon.SPEED
         clsConfig.speed_reset = clsCommon.SPEED_RESET
         clsConfig.comment_speed_1x = clsCommon.COMMENT_SPEED_1X

@@ -208,6 +208,7 @@ Partial Public Class b
             clsCommon.logElapsedMilliseconds -= CLng(iOSx * clsCommon.COMMENT_DISPLAY_TIME * 1000 / Me.ActualWidth)
             commentPauseLogElapsedMilliseconds = clsCommon.logElapsedMilliseconds
             iOSx = 0
+            clsCommon.saveCommentShiftValue()
         End If
 
         If (bForceRecompute OrElse (clsCommon.logElapsedMilliseconds <> clsCommon.logElapsedMillisecondsForForceGraph AndAlso Not isCommentPause)) AndAlso clsCommon.playingMovieInfo.movieTimeMax > 0 Then
@@ -225,11 +226,11 @@ Partial Public Class b
             bThumbInfoBmpRedraw = False
             thumbInfoBmp = Nothing
             Dim th As Thread
-            If clsCommon.youtubeInfo IsNot Nothing AndAlso clsCommon.youtubeInfo.id IsNot Nothing AndAlso clsCommon.youtubeInfo.id.Length > 0 Then
+            If clsCommon.GET_YOUTUBE_THUMB_INFO AndAlso clsCommon.youtubeInfo IsNot Nothing AndAlso clsCommon.youtubeInfo.id IsNot Nothing AndAlso clsCommon.youtubeInfo.id.Length > 0 Then
                 th = New Thread(AddressOf getYoutubeThumbBitmap)
-            ElseIf clsCommon.himaInfo IsNot Nothing AndAlso clsCommon.himaInfo.id IsNot Nothing AndAlso clsCommon.himaInfo.id.Length > 0 Then
+            ElseIf clsCommon.GET_HIMA_THUMB_INFO AndAlso clsCommon.himaInfo IsNot Nothing AndAlso clsCommon.himaInfo.id IsNot Nothing AndAlso clsCommon.himaInfo.id.Length > 0 Then
                 th = New Thread(AddressOf getHimaThumbBitmap)
-            ElseIf clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing Then
+            ElseIf clsCommon.GET_NICO_THUMB_INFO AndAlso clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing Then
                 th = New Thread(AddressOf getNicoThumbBitmapFromFile)
             Else
                 th = Nothing
@@ -911,7 +912,7 @@ Partial Public Class b
 
     ''' <summary>
     ''' Makes playListBmp: PLAY_LIST_DISPLAY_ROWS files before and after the one playing (the
-    ''' first not played), moved by playListScrollPos. Runs on its own thread.
+    ''' last of the played ones at the head), moved by playListScrollPos. Runs on its own thread.
     ''' </summary>
     Private Sub drawPlayListBitmap()
         isPlayListBitmapDrawing = True
@@ -920,7 +921,8 @@ Partial Public Class b
             Dim current As Integer = -1
             SyncLock clsCommon.syncPlayNext
                 For i As Integer = 0 To clsCommon.seqPlayList.Count - 1
-                    If current < 0 AndAlso Not clsCommon.seqPlayList(i).bPlayed Then current = i
+                    ' seqPlayNext marks an entry played before it plays it, as frmPlayList counts.
+                    If current = i - 1 AndAlso clsCommon.seqPlayList(i).bPlayed Then current = i
                     names.Add(IO.Path.GetFileName(clsCommon.seqPlayList(i).movieFilePath))
                 Next
             End SyncLock
@@ -928,7 +930,6 @@ Partial Public Class b
                 playListRows = 0
                 Exit Sub
             End If
-            If current < 0 Then current = names.Count - 1
             Dim around As Integer = Math.Max(1, clsCommon.PLAY_LIST_DISPLAY_ROWS)
             Dim minPos As Integer = current - around + playListScrollPos
             If minPos > names.Count - 1 Then minPos = names.Count - 1 : playListScrollPos = minPos - current + around

@@ -284,6 +284,11 @@ Public Module clsCommon
     Public dicCommentShift As New Dictionary(Of String, Long)
     Public playListTreeDoc As New XmlDocument
     Public playStatus As New clsPlayStatus
+    ''' <summary>
+    ''' playStatus waits to be applied to its file (the restored session from the start, a .cbm, a
+    ''' comment post history entry) until the next file opens; saveConfig keeps it meanwhile.
+    ''' </summary>
+    Public bPlayStatusWaiting As Boolean = True
 #End Region
 
 #Region "状態"
@@ -583,6 +588,36 @@ Public Module clsCommon
         If COMMENT_SHIFT_KEEP_FLAG AndAlso playingMovieInfo IsNot Nothing AndAlso playingMovieInfo.playingMovieFilePath IsNot Nothing Then
             dicCommentShift(playingMovieInfo.playingMovieFilePath) = logElapsedMilliseconds
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The comment shift a file opens with: with COMMENT_SHIFT_KEEP_FLAG the one kept for it, else 0
+    ''' unless COMMENT_SHIFT_RESTORE_FLAG leaves the shift as it is.
+    ''' </summary>
+    Public Sub restoreCommentShiftValue(movieFilePath As String)
+        If COMMENT_SHIFT_KEEP_FLAG AndAlso movieFilePath IsNot Nothing AndAlso dicCommentShift.ContainsKey(movieFilePath) Then
+            logElapsedMilliseconds = dicCommentShift(movieFilePath)
+        ElseIf Not COMMENT_SHIFT_RESTORE_FLAG Then
+            logElapsedMilliseconds = 0
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The saved play status (position, A-B repeat) for a file being opened: playStatus when it
+    ''' waits and was saved for that file, else Nothing. The wait ends either way.
+    ''' </summary>
+    Public Function takePlayStatus(movieFilePath As String) As clsPlayStatus
+        Dim bWaiting As Boolean = bPlayStatusWaiting
+        bPlayStatusWaiting = False
+        If bWaiting AndAlso playStatus.playingMovieFilePath = movieFilePath Then Return playStatus
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' saveConfig's playing state: the live one, unless playStatus still waits to be applied.
+    ''' </summary>
+    Public Sub savePlayStatus(livePlayStatus As clsPlayStatus)
+        If Not bPlayStatusWaiting Then playStatus = livePlayStatus
     End Sub
 
     ''' <summary>

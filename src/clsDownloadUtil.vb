@@ -22,6 +22,14 @@ Public Class clsDownloadUtil
         Return ret
     End Function
 
+    ''' <summary>
+    ''' The YouTube id of a file named as createDownloadFileNameForYoutube names it
+    ''' ("title v=id.ext"), else "".
+    ''' </summary>
+    Public Shared Function getYoutubeIdFromString(ByVal fileName As String) As String
+        Return Regex.Match(Path.GetFileNameWithoutExtension(fileName), " v=([0-9a-zA-Z\-_]+)$").Groups(1).Value
+    End Function
+
     Public Shared Function createDownloadFileName(ByVal id As String, ByVal title As String, ByVal userNickName As String, ByVal movieType As String)
         Dim ret As String = ""
 

@@ -174,7 +174,8 @@ Public Class frmCommentPostHistory
 
             ' vpos is scaled by 10/1000, so 12345 becomes 123.45. "/" is floating division, so the
             ' fraction is kept.
-            clsCommon.playStatus.playingTime = (selectHistory.vpos * 10) / 1000
+            clsCommon.playStatus = New clsPlayStatus With {.playingMovieFilePath = selectHistory.filePath, .playingTime = (selectHistory.vpos * 10) / 1000}
+            clsCommon.bPlayStatusWaiting = True
 
             Dim playList As New List(Of String)
             playList.Add(selectHistory.filePath)
