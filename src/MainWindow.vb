@@ -53,11 +53,9 @@ Partial Public Class MainWindow
     Public videoAspect As Double = 9 / 16
     ''' <summary>
     ''' Where windowMoveAdjust put the picture in this window (DIP); COMMENT_DRAW_VIDEO_SIZE keeps
-    ''' the comments inside its height.
+    ''' the comments inside its height, and VIDEO_DISPLAY_SIZE shows its size.
     ''' </summary>
     Public videoRect As System.Windows.Rect
-    ' 動画表示サイズ: the picture as windowMoveAdjust last placed it, in device pixels.
-    Public videoDisplaySize As System.Drawing.Size
 
     ' Copies of this window's place for the other windows' threads; winDpi is device pixels per DIP.
     Public winDpi As Double = 1
@@ -799,7 +797,6 @@ Partial Public Class MainWindow
                 If h < 1 Then h = 1
                 Dim r As New System.Drawing.Rectangle(CInt((areaWidth - w) / 2 + zoomX * winDpi), CInt((areaHeight - h) / 2 + zoomY * winDpi), CInt(w), CInt(h))
                 videoRect = New System.Windows.Rect(r.Left / winDpi, r.Top / winDpi, r.Width / winDpi, r.Height / winDpi)
-                videoDisplaySize = r.Size
                 If EVRCtrl IsNot Nothing Then
                     EVRCtrl.SetVideoPosition(Nothing, DirectShowLib.DsRect.FromRectangle(r))
                 ElseIf vw IsNot Nothing Then

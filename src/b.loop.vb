@@ -718,7 +718,7 @@ Partial Public Class b
         End If
 
         If clsCommon.VIDEO_DISPLAY_SIZE Then
-            drawLabel(dc, "動画 " & mainWindow.videoDisplaySize.Width & "x" & mainWindow.videoDisplaySize.Height, width - 130, topMargin + 25, 12, Brushes.White)
+            drawLabel(dc, "動画 " & CInt(mainWindow.videoRect.Width * mainWindow.winDpi) & "x" & CInt(mainWindow.videoRect.Height * mainWindow.winDpi), width - 130, topMargin + 25, 12, Brushes.White)
         End If
 
         If clsCommon.COMME_DISPLAY Then
