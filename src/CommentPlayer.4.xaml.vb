@@ -69,6 +69,7 @@ Partial Public Class b
         ' The first release after a comment pause only ends the pause; no menu is shown.
         If isCommentPause Then
             isCommentPause = False
+            clsCommon.saveCommentShiftValue()
             ' Clearing ContextMenu stops the menu from opening on this release. Only the last line
             ' of this handler assigns it again.
             ContextMenu = Nothing

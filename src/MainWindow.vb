@@ -120,6 +120,8 @@ Partial Public Class MainWindow
             args.Add(Environment.GetCommandLineArgs()(i))
         Next
         If args.Count > 0 Then
+            clsCommon.seqPlayFlg = False
+            clsCommon.seqPlayList.Clear()
             playStartFiles = args
             bPlayStart = True
         ElseIf clsCommon.bPlayStatusRestore AndAlso clsCommon.playStatus.playingMovieFilePath IsNot Nothing Then
@@ -151,7 +153,7 @@ Partial Public Class MainWindow
             saveVolumeCnt += 1
             If saveVolumeCnt = VOLUME_SAVE_TICKS Then saveConfig(False)
             ' 動画再生中はディスプレイの省電力またはスクリーンセーバー起動を抑止する
-            If clsCommon.bRestraintScreenSaver AndAlso commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then SetThreadExecutionState(3UI)
+            If clsCommon.bRestraintScreenSaver AndAlso commentPlayer.bPlaying = b.PLAY_STAT.PLAYING AndAlso (clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing OrElse clsCommon.playingMovieInfo.isCommentOnlyPlaying) Then SetThreadExecutionState(3UI)
 
             If clsCommon.ipcServer IsNot Nothing AndAlso clsCommon.ipcServer.RemoteObject.bNewVideoOpen Then
                 clsCommon.ipcServer.RemoteObject.bNewVideoOpen = False
@@ -192,7 +194,7 @@ Partial Public Class MainWindow
         ms.GetCurrentPosition(pos)
         ms.GetDuration(duration)
         ' 区間リピート: past the B point play goes back to A (seekTo keeps 0 inside the repeat).
-        If clsCommon.playingMovieInfo.bABRepeatEnd AndAlso pos >= clsCommon.playingMovieInfo.ABRepeatEndTime * 10000000 Then
+        If clsCommon.playingMovieInfo.bABRepeatEnd AndAlso pos >= CLng(clsCommon.playingMovieInfo.ABRepeatEndTime * 10000000) Then
             seekTo(0)
             clsCommon.sw.Restart()
             commentPlayer.commentPositionReset()
@@ -274,7 +276,7 @@ Partial Public Class MainWindow
             clsCommon.youtubeInfo.id = clsDownloadUtil.getYoutubeIdFromString(IO.Path.GetFileName(movieFile))
         End If
         commentPlayer.bThumbInfoBmpRedraw = True
-        If clsCommon.SPEED_RESET Then clsCommon.SPEED = 1.0
+        If clsCommon.SPEED_RESET Then clsCommon.SPEED = 1.0 : clsCommon.speedBtnTextBmp = Nothing
         If movieFile IsNot Nothing Then
             If Not videoLoad(movieFile) Then
                 clsCommon.playingMovieInfo.errMsg = "再生できませんでした。" & movieFile
@@ -427,7 +429,7 @@ Partial Public Class MainWindow
                 Return False
             End If
             ' The comment clock runs at SPEED, so the new graph does too (1.0 where it can't).
-            If ms.SetRate(clsCommon.SPEED) < 0 Then clsCommon.SPEED = 1.0
+            If ms.SetRate(clsCommon.SPEED) < 0 Then clsCommon.SPEED = 1.0 : clsCommon.speedBtnTextBmp = Nothing
 
             If EVRCtrl Is Nothing Then
                 vw.put_Owner(hWnd)

@@ -21,14 +21,15 @@ Partial Public Class b
     ''' Changes the play rate. The comment clock (currentPositionMilliseconds + sw × SPEED) is
     ''' first brought to the current position, so comments do not jump when SPEED changes. The
     ''' speed is kept to two decimals, so 1.0 + 0.1 + 0.1 matches a 1.2 preset, and never goes
-    ''' below 0.1; a rate the player refuses leaves the speed as it was.
+    ''' below 0.1; a rate the player refuses leaves the speed as it was. Without bSetRate only the
+    ''' comment clock takes the speed (the TimeStretch filter already plays the video at it).
     ''' </summary>
-    Public Sub speedChange(ByVal newSpeed As Double)
+    Public Sub speedChange(ByVal newSpeed As Double, Optional ByVal bSetRate As Boolean = True)
         newSpeed = Math.Round(newSpeed, 2)
         If newSpeed < 0.1 Then newSpeed = 0.1
         If clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing Then
             If mainWindow Is Nothing OrElse mainWindow.ms Is Nothing Then Exit Sub
-            If mainWindow.ms.SetRate(newSpeed) < 0 Then Exit Sub
+            If bSetRate AndAlso mainWindow.ms.SetRate(newSpeed) < 0 Then Exit Sub
             Dim currentPosition As Long
             clsCommon.getCurrentPosition(currentPosition)
             clsCommon.currentPositionMilliseconds = CType(currentPosition / 1000 / 10, Long)
@@ -68,7 +69,7 @@ Partial Public Class b
         Dim c As System.Drawing.Point = dialogCenter()
         f.Left = c.X - f.Width \ 2
         f.Top = c.Y - f.Height \ 2
-        If f.ShowDialog() = System.Windows.Forms.DialogResult.OK Then speedChange(f.speed)
+        If f.ShowDialog() = System.Windows.Forms.DialogResult.OK Then speedChange(f.speed, False)
     End Sub
 
     Private Sub speed10x()

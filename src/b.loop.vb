@@ -199,6 +199,11 @@ Partial Public Class b
         ' 300 ms after the last seek or wheel step the comments are placed again.
         If mouseWheelStartElapsedMilliseconds > -1 AndAlso fpsTimer.ElapsedMilliseconds - mouseWheelStartElapsedMilliseconds > 300 Then
             mouseWheelStartElapsedMilliseconds = -1
+            If bPlaying = PLAY_STAT.PLAYING Then
+                clsCommon.sw.Restart()
+            Else
+                clsCommon.sw.Reset()
+            End If
             commentPositionReset()
             prevCommentTime = Long.MinValue
         End If

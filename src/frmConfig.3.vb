@@ -90,7 +90,7 @@ Partial Public Class frmConfig
         End Try
 
         Try
-            clsCommon.SPEED = CDbl(txtSpeed.Text)
+            If CDbl(txtSpeed.Text) <> clsCommon.SPEED Then commentPlayer.speedChange(CDbl(txtSpeed.Text))
             clsCommon.SPEED_RESET = cbSpeedReset.Checked
             clsCommon.COMMENT_SPEED_1X = cbCommentSpeed1x.Checked
             clsCommon.skipSecondsPrev = CDbl(txtSkipSecondsPrev.Text)
