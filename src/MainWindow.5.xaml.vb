@@ -479,5 +479,6 @@ CONTROL_POINT:
     Private isCommentDisplayAreaSettingModeTop As Boolean
     Private isCommentDisplayAreaSettingModeBottom As Boolean
     Private playListMinPos As Integer
+    Private playListCurrent As Integer = -1
     Private createPlayListShowTime As Long
 End Class

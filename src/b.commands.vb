@@ -204,8 +204,8 @@ Partial Public Class b
 #Region "ファイル"
     ''' <summary>
     ''' Saves the loaded comments in the packet/chat form loadCommentXml reads: each chat keeps
-    ''' the attributes it was loaded with, vpos from the comment, and its raw text. Own posts are
-    ''' left out, as the cut output does. The file name gets the post dates the
+    ''' the attributes it was loaded with, vpos and mail from the comment, and its raw text. Own
+    ''' posts are left out, as the cut output does. The file name gets the post dates the
     ''' saveCommentFileNameOption setting asks for.
     ''' </summary>
     Public Sub saveCommentFile()
@@ -231,10 +231,10 @@ Partial Public Class b
                 Else
                     chat.SetAttribute("no", comment.no)
                     chat.SetAttribute("date", comment.postDate)
-                    chat.SetAttribute("mail", comment.mail)
                     chat.SetAttribute("user_id", comment.userId)
                 End If
                 chat.SetAttribute("vpos", comment.vpos)
+                chat.SetAttribute("mail", comment.mail)
                 If comment.rawComment IsNot Nothing AndAlso comment.rawComment.Length > 0 Then
                     chat.AppendChild(xml.CreateTextNode(comment.rawComment))
                 End If

@@ -237,6 +237,7 @@ Partial Public Class b
         If bThumbInfoBmpRedraw Then
             bThumbInfoBmpRedraw = False
             thumbInfoBmp = Nothing
+            bThumbBlockRefresh = True
             Dim th As Thread
             If clsCommon.GET_YOUTUBE_THUMB_INFO AndAlso clsCommon.youtubeInfo IsNot Nothing AndAlso clsCommon.youtubeInfo.id IsNot Nothing AndAlso clsCommon.youtubeInfo.id.Length > 0 Then
                 th = New Thread(AddressOf getYoutubeThumbBitmap)
@@ -756,6 +757,11 @@ Partial Public Class b
             drawLabel(dc, createPlayListMessage, 10, topMargin + 30, 14, Brushes.White)
         End If
 
+        ' 読み込み中 (saveMessageCnt -1) と、その後 12 ticks (3 秒) の間。
+        If mainWindow.loadingMessage IsNot Nothing AndAlso mainWindow.saveMessageCnt < 12 Then
+            drawLabel(dc, mainWindow.loadingMessage, 10, topMargin + 50, 14, Brushes.White)
+        End If
+
         drawThumbBlock(dc, mouse)
         drawTrackInfo(dc, width, mouse, now)
         drawPlayList(dc, mouse, now)
@@ -844,7 +850,7 @@ Partial Public Class b
         ElseIf clsCommon.himaInfo IsNot Nothing AndAlso clsCommon.himaInfo.title IsNot Nothing Then
             title = clsCommon.himaInfo.title : counter = clsCommon.himaInfo.viewCounter : thumbPath = clsCommon.himaInfo.thumbnailFilePath
         ElseIf clsCommon.nicoInfo IsNot Nothing Then
-            title = clsCommon.nicoInfo.title : counter = clsCommon.nicoInfo.viewCounter : thumbPath = clsCommon.nicoInfo.thumbnailFilePath
+            title = clsCommon.nicoInfo.title : counter = clsCommon.nicoInfo.viewCounter
         End If
         If bThumbBlockRefresh Then
             bThumbBlockRefresh = False
@@ -964,6 +970,7 @@ Partial Public Class b
                 playListRows = 0
                 Exit Sub
             End If
+            If current <> playListCurrent Then playListCurrent = current : playListScrollPos = 0
             Dim around As Integer = Math.Max(1, clsCommon.PLAY_LIST_DISPLAY_ROWS)
             Dim minPos As Integer = current - around + playListScrollPos
             If minPos > names.Count - 1 Then minPos = names.Count - 1 : playListScrollPos = minPos - current + around

@@ -307,6 +307,7 @@ Partial Public Class b
 
     Private Sub ngAllCencel()
         clsCommon.NG_ALL_CANCEL = Not clsCommon.NG_ALL_CANCEL
+        RefreshCommentList()
     End Sub
 #End Region
 

@@ -12,7 +12,6 @@ Public Class clsNicoInfo
     ''' </summary>
     Public firstRetrieve As String = Nothing
     Public title As String = Nothing
-    Public thumbnailFilePath As String = Nothing
     Public description As String = Nothing
     Public viewCounter As String = Nothing
     Public likeLink As Boolean = False
