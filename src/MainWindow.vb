@@ -270,8 +270,8 @@ Partial Public Class MainWindow
         clsCommon.himaInfo = New clsHimaInfo
         If movieFile IsNot Nothing Then
             clsCommon.nicoInfo.nicoFilePath = movieFile
-            clsCommon.nicoInfo.id = clsDownloadUtil.getNicoIdFromString(IO.Path.GetFileName(movieFile))
             clsCommon.youtubeInfo.id = clsDownloadUtil.getYoutubeIdFromString(IO.Path.GetFileName(movieFile))
+            If clsCommon.youtubeInfo.id = "" Then clsCommon.nicoInfo.id = clsDownloadUtil.getNicoIdFromString(IO.Path.GetFileName(movieFile))
         End If
         commentPlayer.bThumbInfoBmpRedraw = True
         If clsCommon.SPEED_RESET Then clsCommon.SPEED = 1.0
@@ -332,16 +332,9 @@ Partial Public Class MainWindow
         If clsCommon.PLAY_START_FULL_SCREEN Then commentPlayer.fullScreen()
 
         ' コメントファイルが無い(or 設定で常に)ときはサイトから取得する
-        If movieFile IsNot Nothing AndAlso Not clsCommon.OFFLINE_MODE AndAlso
+        If movieFile IsNot Nothing AndAlso
             (commentFiles.Count = 0 OrElse Not clsCommon.bCommentFileExistsNoAutoGet) Then
-            saveMessageCnt = -1
-            loadingMessage = "loading..."
-            clsCommon.newCommentCnt = 0
-            Dim th As New System.Threading.Thread(Sub() commentPlayer.getNicoHimaComment())
-            th.IsBackground = True
-            th.SetApartmentState(System.Threading.ApartmentState.STA)
-            th.Start()
-            clsCommon.getCommentThreadList.Add(th)
+            commentPlayer.startCommentThread(Sub(o) commentPlayer.getNicoHimaComment(), Nothing)
         End If
         If frmPlayList.isInstance Then frmPlayList.Instance.bDrawPlayingFileList = True
     End Sub

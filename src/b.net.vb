@@ -12,7 +12,7 @@ Partial Public Class b
     ''' <summary>
     ''' Starts a background download thread that getCommentThreadList keeps.
     ''' </summary>
-    Private Function startCommentThread(ByVal start As ParameterizedThreadStart, ByVal arg As Object) As Boolean
+    Public Function startCommentThread(ByVal start As ParameterizedThreadStart, ByVal arg As Object) As Boolean
         If clsCommon.OFFLINE_MODE OrElse mainWindow.saveMessageCnt < 0 Then Return False
         mainWindow.saveMessageCnt = -1
         mainWindow.loadingMessage = "loading..."
