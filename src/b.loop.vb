@@ -762,7 +762,7 @@ Partial Public Class b
             drawLabel(dc, createPlayListMessage, 10, topMargin + 30, 14, Brushes.White)
         End If
 
-        ' 読み込み中 (saveMessageCnt -1) と、その後 12 ticks (3 秒) の間。
+        ' The load status: while loading (saveMessageCnt -1) and for 12 ticks (3 s) after.
         If mainWindow.loadingMessage IsNot Nothing AndAlso mainWindow.saveMessageCnt < 12 Then
             drawLabel(dc, mainWindow.loadingMessage, 10, topMargin + 50, 14, Brushes.White)
         End If
