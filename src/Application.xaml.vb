@@ -65,20 +65,24 @@ Friend Class Application
             ' The mutex is named, so it is shared by every running copy. Loading settings is
             ' serialized across copies while another copy holds it.
             Dim semaphore As System.Threading.Mutex = Nothing
+            Dim semaphoreOwned As Boolean = False
             Try
                 semaphore = New System.Threading.Mutex(False, "commeon ixtara")
                 '指定した時間が経過するか、シグナルを受信するまで待つ
-                semaphore.WaitOne(10000)
+                semaphoreOwned = semaphore.WaitOne(10000)
                 ' Settings are loaded before any shared value below is read. Every later
                 ' assignment copies from clsConfig.
                 clsConfig.load()
 
+            Catch ex As System.Threading.AbandonedMutexException
+                semaphoreOwned = True
+                MsgBox(ex.Message)
             Catch ex As System.Exception
                 ' A failure here is only shown to the user. Startup continues with whatever values
                 ' clsConfig holds.
                 MsgBox(ex.Message)
             Finally
-                If semaphore IsNot Nothing Then
+                If semaphore IsNot Nothing AndAlso semaphoreOwned Then
                     'セマフォを解放する
                     semaphore.ReleaseMutex()
                 End If
