@@ -474,19 +474,18 @@ Partial Public Class b
         End If
         If bStopDown = True Then
             btnStop.ReleaseMouseCapture()
-            If mainWindow Is Nothing OrElse (clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing AndAlso mainWindow.ms Is Nothing) Then
-                Exit Sub
+            If Not (mainWindow Is Nothing OrElse (clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing AndAlso mainWindow.ms Is Nothing)) Then
+                Try
+                    ' Playing or paused stops playback. Any other state clears instead. Exceptions
+                    ' from either are ignored.
+                    If bPlaying = PLAY_STAT.PLAYING Or bPlaying = PLAY_STAT.PAUSE Then
+                        playStop()
+                    Else
+                        playStopClear()
+                    End If
+                Catch ex As Exception
+                End Try
             End If
-            Try
-                ' Playing or paused stops playback. Any other state clears instead. Exceptions
-                ' from either are ignored.
-                If bPlaying = PLAY_STAT.PLAYING Or bPlaying = PLAY_STAT.PAUSE Then
-                    playStop()
-                Else
-                    playStopClear()
-                End If
-            Catch ex As Exception
-            End Try
             bStopDown = False
         End If
         If bPrevDown = True Then
