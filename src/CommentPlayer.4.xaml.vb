@@ -233,6 +233,7 @@ Partial Public Class b
                         While ppEnum.Next(1, pps, fetched) = 0
                             Dim fi As New FilterInfo()
                             If pps(0).QueryFilterInfo(fi) = 0 Then
+                                If fi.pGraph IsNot Nothing Then ReleaseComObject(fi.pGraph)
                                 Try
                                     ' Filters without stream selection fail this cast; the Catch
                                     ' below skips them and enumeration continues.
@@ -278,13 +279,16 @@ Partial Public Class b
                                                     appitem.IsChecked = True
                                                 End If
                                                 appitem.Header = pszName
-                                                ' The tag holds only stream index and group, with no
-                                                ' filter identity. trackSelect enables the matching
-                                                ' pair on every filter that reports it.
-                                                appitem.Tag = _i & ":" & pdwSelectGroup
+                                                ' The tag holds the filter's name (unique in a graph),
+                                                ' stream index and group. trackSelect enables the
+                                                ' stream only on the filter of that name.
+                                                appitem.Tag = fi.achName & ":" & _i & ":" & pdwSelectGroup
                                                 AddHandler appitem.Click, AddressOf trackSelect
                                                 trackSelectMenu.Items.Add(appitem)
                                             End If
+                                            If pmt IsNot Nothing Then DsUtils.FreeAMMediaType(pmt)
+                                            If ppObject IsNot Nothing Then ReleaseComObject(ppObject)
+                                            If ppUnk IsNot Nothing Then ReleaseComObject(ppUnk)
                                         Next
                                     End If
                                 Catch ex As Exception
@@ -333,6 +337,7 @@ Partial Public Class b
                     While ppEnum.Next(1, pps, fetched) = 0
                         Dim fi As New FilterInfo()
                         If pps(0).QueryFilterInfo(fi) = 0 Then
+                            If fi.pGraph IsNot Nothing Then ReleaseComObject(fi.pGraph)
                             Try
                                 Dim ppStreamSelect As DirectShowLib.IAMStreamSelect = pps(0)
 
@@ -353,7 +358,7 @@ Partial Public Class b
                                         ppUnk = Nothing
                                         ppObject = Nothing
                                         If ppStreamSelect.Info(_i, pmt, pdwFlags, pdwGroups, pdwSelectGroup, pszName, ppObject, ppUnk) = 0 Then
-                                            clsCommon.playingMovieInfo.trackInfoTag.Add(_i & ":" & pdwSelectGroup)
+                                            clsCommon.playingMovieInfo.trackInfoTag.Add(fi.achName & ":" & _i & ":" & pdwSelectGroup)
                                             If lastVerticalPos = -1 Then lastVerticalPos = pdwSelectGroup
                                             If lastVerticalPos <> pdwSelectGroup Then
                                                 lastVerticalPos = pdwSelectGroup
@@ -366,6 +371,9 @@ Partial Public Class b
                                             End If
                                             trackInfoStr &= pszName & vbNewLine
                                         End If
+                                        If pmt IsNot Nothing Then DsUtils.FreeAMMediaType(pmt)
+                                        If ppObject IsNot Nothing Then ReleaseComObject(ppObject)
+                                        If ppUnk IsNot Nothing Then ReleaseComObject(ppUnk)
                                     Next
                                 End If
                             Catch ex As Exception
@@ -439,6 +447,7 @@ Partial Public Class b
                     While ppEnum.Next(1, pps, fetched) = 0
                         Dim fi As New FilterInfo()
                         If pps(0).QueryFilterInfo(fi) = 0 Then
+                            If fi.pGraph IsNot Nothing Then ReleaseComObject(fi.pGraph)
                             Try
                                 Dim ppStreamSelect As DirectShowLib.IAMStreamSelect = pps(0)
 
@@ -460,12 +469,15 @@ Partial Public Class b
                                         ppObject = Nothing
                                         If ppStreamSelect.Info(_i, pmt, pdwFlags, pdwGroups, pdwSelectGroup, pszName, ppObject, ppUnk) = 0 Then
 
-                                            If appitem.Tag = _i & ":" & pdwSelectGroup Then
+                                            If appitem.Tag = fi.achName & ":" & _i & ":" & pdwSelectGroup Then
                                                 ' The Enable flag turns this stream on and the
                                                 ' others in its group off.
                                                 ppStreamSelect.Enable(_i, DirectShowLib.AMStreamSelectEnableFlags.Enable)
                                             End If
                                         End If
+                                        If pmt IsNot Nothing Then DsUtils.FreeAMMediaType(pmt)
+                                        If ppObject IsNot Nothing Then ReleaseComObject(ppObject)
+                                        If ppUnk IsNot Nothing Then ReleaseComObject(ppUnk)
                                     Next
                                 End If
                             Catch ex As Exception

@@ -75,6 +75,8 @@ Namespace DirectShowLib
 
     Public Structure FilterInfo
         Public achName As String
+        ''' <summary>The graph the filter is in (the real one is IFilterGraph, which IGraphBuilder extends).</summary>
+        Public pGraph As IGraphBuilder
     End Structure
 
     Public Class AMMediaType
