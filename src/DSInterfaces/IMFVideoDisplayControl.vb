@@ -13,28 +13,28 @@ Public Interface IMFVideoDisplayControl
     ''' <summary>
     ''' System.Drawing.Size holds two 32-bit integers, matching the native SIZE layout.
     ''' </summary>
-    Function GetNativeVideoSize(<Out> ByRef pszVideo As System.Drawing.Size, <Out> ByRef pszARVideo As System.Drawing.Size) As Integer
-    Function GetIdealVideoSize(<Out> ByRef pszMin As System.Drawing.Size, <Out> ByRef pszMax As System.Drawing.Size) As Integer
-    Function SetVideoPosition(<[In]> pnrcSource As DsRect, <[In]> prcDest As DsRect) As Integer
-    Function GetVideoPosition(<Out> pnrcSource As DsRect, <Out> prcDest As DsRect) As Integer
-    Function SetAspectRatioMode(<[In]> AspectRatioMode As Integer) As Integer
-    Function GetAspectRatioMode(<Out> ByRef lpAspectRatioMode As Integer) As Integer
-    Function SetVideoWindow(<[In]> hwnd As IntPtr) As Integer
-    Function GetVideoWindow(<Out> ByRef hwnd As IntPtr) As Integer
-    Function RepaintVideo() As Integer
+    <PreserveSig()> Function GetNativeVideoSize(<Out> ByRef pszVideo As System.Drawing.Size, <Out> ByRef pszARVideo As System.Drawing.Size) As Integer
+    <PreserveSig()> Function GetIdealVideoSize(<Out> ByRef pszMin As System.Drawing.Size, <Out> ByRef pszMax As System.Drawing.Size) As Integer
+    <PreserveSig()> Function SetVideoPosition(<[In]> pnrcSource As DsRect, <[In]> prcDest As DsRect) As Integer
+    <PreserveSig()> Function GetVideoPosition(<Out> pnrcSource As DsRect, <Out> prcDest As DsRect) As Integer
+    <PreserveSig()> Function SetAspectRatioMode(<[In]> AspectRatioMode As Integer) As Integer
+    <PreserveSig()> Function GetAspectRatioMode(<Out> ByRef lpAspectRatioMode As Integer) As Integer
+    <PreserveSig()> Function SetVideoWindow(<[In]> hwnd As IntPtr) As Integer
+    <PreserveSig()> Function GetVideoWindow(<Out> ByRef hwnd As IntPtr) As Integer
+    <PreserveSig()> Function RepaintVideo() As Integer
     ''' <summary>
     ''' pDib receives memory allocated by the callee, which the caller frees with CoTaskMemFree.
     ''' </summary>
-    Function GetCurrentImage(<[In]> pBih As IntPtr, <Out> ByRef pDib As IntPtr, <Out> ByRef pcbDib As UInteger, <[In], Out> ByRef pTimeStamp As ULong) As Integer
-    Function SetBorderColor(<[In]> Clr As Integer) As Integer
-    Function GetBorderColor(<Out> ByRef lpClr As Integer) As Integer
-    Function SetRenderingPrefs(<[In]> dwRenderFlags As Integer) As Integer
-    Function GetRenderingPrefs(<Out> ByRef pdwRenderFlags As Integer) As Integer
+    <PreserveSig()> Function GetCurrentImage(<[In]> pBih As IntPtr, <Out> ByRef pDib As IntPtr, <Out> ByRef pcbDib As UInteger, <[In], Out> ByRef pTimeStamp As ULong) As Integer
+    <PreserveSig()> Function SetBorderColor(<[In]> Clr As Integer) As Integer
+    <PreserveSig()> Function GetBorderColor(<Out> ByRef lpClr As Integer) As Integer
+    <PreserveSig()> Function SetRenderingPrefs(<[In]> dwRenderFlags As Integer) As Integer
+    <PreserveSig()> Function GetRenderingPrefs(<Out> ByRef pdwRenderFlags As Integer) As Integer
     ''' <summary>
     ''' Marshalled as a 4-byte Win32 BOOL.
     ''' </summary>
-    Function SetFullscreen(<[In], MarshalAs(UnmanagedType.Bool)> fFullscreen As Boolean) As Integer
-    Function GetFullscreen(<Out, MarshalAs(UnmanagedType.Bool)> ByRef pfFullscreen As Boolean) As Integer
+    <PreserveSig()> Function SetFullscreen(<[In], MarshalAs(UnmanagedType.Bool)> fFullscreen As Boolean) As Integer
+    <PreserveSig()> Function GetFullscreen(<Out, MarshalAs(UnmanagedType.Bool)> ByRef pfFullscreen As Boolean) As Integer
 End Interface
 
 ''' <summary>
