@@ -276,7 +276,7 @@ Partial Public Class b
                 End If
                 ' Measured again at the width-clamped size. A shita comment taller than the window
                 ' is switched to ue.
-                If comment.isShita AndAlso (comment.rows > 60) Then
+                If comment.isShita Then
                     Dim frm3 As New System.Windows.Media.FormattedText(Replace(comment.comment, "  ", "　"), CultureInfo.CurrentCulture, System.Windows.FlowDirection.LeftToRight, New Typeface(New System.Windows.Media.FontFamily(getDrawFont(comment)), FontStyles.Normal, FontWeights.Normal, FontStretches.Normal), FontSize, System.Windows.Media.Brushes.White, VisualTreeHelper.GetDpi(Me).PixelsPerDip)
                     If comment.windowHeight < frm3.Height Then
                         comment.isUe = True
