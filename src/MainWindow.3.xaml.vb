@@ -521,14 +521,16 @@ Partial Public Class b
                                 End If
                             End While
 
-                            If (System.IO.File.Exists(folderSub & "\" & comment.userId & ".png") = False) Then
-                                Using fs As New IO.FileStream(folderSub & "\" & comment.userId & ".png", FileMode.Create)
-                                    Dim encoder As New System.Windows.Media.Imaging.PngBitmapEncoder()
+                            SyncLock (syncJpengPngSave)
+                                If (System.IO.File.Exists(folderSub & "\" & comment.userId & ".png") = False) Then
+                                    Using fs As New IO.FileStream(folderSub & "\" & comment.userId & ".png", FileMode.Create)
+                                        Dim encoder As New System.Windows.Media.Imaging.PngBitmapEncoder()
 
-                                    encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bmpUserIcon))
-                                    encoder.Save(fs)
-                                End Using
-                            End If
+                                        encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bmpUserIcon))
+                                        encoder.Save(fs)
+                                    End Using
+                                End If
+                            End SyncLock
                         Catch ex As Exception
                             heightOffset3 = 0
                             bmpUserIcon = Nothing
