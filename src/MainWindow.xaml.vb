@@ -257,14 +257,18 @@ Partial Public Class b
                 If himaInfo.thumbInfoXml.Length = 0 Then
 
                     'ネットの情報取得
-                    Dim res As System.Net.WebResponse = System.Net.HttpWebRequest.Create("http://himado.in/?id=" + himaInfo.id + "&mode=movie").GetResponse()
-                    Dim ns_his As IO.Stream = res.GetResponseStream() 'レスポンス
-                    Dim sr_his As IO.StreamReader = New IO.StreamReader(ns_his, System.Text.Encoding.UTF8)
-                    Dim html As String = sr_his.ReadToEnd() 'htmlの読み込み
-                    sr_his.Close()
-                    sr_his.Dispose()
-                    ns_his.Close()
-                    ns_his.Dispose()
+                    Dim html As String
+                    Using res As System.Net.WebResponse = System.Net.HttpWebRequest.Create("http://himado.in/?id=" + himaInfo.id + "&mode=movie").GetResponse()
+                        Using ns_his As IO.Stream = res.GetResponseStream() 'レスポンス
+                            Using sr_his As IO.StreamReader = New IO.StreamReader(ns_his, System.Text.Encoding.UTF8)
+                                html = sr_his.ReadToEnd() 'htmlの読み込み
+                                sr_his.Close()
+                                sr_his.Dispose()
+                                ns_his.Close()
+                                ns_his.Dispose()
+                            End Using
+                        End Using
+                    End Using
 
                     ' Every & is escaped so the HTML can be parsed as XML. An "&amp;" in the page
                     ' becomes "&amp;amp;", the parser turns it back into "&amp;", and the Replace
