@@ -78,6 +78,7 @@ Partial Public Class b
                 Next
             End If
 
+            Dim firstNewIndex As Integer = clsCommon.commentList.Count
             Dim nodeChatList As XmlNodeList = startNode.ParentNode.ChildNodes
             For Each chat As XmlElement In nodeChatList
                 'for COMMENT EVENT dowmload
@@ -102,10 +103,11 @@ Partial Public Class b
 
             If bYoutubeComment = True Then
                 Try
-                    ' This pass covers the whole comment list, including comments loaded earlier,
-                    ' and skips gift entries.
+                    ' This pass covers only the comments added by this load, not those loaded
+                    ' earlier, and skips gift entries.
+                    Dim idx As Integer = 0
                     For Each c In clsCommon.commentList
-                        If Not c.isGiftRecv Then
+                        If idx >= firstNewIndex AndAlso Not c.isGiftRecv Then
                             Dim withoutHtml As String
                             ' Line breaks become spaces before the tags are stripped, so the lines
                             ' do not run together.
@@ -118,6 +120,7 @@ Partial Public Class b
                             c.rawComment = withoutHtml
                             c.comment = withoutHtml
                         End If
+                        idx += 1
                     Next
                 Catch ex As Exception
 
@@ -125,11 +128,13 @@ Partial Public Class b
                 ' Entities are decoded only after the tags are stripped, so decoded text such as
                 ' &lt;b&gt; is kept rather than removed as a tag.
                 Try
+                    Dim idx As Integer = 0
                     For Each c In clsCommon.commentList
-                        If Not c.isGiftRecv Then
+                        If idx >= firstNewIndex AndAlso Not c.isGiftRecv Then
                             c.rawComment = System.Net.WebUtility.HtmlDecode(c.rawComment)
                             c.comment = System.Net.WebUtility.HtmlDecode(c.comment)
                         End If
+                        idx += 1
                     Next
                 Catch ex As Exception
 
@@ -233,16 +238,17 @@ Partial Public Class b
             req.UserAgent = clsCommon.getYoutubeUserAgent()
             req.CookieContainer = clsCommon.getYoutubeSessionCookieContainer()
 
-            Dim res As Net.HttpWebResponse = req.GetResponse
-            Dim st As IO.Stream = res.GetResponseStream
+            Dim content As String
+            Using res As Net.HttpWebResponse = req.GetResponse
+                Dim st As IO.Stream = res.GetResponseStream
 
 
-            Dim sr As New StreamReader(st, Encoding.UTF8)
-            Dim content As String = sr.ReadToEnd()
-            sr.Close()
+                Dim sr As New StreamReader(st, Encoding.UTF8)
+                content = sr.ReadToEnd()
+                sr.Close()
 
-            st.Close()
-            res.Close()
+                st.Close()
+            End Using
 
             Dim jsonstring As String = Nothing
             ' Each line is searched on its own, so the ytInitialData assignment must sit on a
@@ -251,8 +257,9 @@ Partial Public Class b
             For Each line In lines
                 If line.Contains("var ytInitialData = ") Then
 
-                    Dim istart As Integer = line.IndexOf("var ytInitialData = ")
-                    Dim j As String = Net.WebUtility.HtmlDecode(line).Substring(istart + "var ytInitialData = ".Length)
+                    Dim j As String = Net.WebUtility.HtmlDecode(line)
+                    Dim istart As Integer = j.IndexOf("var ytInitialData = ")
+                    j = j.Substring(istart + "var ytInitialData = ".Length)
 
                     ' The JSON ends at the first "};"; the +1 keeps the closing brace.
                     Dim iend As Integer = j.IndexOf("};") + 1
@@ -261,7 +268,8 @@ Partial Public Class b
                     Exit For
 
                 ElseIf line.Contains("window[""ytInitialData""]") Then
-                    Dim j As String = Net.WebUtility.HtmlDecode(line).Substring(line.IndexOf("{")).Trim
+                    Dim j As String = Net.WebUtility.HtmlDecode(line)
+                    j = j.Substring(j.IndexOf("{")).Trim
                     ' The last character, the statement's semicolon, is dropped.
                     jsonstring = j.Substring(0, j.Length - 1)
                     Exit For
