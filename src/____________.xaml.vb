@@ -123,7 +123,7 @@ Partial Public Class b
                 Else
                     ' In comment-only playback, seekBarValue is in seconds. For example, 60 s with
                     ' a 5 s skip gives 55,000 ms.
-                    clsCommon.currentPositionMilliseconds = CType((seekBarValue - clsCommon.WHEEL_SKIP_PREV) * 1000, Long)
+                    clsCommon.currentPositionMilliseconds = CType(Math.Max(0.0, seekBarValue - clsCommon.WHEEL_SKIP_PREV) * 1000, Long)
                 End If
                 ' Restart zeroes the stopwatch and keeps it running. Reset zeroes it and leaves it
                 ' stopped.
@@ -353,12 +353,15 @@ Partial Public Class b
                     ' In streaming mode, the clipboard text is passed on unchecked as a single
                     ' entry. The main window picks it up through the flags set below.
                     Dim text As String = Windows.Clipboard.GetDataObject.GetData(DataFormats.Text)
+                    If text Is Nothing Then Return
                     clsCommon.bookmarkHistoryAdd(mainWindow)
                     Dim movieFiles = New List(Of String)
                     movieFiles.Add(text)
                     If bCommentFileOnly = False Then
-                        clsCommon.seqPlayFlg = False
-                        clsCommon.seqPlayList.Clear()
+                        SyncLock clsCommon.syncPlayNext
+                            clsCommon.seqPlayFlg = False
+                            clsCommon.seqPlayList.Clear()
+                        End SyncLock
 
                         If frmPlayList.isInstance Then
                             frmPlayList.Instance.bDrawPlayingFileList = True
@@ -388,8 +391,10 @@ Partial Public Class b
                             ' Unless only comment files are being opened, pasting replaces the
                             ' active playlist.
                             If bCommentFileOnly = False Then
-                                clsCommon.seqPlayFlg = False
-                                clsCommon.seqPlayList.Clear()
+                                SyncLock clsCommon.syncPlayNext
+                                    clsCommon.seqPlayFlg = False
+                                    clsCommon.seqPlayList.Clear()
+                                End SyncLock
 
                                 If frmPlayList.isInstance Then
                                     frmPlayList.Instance.bDrawPlayingFileList = True
@@ -411,8 +416,10 @@ Partial Public Class b
                             End If
                         Next
                         If bCommentFileOnly = False Then
-                            clsCommon.seqPlayFlg = False
-                            clsCommon.seqPlayList.Clear()
+                            SyncLock clsCommon.syncPlayNext
+                                clsCommon.seqPlayFlg = False
+                                clsCommon.seqPlayList.Clear()
+                            End SyncLock
 
                             If frmPlayList.isInstance Then
                                 frmPlayList.Instance.bDrawPlayingFileList = True
@@ -435,8 +442,10 @@ Partial Public Class b
     ''' position goes back to the top.
     ''' </summary>
     Public Sub removePlayListInFolder()
-        clsCommon.seqPlayFlg = False
-        clsCommon.seqPlayList.Clear()
+        SyncLock clsCommon.syncPlayNext
+            clsCommon.seqPlayFlg = False
+            clsCommon.seqPlayList.Clear()
+        End SyncLock
 
         If frmPlayList.isInstance Then
             frmPlayList.Instance.bDrawPlayingFileList = True
