@@ -526,15 +526,16 @@ Partial Public Class b
                     End If
                 Next
 
-                comment.comment = vote.question & vbCrLf
+                Dim strResult As String = vote.question & vbCrLf
 
                 Dim num As Integer = 0
                 For Each strSelect As String In vote.selection
                     num += 1
                     Dim strNum As String = num & ". " & strSelect
                     Dim strPerCent As String = (CDbl(vote.answerPercent(num - 1)) * 100).ToString("##0.0") & "%"
-                    comment.comment &= strNum & " (" & strPerCent & ")" & vbCrLf
+                    strResult &= strNum & " (" & strPerCent & ")" & vbCrLf
                 Next
+                comment.comment = strResult
                 comment.isVoteStart = True
             Catch ex As Exception
             End Try
