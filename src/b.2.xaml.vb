@@ -61,16 +61,17 @@ Partial Public Class b
                 If clsCommon.youtubeInfo.thumbInfoJson.Length = 0 Then
 
                     Dim req As HttpWebRequest = WebRequest.Create("https://www.googleapis.com/youtube/v3/videos?id=" + clsCommon.youtubeInfo.id + "&key=" + clsCommon.YOUTUBE_API_KEY + "&part=snippet,contentDetails,statistics,status")
-                    Dim res As HttpWebResponse = req.GetResponse()
+                    Using res As HttpWebResponse = req.GetResponse()
 
-                    Dim s As Stream = res.GetResponseStream()
-                    Dim sr As New StreamReader(s, System.Text.Encoding.UTF8)
-                    Dim json As String = sr.ReadToEnd()
-                    sr.Close()
-                    s.Close()
-                    res.Close()
+                        Dim s As Stream = res.GetResponseStream()
+                        Dim sr As New StreamReader(s, System.Text.Encoding.UTF8)
+                        Dim json As String = sr.ReadToEnd()
+                        sr.Close()
+                        s.Close()
+                        res.Close()
 
-                    clsCommon.youtubeInfo.thumbInfoJson = json
+                        clsCommon.youtubeInfo.thumbInfoJson = json
+                    End Using
                 End If
 
                 Dim linkList As New List(Of String)
@@ -110,7 +111,7 @@ Partial Public Class b
                         clsCommon.youtubeInfo.viewCounter = "公開日:" + DateTime.Parse(item.snippet.publishedAt)
                     End If
                     If (item.statistics.viewCount IsNot Nothing) Then
-                        clsCommon.youtubeInfo.viewCounter += " 視聴回数:" + Integer.Parse(item.statistics.viewCount).ToString("#,0")
+                        clsCommon.youtubeInfo.viewCounter += " 視聴回数:" + Long.Parse(item.statistics.viewCount).ToString("#,0")
                     End If
                     If (item.statistics.likeCount IsNot Nothing) Then
                         clsCommon.youtubeInfo.viewCounter += " グッド:" + Integer.Parse(item.statistics.likeCount).ToString("#,0")
@@ -134,28 +135,30 @@ Partial Public Class b
                 If clsCommon.youtubeInfo.caption = True Then
 
                     Dim req As HttpWebRequest = WebRequest.Create("http://video.google.com/timedtext?type=list&v=" + clsCommon.youtubeInfo.id)
-                    Dim res As HttpWebResponse = req.GetResponse()
+                    Using res As HttpWebResponse = req.GetResponse()
 
-                    Dim s As Stream = res.GetResponseStream()
-                    Dim sr As New StreamReader(s, System.Text.Encoding.UTF8)
-                    Dim xml As String = sr.ReadToEnd()
-                    sr.Close()
-                    s.Close()
-                    res.Close()
+                        Dim s As Stream = res.GetResponseStream()
+                        Dim sr As New StreamReader(s, System.Text.Encoding.UTF8)
+                        Dim xml As String = sr.ReadToEnd()
+                        sr.Close()
+                        s.Close()
+                        res.Close()
 
-                    Dim xmlDoc As New System.Xml.XmlDocument
-                    xmlDoc.LoadXml(xml)
-                    If xmlDoc.DocumentElement.Name = "transcript_list" Then
-                        For Each xmlNode As System.Xml.XmlElement In xmlDoc.DocumentElement.ChildNodes
-                            Dim caption As New clsYoutubeCaption
-                            caption.id = xmlNode.GetAttribute("id")
-                            caption.lang_code = xmlNode.GetAttribute("lang_code")
-                            caption.name = xmlNode.GetAttribute("name")
-                            caption.lang_original = xmlNode.GetAttribute("lang_original")
+                        Dim xmlDoc As New System.Xml.XmlDocument
+                        xmlDoc.LoadXml(xml)
+                        If xmlDoc.DocumentElement.Name = "transcript_list" Then
+                            clsCommon.youtubeInfo.captionList.Clear()
+                            For Each xmlNode As System.Xml.XmlElement In xmlDoc.DocumentElement.ChildNodes
+                                Dim caption As New clsYoutubeCaption
+                                caption.id = xmlNode.GetAttribute("id")
+                                caption.lang_code = xmlNode.GetAttribute("lang_code")
+                                caption.name = xmlNode.GetAttribute("name")
+                                caption.lang_original = xmlNode.GetAttribute("lang_original")
 
-                            clsCommon.youtubeInfo.captionList.Add(caption)
-                        Next
-                    End If
+                                clsCommon.youtubeInfo.captionList.Add(caption)
+                            Next
+                        End If
+                    End Using
 
                 End If
 
@@ -172,48 +175,49 @@ Partial Public Class b
 
 
                         Dim req As HttpWebRequest = WebRequest.Create("https://www.googleapis.com/youtube/v3/channels?id=" + clsCommon.youtubeInfo.channelId + "&key=" + clsCommon.YOUTUBE_API_KEY + "&part=snippet,statistics")
-                        Dim res As HttpWebResponse = req.GetResponse()
+                        Using res As HttpWebResponse = req.GetResponse()
 
-                        Dim s As Stream = res.GetResponseStream()
-                        Dim sr As New StreamReader(s, System.Text.Encoding.UTF8)
-                        Dim json As String = sr.ReadToEnd()
-                        sr.Close()
-                        s.Close()
-                        res.Close()
+                            Dim s As Stream = res.GetResponseStream()
+                            Dim sr As New StreamReader(s, System.Text.Encoding.UTF8)
+                            Dim json As String = sr.ReadToEnd()
+                            sr.Close()
+                            s.Close()
+                            res.Close()
 
-                        Dim ms2 As New System.IO.MemoryStream
-                        Dim sw2 As New System.IO.StreamWriter(ms2)
-                        sw2.Write(json)
-                        sw2.Flush()
-                        ms2.Position = 0
+                            Dim ms2 As New System.IO.MemoryStream
+                            Dim sw2 As New System.IO.StreamWriter(ms2)
+                            sw2.Write(json)
+                            sw2.Flush()
+                            ms2.Position = 0
 
-                        Dim serializer2 As New DataContractJsonSerializer(GetType(YoutubeChannelJson.channels))
-                        Dim dataContract2 As YoutubeChannelJson.channels = serializer2.ReadObject(ms2)
-                        sw2.Close()
-                        ms2.Close()
+                            Dim serializer2 As New DataContractJsonSerializer(GetType(YoutubeChannelJson.channels))
+                            Dim dataContract2 As YoutubeChannelJson.channels = serializer2.ReadObject(ms2)
+                            sw2.Close()
+                            ms2.Close()
 
-                        For Each item2 In dataContract2.items
-                            clsCommon.youtubeInfo.channelIconUrl = item2.snippet.thumbnails.default.url
-                            If (item2.snippet.thumbnails.medium IsNot Nothing) Then
-                                clsCommon.youtubeInfo.channelIconUrl = item2.snippet.thumbnails.medium.url
-                            End If
-                            If (item2.snippet.thumbnails.high IsNot Nothing) Then
-                                clsCommon.youtubeInfo.channelIconUrl = item2.snippet.thumbnails.high.url
-                            End If
-                            clsCommon.youtubeInfo.statistics = ""
-                            ' The subscriber count is shown only when the channel does not hide
-                            ' it.
-                            If item2.statistics.hiddenSubscriberCount = False AndAlso item2.statistics.subscriberCount IsNot Nothing Then
-                                clsCommon.youtubeInfo.statistics += "チャンネル登録者: " + Long.Parse(item2.statistics.subscriberCount).ToString("#,0") + "人" + vbCrLf
-                            End If
-                            If item2.statistics.viewCount IsNot Nothing Then
-                                clsCommon.youtubeInfo.statistics += "視聴回数: " + Long.Parse(item2.statistics.viewCount).ToString("#,0") + "回" + vbCrLf
-                            End If
-                            If item2.snippet.publishedAt IsNot Nothing Then
-                                clsCommon.youtubeInfo.statistics += "登録日: " + DateTime.Parse(item2.snippet.publishedAt) + vbCrLf
-                            End If
-                            Exit For
-                        Next
+                            For Each item2 In dataContract2.items
+                                clsCommon.youtubeInfo.channelIconUrl = item2.snippet.thumbnails.default.url
+                                If (item2.snippet.thumbnails.medium IsNot Nothing) Then
+                                    clsCommon.youtubeInfo.channelIconUrl = item2.snippet.thumbnails.medium.url
+                                End If
+                                If (item2.snippet.thumbnails.high IsNot Nothing) Then
+                                    clsCommon.youtubeInfo.channelIconUrl = item2.snippet.thumbnails.high.url
+                                End If
+                                clsCommon.youtubeInfo.statistics = ""
+                                ' The subscriber count is shown only when the channel does not hide
+                                ' it.
+                                If item2.statistics.hiddenSubscriberCount = False AndAlso item2.statistics.subscriberCount IsNot Nothing Then
+                                    clsCommon.youtubeInfo.statistics += "チャンネル登録者: " + Long.Parse(item2.statistics.subscriberCount).ToString("#,0") + "人" + vbCrLf
+                                End If
+                                If item2.statistics.viewCount IsNot Nothing Then
+                                    clsCommon.youtubeInfo.statistics += "視聴回数: " + Long.Parse(item2.statistics.viewCount).ToString("#,0") + "回" + vbCrLf
+                                End If
+                                If item2.snippet.publishedAt IsNot Nothing Then
+                                    clsCommon.youtubeInfo.statistics += "登録日: " + DateTime.Parse(item2.snippet.publishedAt) + vbCrLf
+                                End If
+                                Exit For
+                            Next
+                        End Using
 
                     End If
 
@@ -515,8 +519,9 @@ Partial Public Class b
 
                 Dim svgDocument = Svg.SvgDocument.Open(openSvgFilePath)
                 svgDocument.ShapeRendering = Svg.SvgShapeRendering.Auto
-                Dim bitmap = svgDocument.Draw(64, 64)
-                bitmap.Save(openPngFilePath)
+                Using bitmap = svgDocument.Draw(64, 64)
+                    bitmap.Save(openPngFilePath)
+                End Using
             Else
                 Dim openFilePath As String = dirPath + "\" + runs.emojiId.Replace("/", "_") + ".png"
                 If Not isPathInsideFolder(dirPath, openFilePath) Then
