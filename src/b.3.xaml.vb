@@ -365,50 +365,51 @@ Partial Public Class b
 
             xml.LoadXml(noteHeader)
 
-            Dim strRead As StreamReader = New StreamReader(filePath, System.Text.Encoding.GetEncoding("utf-8"))
-            'ファイル終端まで繰り返し
-            While strRead.Peek() > -1
-                Dim strLine As String = strRead.ReadLine
-                ' A non-zero length converts to True, so only empty lines are skipped.
-                If (strLine.Length) Then
-                    If strLine.Contains("content") AndAlso strLine.Contains("vpos") Then
-                        Dim jsCommentOfficial As New DataContractJsonSerializer(GetType(clsNiiCommentJson))
-                        Dim commentOfficialXml As clsNiiCommentJson
-                        Using ms = New MemoryStream(Encoding.UTF8.GetBytes(strLine), False)
-                            commentOfficialXml = CType(jsCommentOfficial.ReadObject(ms), clsNiiCommentJson)
-                        End Using
+            Using strRead As StreamReader = New StreamReader(filePath, System.Text.Encoding.GetEncoding("utf-8"))
+                'ファイル終端まで繰り返し
+                While strRead.Peek() > -1
+                    Dim strLine As String = strRead.ReadLine
+                    ' A non-zero length converts to True, so only empty lines are skipped.
+                    If (strLine.Length) Then
+                        If strLine.Contains("content") AndAlso strLine.Contains("vpos") Then
+                            Dim jsCommentOfficial As New DataContractJsonSerializer(GetType(clsNiiCommentJson))
+                            Dim commentOfficialXml As clsNiiCommentJson
+                            Using ms = New MemoryStream(Encoding.UTF8.GetBytes(strLine), False)
+                                commentOfficialXml = CType(jsCommentOfficial.ReadObject(ms), clsNiiCommentJson)
+                            End Using
 
-                        Dim element As XmlElement = xml.CreateElement("chat")
-                        xml.DocumentElement.AppendChild(element)
+                            Dim element As XmlElement = xml.CreateElement("chat")
+                            xml.DocumentElement.AppendChild(element)
 
-                        '属性の設定
-                        element.SetAttribute("mail", commentOfficialXml.command)
-                        ' Written unchanged, with none of the millisecond scaling used for server
-                        ' replies.
-                        element.SetAttribute("vpos", commentOfficialXml.vpos)
-                        element.SetAttribute("date", clsCommon.getUnixTime(Date.Parse(commentOfficialXml.date)))
-                        ' The file gives no user, so each comment gets a fresh GUID and counts as
-                        ' a distinct user.
-                        element.SetAttribute("user_id", Guid.NewGuid().ToString())
-                        ' command is a single string here, so this is a substring test: any
-                        ' command text containing "184" marks the comment anonymous.
-                        If commentOfficialXml.command.Contains("184") Then
-                            element.SetAttribute("anonymity", "1")
-                        Else
-                            element.SetAttribute("anonymity", "0")
+                            '属性の設定
+                            element.SetAttribute("mail", commentOfficialXml.command)
+                            ' Written unchanged, with none of the millisecond scaling used for server
+                            ' replies.
+                            element.SetAttribute("vpos", commentOfficialXml.vpos)
+                            element.SetAttribute("date", clsCommon.getUnixTime(Date.Parse(commentOfficialXml.date)))
+                            ' The file gives no user, so each comment gets a fresh GUID and counts as
+                            ' a distinct user.
+                            element.SetAttribute("user_id", Guid.NewGuid().ToString())
+                            ' command is a single string here, so this is a substring test: any
+                            ' command text containing "184" marks the comment anonymous.
+                            If commentOfficialXml.command.Contains("184") Then
+                                element.SetAttribute("anonymity", "1")
+                            Else
+                                element.SetAttribute("anonymity", "0")
+                            End If
+
+                            If commentOfficialXml.owner = True Then
+                                element.SetAttribute("fork", "1")
+                            ElseIf commentOfficialXml.easy = True Then
+                                element.SetAttribute("fork", "2")
+                            End If
+                            Dim txt As XmlText = xml.CreateTextNode(commentOfficialXml.content)
+                            element.AppendChild(txt)
                         End If
-
-                        If commentOfficialXml.owner = True Then
-                            element.SetAttribute("fork", "1")
-                        ElseIf commentOfficialXml.easy = True Then
-                            element.SetAttribute("fork", "2")
-                        End If
-                        Dim txt As XmlText = xml.CreateTextNode(commentOfficialXml.content)
-                        element.AppendChild(txt)
                     End If
-                End If
-            End While
-            strRead.Close()
+                End While
+                strRead.Close()
+            End Using
 
             xmlText = xml.OuterXml
             Return True
