@@ -110,10 +110,9 @@ Partial Public Class b
 
                     End If
 
-                    ' isSponsor becomes True whenever a badge list is present, including a list
-                    ' that holds only moderator, owner or verified badges.
+                    ' isSponsor becomes True only when a badge carries a custom thumbnail, so a
+                    ' list that holds only moderator, owner or verified badges leaves it False.
                     If o.continuationContents.liveChatContinuation.actions(i).replayChatItemAction.actions(0).addChatItemAction.item.liveChatTextMessageRenderer.authorBadges IsNot Nothing Then
-                        commentData.isSponsor = True
                         For Each badge In o.continuationContents.liveChatContinuation.actions(i).replayChatItemAction.actions(0).addChatItemAction.item.liveChatTextMessageRenderer.authorBadges
 
                             If badge.liveChatAuthorBadgeRenderer IsNot Nothing Then
@@ -144,6 +143,7 @@ Partial Public Class b
                                 ' Each custom thumbnail overwrites badgeImaegUrl, so the last
                                 ' thumbnail of the last badge that has one is kept.
                                 If badge.liveChatAuthorBadgeRenderer.customThumbnail IsNot Nothing Then
+                                    commentData.isSponsor = True
                                     If badge.liveChatAuthorBadgeRenderer.customThumbnail.thumbnails IsNot Nothing Then
                                         For ni As Integer = 0 To badge.liveChatAuthorBadgeRenderer.customThumbnail.thumbnails.Count - 1
                                             commentData.badgeImaegUrl = badge.liveChatAuthorBadgeRenderer.customThumbnail.thumbnails(ni).url
@@ -293,7 +293,7 @@ Partial Public Class b
                         ' writes uppercase digits.
                         Dim superColor As Long = CLng(o.continuationContents.liveChatContinuation.actions(i).replayChatItemAction.actions(0).addChatItemAction.item.liveChatPaidMessageRenderer.bodyBackgroundColor)
                         superColor = superColor And &HFFFFFF
-                        commentData.mail = "#" + Hex(superColor)
+                        commentData.mail = "#" + Hex(superColor).PadLeft(6, "0"c)
                     End If
 
 
@@ -367,7 +367,7 @@ Partial Public Class b
                         ' paid-message background colour.
                         Dim superColor As Long = CLng(o.continuationContents.liveChatContinuation.actions(i).replayChatItemAction.actions(0).addChatItemAction.item.liveChatPaidStickerRenderer.backgroundColor)
                         superColor = superColor And &HFFFFFF
-                        commentData.mail = "#" + Hex(superColor)
+                        commentData.mail = "#" + Hex(superColor).PadLeft(6, "0"c)
                     End If
 
                 End If
@@ -533,10 +533,10 @@ Partial Public Class b
                             End If
 
                             If o.continuationContents.liveChatContinuation.actions(i).replayChatItemAction.actions(0).addChatItemAction.item.liveChatSponsorshipsGiftPurchaseAnnouncementRenderer.header.liveChatSponsorshipsHeaderRenderer.authorBadges IsNot Nothing Then
-                                commentData.isSponsor = True
                                 For Each badge In o.continuationContents.liveChatContinuation.actions(i).replayChatItemAction.actions(0).addChatItemAction.item.liveChatSponsorshipsGiftPurchaseAnnouncementRenderer.header.liveChatSponsorshipsHeaderRenderer.authorBadges
                                     If badge.liveChatAuthorBadgeRenderer IsNot Nothing Then
                                         If badge.liveChatAuthorBadgeRenderer.customThumbnail IsNot Nothing Then
+                                            commentData.isSponsor = True
                                             If badge.liveChatAuthorBadgeRenderer.customThumbnail.thumbnails IsNot Nothing Then
                                                 For ni As Integer = 0 To badge.liveChatAuthorBadgeRenderer.customThumbnail.thumbnails.Count - 1
                                                     commentData.badgeImaegUrl = badge.liveChatAuthorBadgeRenderer.customThumbnail.thumbnails(ni).url
