@@ -82,14 +82,17 @@ Public Class clsCommentDetailOwnerDraw
                             Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder
                             pngEncoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bitmapSource))
                             pngEncoder.Save(ms)
-                            Dim bmp = New System.Drawing.Bitmap(ms)
+                            Dim bmp As System.Drawing.Bitmap
+                            Using streamBmp = New System.Drawing.Bitmap(ms)
+                                bmp = New System.Drawing.Bitmap(streamBmp)
+                            End Using
 
                             Dim clsDto As New clsYoutubeEmojiImage
                             clsDto.isEmoji = False
                             clsDto.commentImageOwnerDraw = bmp
                             emojiImageOwnerDrawList.Add(clsDto)
 
-                            totalWidth += bmp.Width
+                            totalWidth = CInt(totalWidth + bmp.Width * (CDbl(maxHeight) / CDbl(bmp.Height)))
                         End Using
                     End If
                 Next
@@ -114,14 +117,17 @@ Public Class clsCommentDetailOwnerDraw
                             Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder
                             pngEncoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bitmapSource))
                             pngEncoder.Save(ms)
-                            Dim bmp = New System.Drawing.Bitmap(ms)
+                            Dim bmp As System.Drawing.Bitmap
+                            Using streamBmp = New System.Drawing.Bitmap(ms)
+                                bmp = New System.Drawing.Bitmap(streamBmp)
+                            End Using
 
                             Dim clsDto As New clsYoutubeEmojiImage
                             clsDto.isEmoji = False
                             clsDto.commentImageOwnerDraw = bmp
                             emojiImageOwnerDrawList.Add(clsDto)
 
-                            totalWidth += bmp.Width
+                            totalWidth = CInt(totalWidth + bmp.Width * (CDbl(maxHeight) / CDbl(bmp.Height)))
                         End Using
                     End If
 
@@ -178,6 +184,13 @@ Public Class clsCommentDetailOwnerDraw
                     Return result
 
                 Else
+                    For Each clsDto As clsYoutubeEmojiImage In emojiImageOwnerDrawList
+                        If clsDto.isEmoji Then
+                            clsDto.emojiImageOwnerDraw.Dispose()
+                        Else
+                            clsDto.commentImageOwnerDraw.Dispose()
+                        End If
+                    Next
 
                     ' The fallback draws the whole comment string as one text layout, so emoji
                     ' appear as characters instead of cached pictures.
@@ -200,7 +213,9 @@ Public Class clsCommentDetailOwnerDraw
                         Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder
                         pngEncoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bitmapSource))
                         pngEncoder.Save(ms)
-                        result = New System.Drawing.Bitmap(ms)
+                        Using streamBmp = New System.Drawing.Bitmap(ms)
+                            result = New System.Drawing.Bitmap(streamBmp)
+                        End Using
                     End Using
                     Return result
 
@@ -230,7 +245,9 @@ Public Class clsCommentDetailOwnerDraw
             Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder
             pngEncoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(bitmapSource2))
             pngEncoder.Save(ms)
-            result = New System.Drawing.Bitmap(ms)
+            Using streamBmp = New System.Drawing.Bitmap(ms)
+                result = New System.Drawing.Bitmap(streamBmp)
+            End Using
         End Using
 
         Return result
