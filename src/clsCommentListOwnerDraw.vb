@@ -37,7 +37,9 @@ Public Class clsCommentListOwnerDraw
             subItemRectangle = New Rectangle(left + e.Bounds.Left, e.Bounds.Top, e.Bounds.Width, e.Bounds.Height)
         End If
         ' The background goes first so the selection highlight and the text paint over it.
-        e.Graphics.FillRectangle(New SolidBrush(e.Item.BackColor), subItemRectangle)
+        Using bgBrush As New SolidBrush(e.Item.BackColor)
+            e.Graphics.FillRectangle(bgBrush, subItemRectangle)
+        End Using
 
         If e.Item.Selected Then
             e.Graphics.FillRectangle(SystemBrushes.Highlight, subItemRectangle)
@@ -125,14 +127,17 @@ Public Class clsCommentListOwnerDraw
                                 Dim encoder As New PngBitmapEncoder()
                                 encoder.Frames.Add(BitmapFrame.Create(bmpSourceMargin))
                                 encoder.Save(ms)
-                                Dim js_bitmap As Bitmap = New Bitmap(ms)
+                                Dim js_bitmap As Bitmap
+                                Using streamBmp As New Bitmap(ms)
+                                    js_bitmap = New Bitmap(streamBmp)
+                                End Using
 
                                 Dim clsYoutubeEmojiImageObj As clsYoutubeEmojiImage = New clsYoutubeEmojiImage
                                 clsYoutubeEmojiImageObj.isEmoji = False
                                 clsYoutubeEmojiImageObj.commentImageOwnerDraw = js_bitmap
                                 listImage.Add(clsYoutubeEmojiImageObj)
 
-                                totalWidth = totalWidth + js_bitmap.Width
+                                totalWidth = totalWidth + js_bitmap.Width * (totalHeight / js_bitmap.Height)
                             End Using
                         End If
                     Next
@@ -164,14 +169,17 @@ Public Class clsCommentListOwnerDraw
                                 Dim encoder As New PngBitmapEncoder()
                                 encoder.Frames.Add(BitmapFrame.Create(bmpSourceMargin))
                                 encoder.Save(ms)
-                                Dim js_bitmap As Bitmap = New Bitmap(ms)
+                                Dim js_bitmap As Bitmap
+                                Using streamBmp As New Bitmap(ms)
+                                    js_bitmap = New Bitmap(streamBmp)
+                                End Using
 
                                 Dim clsYoutubeEmojiImageObj As clsYoutubeEmojiImage = New clsYoutubeEmojiImage
                                 clsYoutubeEmojiImageObj.isEmoji = False
                                 clsYoutubeEmojiImageObj.commentImageOwnerDraw = js_bitmap
                                 listImage.Add(clsYoutubeEmojiImageObj)
 
-                                totalWidth = totalWidth + js_bitmap.Width
+                                totalWidth = totalWidth + js_bitmap.Width * (totalHeight / js_bitmap.Height)
                             End Using
                         End If
                         Dim STICKER_FOLDER As String = clsCommon.CONFIG_FOLDER & "\" & clsCommon.appFileName & "_sticker_youtube"
@@ -225,6 +233,13 @@ Public Class clsCommentListOwnerDraw
                         bmp_graphics.Dispose()
                         cachedBitmap = js_bitmap
                     Else
+                        For Each unusedImageObj As clsYoutubeEmojiImage In listImage
+                            If unusedImageObj.isEmoji = True Then
+                                unusedImageObj.emojiImageOwnerDraw.Dispose()
+                            Else
+                                unusedImageObj.commentImageOwnerDraw.Dispose()
+                            End If
+                        Next
                         Dim str As String = ""
 
                         If e.SubItem.Text IsNot Nothing Then
@@ -247,12 +262,17 @@ Public Class clsCommentListOwnerDraw
                             Dim encoder As New PngBitmapEncoder()
                             encoder.Frames.Add(BitmapFrame.Create(bmpSourceMargin))
                             encoder.Save(ms)
-                            cachedBitmap = New Bitmap(ms)
+                            Using streamBmp As New Bitmap(ms)
+                                cachedBitmap = New Bitmap(streamBmp)
+                            End Using
                         End Using
                     End If
 
                     ' The image is stored with the selection state it was drawn for, which the
                     ' check above compares on the next paint.
+                    If listViewItem.commentImage IsNot Nothing Then
+                        listViewItem.commentImage.Dispose()
+                    End If
                     listViewItem.commentImage = cachedBitmap
                     listViewItem.isSelected = e.Item.Selected
                 Else
@@ -299,8 +319,13 @@ Public Class clsCommentListOwnerDraw
                         Dim encoder As New PngBitmapEncoder()
                         encoder.Frames.Add(BitmapFrame.Create(bmpSourceMargin))
                         encoder.Save(ms)
-                        cachedBitmap = New Bitmap(ms)
+                        Using streamBmp As New Bitmap(ms)
+                            cachedBitmap = New Bitmap(streamBmp)
+                        End Using
                     End Using
+                    If listViewItem.commentImage IsNot Nothing Then
+                        listViewItem.commentImage.Dispose()
+                    End If
                     listViewItem.commentImage = cachedBitmap
                     listViewItem.isSelected = e.Item.Selected
                 End If
