@@ -398,7 +398,7 @@ Public Class clsConfig
         Try
             wheel_skip_next = node.GetAttribute("wheel_skip_next")
         Catch ex As Exception
-            wheel_skip_next = 10
+            wheel_skip_next = 5
         End Try
         Try
             comment_shift_time_prev = node.GetAttribute("comment_shift_time_prev")
@@ -1758,17 +1758,17 @@ Public Class clsConfig
             ' Side files are optional. FileMode.Open throws FileNotFoundException when the file is
             ' absent, and the Catch leaves the existing list in clsCommon unchanged.
             Dim serializer1 As New XmlSerializer(GetType(List(Of clsAddFilter)))
-            Dim f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_addfilterlist.xml", FileMode.Open)
-            clsCommon.addFilterList = CType(serializer1.Deserialize(f1), List(Of clsAddFilter))
-            f1.Close()
+            Using f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_addfilterlist.xml", FileMode.Open)
+                clsCommon.addFilterList = CType(serializer1.Deserialize(f1), List(Of clsAddFilter))
+            End Using
         Catch ex As Exception
         End Try
 
         Try
             Dim serializer1 As New XmlSerializer(GetType(List(Of clsCommentPostHistory)))
-            Dim f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentposthistorylist.xml", FileMode.Open)
-            clsCommon.commentPostHistoryList = CType(serializer1.Deserialize(f1), List(Of clsCommentPostHistory))
-            f1.Close()
+            Using f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentposthistorylist.xml", FileMode.Open)
+                clsCommon.commentPostHistoryList = CType(serializer1.Deserialize(f1), List(Of clsCommentPostHistory))
+            End Using
         Catch ex As Exception
         End Try
 
@@ -1776,25 +1776,25 @@ Public Class clsConfig
             ' This uses the same element type as the add filter list but a separate file, so the
             ' two lists are loaded and saved independently.
             Dim serializer1 As New XmlSerializer(GetType(List(Of clsAddFilter)))
-            Dim f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_seekpreviewfilterlist.xml", FileMode.Open)
-            clsCommon.seekPreviewFilterList = CType(serializer1.Deserialize(f1), List(Of clsAddFilter))
-            f1.Close()
+            Using f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_seekpreviewfilterlist.xml", FileMode.Open)
+                clsCommon.seekPreviewFilterList = CType(serializer1.Deserialize(f1), List(Of clsAddFilter))
+            End Using
         Catch ex As Exception
         End Try
         Try
             Dim serializer1 As New XmlSerializer(GetType(List(Of clsKeyBind)))
-            Dim f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_keybindlist.xml", FileMode.Open)
-            clsCommon.keyBindList = CType(serializer1.Deserialize(f2), List(Of clsKeyBind))
-            f2.Close()
+            Using f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_keybindlist.xml", FileMode.Open)
+                clsCommon.keyBindList = CType(serializer1.Deserialize(f2), List(Of clsKeyBind))
+            End Using
         Catch ex As Exception
         End Try
         Try
             ' A single object, not a list. If the file is absent or cannot be read,
             ' clsCommon.playStatus keeps its current value.
             Dim serializer1 As New XmlSerializer(GetType(clsPlayStatus))
-            Dim f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_playstatus.xml", FileMode.Open)
-            clsCommon.playStatus = CType(serializer1.Deserialize(f2), clsPlayStatus)
-            f2.Close()
+            Using f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_playstatus.xml", FileMode.Open)
+                clsCommon.playStatus = CType(serializer1.Deserialize(f2), clsPlayStatus)
+            End Using
         Catch ex As Exception
         End Try
         Try
@@ -1806,9 +1806,10 @@ Public Class clsConfig
             ' Stored as a list of pairs because XmlSerializer cannot serialize a Dictionary. It is
             ' rebuilt into dicCommentShift below.
             Dim serializer1 As New XmlSerializer(GetType(List(Of clsCommentShift)))
-            Dim f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentshift.xml", FileMode.Open)
-            Dim shiftList As List(Of clsCommentShift) = CType(serializer1.Deserialize(f2), List(Of clsCommentShift))
-            f2.Close()
+            Dim shiftList As List(Of clsCommentShift)
+            Using f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentshift.xml", FileMode.Open)
+                shiftList = CType(serializer1.Deserialize(f2), List(Of clsCommentShift))
+            End Using
             For Each s As clsCommentShift In shiftList
                 ' Dictionary.Add throws on a file path that is already present. The Catch then
                 ' ends the loop, keeping the entries added before it.
@@ -2317,9 +2318,9 @@ Public Class clsConfig
                 ' FileMode.Create truncates an existing file. If serialization then fails, the
                 ' file is left incomplete, and the weekday copy made above holds the previous
                 ' contents.
-                Dim f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_addfilterlist.xml", FileMode.Create)
-                serializer1.Serialize(f1, clsCommon.addFilterList)
-                f1.Close()
+                Using f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_addfilterlist.xml", FileMode.Create)
+                    serializer1.Serialize(f1, clsCommon.addFilterList)
+                End Using
             Catch ex As Exception
             End Try
 
@@ -2329,23 +2330,23 @@ Public Class clsConfig
 
             Try
                 Dim serializer1 As New XmlSerializer(GetType(List(Of clsAddFilter)))
-                Dim f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_seekpreviewfilterlist.xml", FileMode.Create)
-                serializer1.Serialize(f1, clsCommon.seekPreviewFilterList)
-                f1.Close()
+                Using f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_seekpreviewfilterlist.xml", FileMode.Create)
+                    serializer1.Serialize(f1, clsCommon.seekPreviewFilterList)
+                End Using
             Catch ex As Exception
             End Try
             Try
                 Dim serializer1 As New XmlSerializer(GetType(List(Of clsKeyBind)))
-                Dim f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_keybindlist.xml", FileMode.Create)
-                serializer1.Serialize(f2, clsCommon.keyBindList)
-                f2.Close()
+                Using f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_keybindlist.xml", FileMode.Create)
+                    serializer1.Serialize(f2, clsCommon.keyBindList)
+                End Using
             Catch ex As Exception
             End Try
             Try
                 Dim serializer1 As New XmlSerializer(GetType(clsPlayStatus))
-                Dim f3 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_playstatus.xml", FileMode.Create)
-                serializer1.Serialize(f3, clsCommon.playStatus)
-                f3.Close()
+                Using f3 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_playstatus.xml", FileMode.Create)
+                    serializer1.Serialize(f3, clsCommon.playStatus)
+                End Using
             Catch ex As Exception
             End Try
             Try
@@ -2363,9 +2364,9 @@ Public Class clsConfig
                     shiftList.Add(shift)
                 Next
                 Dim serializer1 As New XmlSerializer(GetType(List(Of clsCommentShift)))
-                Dim f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentshift.xml", FileMode.Create)
-                serializer1.Serialize(f2, shiftList)
-                f2.Close()
+                Using f2 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentshift.xml", FileMode.Create)
+                    serializer1.Serialize(f2, shiftList)
+                End Using
             Catch ex As Exception
             End Try
 
@@ -2384,9 +2385,9 @@ Public Class clsConfig
     Public Shared Function saveCommentPostHistory() As Boolean
         Try
             Dim serializer1 As New XmlSerializer(GetType(List(Of clsCommentPostHistory)))
-            Dim f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentposthistorylist.xml", FileMode.Create)
-            serializer1.Serialize(f1, clsCommon.commentPostHistoryList)
-            f1.Close()
+            Using f1 As New FileStream(Path.GetDirectoryName(configFilePath) + "\" + clsCommon.appFileName + "_commentposthistorylist.xml", FileMode.Create)
+                serializer1.Serialize(f1, clsCommon.commentPostHistoryList)
+            End Using
         Catch ex As Exception
         End Try
     End Function
