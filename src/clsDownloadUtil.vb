@@ -480,12 +480,12 @@ Public Class clsDownloadUtil
                 downloadFile.postedDateTime = jsoninfo.video.registeredAt
             End If
 
-            If jsoninfo.video.dmcInfo IsNot Nothing Then
+            If jsoninfo.video IsNot Nothing AndAlso jsoninfo.video.dmcInfo IsNot Nothing Then
                 isDmc = True
                 dmcInfo = jsoninfo.video.dmcInfo
             End If
 
-            If jsoninfo.video.smileInfo IsNot Nothing Then
+            If jsoninfo.video IsNot Nothing AndAlso jsoninfo.video.smileInfo IsNot Nothing Then
                 smileInfo = jsoninfo.video.smileInfo
             End If
             ' JSONから視聴者IDを取り出す
@@ -630,7 +630,7 @@ Public Class clsDownloadUtil
                     memStream.Close()
                 End If
 
-                If Not token Is Nothing Then
+                If Not token Is Nothing AndAlso Not media Is Nothing AndAlso Not media.delivery Is Nothing Then
                     '====================================
                     '   通常
                     '====================================
@@ -1358,6 +1358,20 @@ Public Class clsDownloadUtil
             End If
             If (niconicoId.Length = 0) Then
                 mc = System.Text.RegularExpressions.Regex.Matches(fileName, "\(15\d{8}\)")
+                For Each m As System.Text.RegularExpressions.Match In mc
+                    niconicoId = m.Value
+                    Exit For
+                Next
+            End If
+            If (niconicoId.Length = 0) Then
+                mc = System.Text.RegularExpressions.Regex.Matches(fileName, "\(16\d{8}\)")
+                For Each m As System.Text.RegularExpressions.Match In mc
+                    niconicoId = m.Value
+                    Exit For
+                Next
+            End If
+            If (niconicoId.Length = 0) Then
+                mc = System.Text.RegularExpressions.Regex.Matches(fileName, "\(17\d{8}\)")
                 For Each m As System.Text.RegularExpressions.Match In mc
                     niconicoId = m.Value
                     Exit For
