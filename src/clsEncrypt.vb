@@ -15,32 +15,33 @@ Public Class clsEncrypt
     ''' <returns>暗号化された文字列</returns>
     Public Shared Function EncryptString(ByVal sourceString As String, ByVal password As String) As String
         ' RijndaelManagedオブジェクトを作成
-        Dim rijndael As New RijndaelManaged()
+        Using rijndael As New RijndaelManaged()
 
-        ' パスワードから共有キーと初期化ベクタを作成
-        Dim key() As Byte = Nothing
-        Dim iv() As Byte = Nothing
-        ' The key and IV both come from the password and a fixed salt, so the same password and
-        ' text always give the same output. A Nothing password or source string throws.
-        GenerateKeyFromPassword(password, _
-            rijndael.KeySize, key, rijndael.BlockSize, iv)
-        ' 共有キーと初期化ベクタを設定
-        rijndael.Key = key
-        rijndael.IV = iv
+            ' パスワードから共有キーと初期化ベクタを作成
+            Dim key() As Byte = Nothing
+            Dim iv() As Byte = Nothing
+            ' The key and IV both come from the password and a fixed salt, so the same password and
+            ' text always give the same output. A Nothing password or source string throws.
+            GenerateKeyFromPassword(password, _
+                rijndael.KeySize, key, rijndael.BlockSize, iv)
+            ' 共有キーと初期化ベクタを設定
+            rijndael.Key = key
+            rijndael.IV = iv
 
-        ' 文字列をバイト型配列に変換する
-        Dim strBytes() As Byte = Encoding.UTF8.GetBytes(sourceString)
+            ' 文字列をバイト型配列に変換する
+            Dim strBytes() As Byte = Encoding.UTF8.GetBytes(sourceString)
 
-        ' 対称暗号化オブジェクトの作成
-        Dim encryptor As ICryptoTransform = rijndael.CreateEncryptor()
-        ' バイト型配列を暗号化する
-        Dim encBytes() As Byte = encryptor.TransformFinalBlock( _
-            strBytes, 0, strBytes.Length)
-        ' 閉じる
-        encryptor.Dispose()
+            ' 対称暗号化オブジェクトの作成
+            Dim encryptor As ICryptoTransform = rijndael.CreateEncryptor()
+            ' バイト型配列を暗号化する
+            Dim encBytes() As Byte = encryptor.TransformFinalBlock( _
+                strBytes, 0, strBytes.Length)
+            ' 閉じる
+            encryptor.Dispose()
 
-        '出力を文字列に変換
-        Return System.Convert.ToBase64String(encBytes)
+            '出力を文字列に変換
+            Return System.Convert.ToBase64String(encBytes)
+        End Using
     End Function
 
     ''' <summary>
@@ -52,34 +53,36 @@ Public Class clsEncrypt
     Public Shared Function DecryptString(ByVal sourceString As String, _
         ByVal password As String) As String
         ' RijndaelManagedオブジェクトを作成
-        Dim rijndael As New RijndaelManaged()
+        Using rijndael As New RijndaelManaged()
 
-        ' パスワードから共有キーと初期化ベクタを作成
-        Dim key() As Byte = Nothing
-        Dim iv() As Byte = Nothing
-        ' Must derive exactly as EncryptString does, or nothing encrypted earlier can be read
-        ' back.
-        GenerateKeyFromPassword(password, _
-            rijndael.KeySize, key, rijndael.BlockSize, iv)
-        ' 共有キーと初期化ベクタを設定
-        rijndael.Key = key
-        ' A wrong password is usually caught only at TransformFinalBlock, which throws on bad
-        ' padding. Input that is not Base64 throws FormatException. Neither is caught here.
-        rijndael.IV = iv
+            ' パスワードから共有キーと初期化ベクタを作成
+            Dim key() As Byte = Nothing
+            Dim iv() As Byte = Nothing
+            ' Must derive exactly as EncryptString does, or nothing encrypted earlier can be read
+            ' back.
+            GenerateKeyFromPassword(password, _
+                rijndael.KeySize, key, rijndael.BlockSize, iv)
+            ' 共有キーと初期化ベクタを設定
+            rijndael.Key = key
+            ' A wrong password is usually caught only at TransformFinalBlock, which throws on bad
+            ' padding. Input that is not Base64 throws FormatException. Neither is caught here.
+            rijndael.IV = iv
 
-        ' 文字列をバイト型配列に戻す
-        Dim strBytes() As Byte = _
-            System.Convert.FromBase64String(sourceString)
+            ' 文字列をバイト型配列に戻す
+            Dim strBytes() As Byte = _
+                System.Convert.FromBase64String(sourceString)
 
-        ' 対称暗号化オブジェクトの作成
-        Dim decryptor As ICryptoTransform = rijndael.CreateDecryptor()
-        ' バイト型配列を復号化する
-        Dim decBytes() As Byte = decryptor.TransformFinalBlock(strBytes, 0, strBytes.Length)
-        ' 閉じる
-        decryptor.Dispose()
+            ' 対称暗号化オブジェクトの作成
+            Using decryptor As ICryptoTransform = rijndael.CreateDecryptor()
+                ' バイト型配列を復号化する
+                Dim decBytes() As Byte = decryptor.TransformFinalBlock(strBytes, 0, strBytes.Length)
+                ' 閉じる
+                decryptor.Dispose()
 
-        ' バイト型配列を文字列に変換して返す
-        Return Encoding.UTF8.GetString(decBytes)
+                ' バイト型配列を文字列に変換して返す
+                Return Encoding.UTF8.GetString(decBytes)
+            End Using
+        End Using
     End Function
 
     ''' <summary>
@@ -97,16 +100,17 @@ Public Class clsEncrypt
         '※saltを変えると、作成される鍵が変わる
         Dim salt() As Byte = Encoding.UTF8.GetBytes("saltは必ず8バイト以上")
         'Rfc2898DeriveBytesオブジェクトを作成する
-        Dim deriveBytes As New Rfc2898DeriveBytes(password, salt)
+        Using deriveBytes As New Rfc2898DeriveBytes(password, salt)
 
-        'イテレーション回数を指定する
-        deriveBytes.IterationCount = 1000
+            'イテレーション回数を指定する
+            deriveBytes.IterationCount = 1000
 
-        '共有キーと初期化ベクタを生成する
-        key = deriveBytes.GetBytes(keySize \ 8)
-        ' The IV is the next bytes after the key from the same stream (32 then 16 by default).
-        ' Changing this order, the salt or the iteration count changes both values and makes
-        ' stored strings undecryptable.
-        iv = deriveBytes.GetBytes(blockSize \ 8)
+            '共有キーと初期化ベクタを生成する
+            key = deriveBytes.GetBytes(keySize \ 8)
+            ' The IV is the next bytes after the key from the same stream (32 then 16 by default).
+            ' Changing this order, the salt or the iteration count changes both values and makes
+            ' stored strings undecryptable.
+            iv = deriveBytes.GetBytes(blockSize \ 8)
+        End Using
     End Sub
 End Class
