@@ -9,8 +9,10 @@ Public Class clsFfmpeg
     ''' failure.
     ''' </summary>
     Public Sub start()
+        Dim p As New System.Diagnostics.Process()
+        Dim started As Boolean = False
+        Dim outputFs As System.IO.FileStream = Nothing
         Try
-            Dim p As New System.Diagnostics.Process()
             AddHandler p.OutputDataReceived, AddressOf p_OutputDataReceived
             AddHandler p.ErrorDataReceived, AddressOf p_ErrorDataReceived
 
@@ -20,8 +22,8 @@ Public Class clsFfmpeg
             'ファイル名を指定する（必須）
             psi.FileName = "ffmpeg.exe"
             'コマンドライン引数を指定する
-            Dim arg As String = "-i """ & Me.videoPath & """ -i """ & Me.audioPath & """ -c:v copy -c:a copy -f hls -"
-            ' Both inputs are copied without re-encoding and muxed as HLS to standard output,
+            Dim arg As String = "-i """ & Me.videoPath & """ -i """ & Me.audioPath & """ -c:v copy -c:a copy -f mpegts -"
+            ' Both inputs are copied without re-encoding and muxed as MPEG-TS to standard output,
             ' which the loop below drains into outputPath.
             psi.Arguments = arg
             'ウィンドウを表示しないようにする
@@ -36,12 +38,13 @@ Public Class clsFfmpeg
             'Processオブジェクトを作成する
             p.StartInfo = psi
             p.Start()
+            started = True
             ' Standard error is read asynchronously and dropped, so a full error pipe cannot stall
             ' ffmpeg while stdout is being read.
             p.BeginErrorReadLine()
 
             'StreamWriterには書き込まないので、ストリームを取得しておく
-            Dim outputFs As New System.IO.FileStream(Me.outputPath, IO.FileMode.Create, IO.FileAccess.Write)
+            outputFs = New System.IO.FileStream(Me.outputPath, IO.FileMode.Create, IO.FileAccess.Write)
 
             Dim reader As New IO.BinaryReader(p.StandardOutput.BaseStream)
             ' data(4096) holds 4097 bytes, because VB array bounds are inclusive.
@@ -62,8 +65,14 @@ Public Class clsFfmpeg
             'プロセスが終了するまで待機する
             p.WaitForExit()
         Catch ex As Exception
+            If started AndAlso Not p.HasExited Then
+                p.Kill()
+            End If
             MsgBox(ex.Message, vbCritical, "ffmpeg エラー")
         Finally
+            If outputFs IsNot Nothing Then
+                outputFs.Close()
+            End If
             isProcessEnd = True
         End Try
     End Sub
