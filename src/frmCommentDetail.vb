@@ -278,6 +278,7 @@ Public Class frmCommentDetail
 
             userColor = dig.Color
         End If
+        dig.Dispose()
 
     End Sub
 
@@ -375,7 +376,9 @@ Public Class frmCommentDetail
 
         '■コメントのリッチ表示
         Dim bmp As Image = clsCommentDetailOwnerDraw.DrawComment(selectComment, txtComment)
+        Dim oldBmp As Image = pbCommentEmoji.Image
         pbCommentEmoji.Image = bmp
+        If oldBmp IsNot Nothing AndAlso oldBmp IsNot bmp Then oldBmp.Dispose()
     End Sub
 
     Private Sub btnZoomIn_Click(sender As System.Object, e As System.EventArgs) Handles btnZoomIn.Click
@@ -386,7 +389,9 @@ Public Class frmCommentDetail
 
         '■コメントのリッチ表示
         Dim bmp As Image = clsCommentDetailOwnerDraw.DrawComment(selectComment, txtComment)
+        Dim oldBmp As Image = pbCommentEmoji.Image
         pbCommentEmoji.Image = bmp
+        If oldBmp IsNot Nothing AndAlso oldBmp IsNot bmp Then oldBmp.Dispose()
     End Sub
 
     Private Sub tcMain_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles tcMain.SelectedIndexChanged
