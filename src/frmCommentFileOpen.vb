@@ -157,20 +157,21 @@ Public Class frmCommentFileOpen
     End Sub
 
     Private Sub btnBrowse_Click(sender As Object, e As EventArgs) Handles btnBrowse.Click
-        Dim ofd As New OpenFileDialog()
-        ofd.FileName = "*.xml"
-        ofd.Filter = "XMLファイル(*.xml)|*.xml|jsonlファイル(*.jsonl)|*.jsonl|すべてのファイル(*.*)|*.*"
-        ' FilterIndex is 1-based, so 2 preselects the jsonl filter.
-        ofd.FilterIndex = 2
-        ofd.Title = "コメントファイルを選択してください"
-        ofd.RestoreDirectory = True
-        ofd.CheckFileExists = True
-        ofd.CheckPathExists = True
+        Using ofd As New OpenFileDialog()
+            ofd.FileName = "*.xml"
+            ofd.Filter = "XMLファイル(*.xml)|*.xml|jsonlファイル(*.jsonl)|*.jsonl|すべてのファイル(*.*)|*.*"
+            ' FilterIndex is 1-based, so 2 preselects the jsonl filter.
+            ofd.FilterIndex = 2
+            ofd.Title = "コメントファイルを選択してください"
+            ofd.RestoreDirectory = True
+            ofd.CheckFileExists = True
+            ofd.CheckPathExists = True
 
-        If ofd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            commentFileList.Add(ofd.FileName())
-            lvCommentFile.Items.Add(IO.Path.GetFileName(ofd.FileName())).Checked = True
-        End If
+            If ofd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+                commentFileList.Add(ofd.FileName())
+                lvCommentFile.Items.Add(IO.Path.GetFileName(ofd.FileName())).Checked = True
+            End If
+        End Using
     End Sub
 
     Private Sub lvCommentFile_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles lvCommentFile.DragDrop
