@@ -164,7 +164,7 @@ Public Class frmCommentList
                 Case WM_NCHITTEST
                     ' LParam holds screen coordinates, x in the low 16 bits and y in the high 16
                     ' bits. For example, &HC80064 gives x = 100 and y = 200.
-                    Dim p As Point = Me.PointToClient(New Point(m.LParam.ToInt32 Mod 65536, m.LParam.ToInt32 \ 65536))
+                    Dim p As Point = Me.PointToClient(New Point(BitConverter.ToInt16(BitConverter.GetBytes(m.LParam.ToInt64), 0), BitConverter.ToInt16(BitConverter.GetBytes(m.LParam.ToInt64), 2)))
                     If p.X <= Me.ClientRectangle.Right AndAlso
                         p.X >= Me.ClientRectangle.Left AndAlso
                         p.Y >= Me.ClientRectangle.Top AndAlso
@@ -853,7 +853,7 @@ Public Class frmCommentList
                         ElseIf bWindowResizeNormal AndAlso Not bWindowFrameRemove Then
                             Me.Left = mainWindow.winLeft * mainWindow.winDpi + mainWindow.winWidth * mainWindow.winDpi - wOffset
                             Me.Top = mainWindow.winTop * mainWindow.winDpi
-                            Me.Height = mainWindow.winHeight * mainWindow.winDpi + wOffset
+                            Me.Height = mainWindow.winHeight * mainWindow.winDpi + hOffset
                         Else
                             Me.Left = mainWindow.winLeft * mainWindow.winDpi + mainWindow.winWidth * mainWindow.winDpi - wOffset * 2
                             Me.Top = mainWindow.winTop * mainWindow.winDpi
