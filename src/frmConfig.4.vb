@@ -22,7 +22,7 @@ Partial Public Class frmConfig
                 Dim mArray() As System.Runtime.InteropServices.ComTypes.IMoniker = New System.Runtime.InteropServices.ComTypes.IMoniker(0) {}
                 ' Next returns 0 only while it has fetched a moniker into the one-slot array. Any
                 ' other result ends this category.
-                While moniList.Next(1, mArray, Nothing) = 0 'S_OK
+                While moniList IsNot Nothing AndAlso moniList.Next(1, mArray, Nothing) = 0 'S_OK
                     '各デバイスのプロパティを取得する
                     Dim obj As Object = Nothing
                     mArray(0).BindToStorage(Nothing, Nothing, New Guid("{55272A00-42CB-11CE-8135-00AA004BB851}"), obj)
@@ -60,7 +60,7 @@ Partial Public Class frmConfig
                     mArray(0) = Nothing
                     System.Runtime.InteropServices.Marshal.ReleaseComObject(bag)
                 End While
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(moniList)
+                If moniList IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(moniList)
                 moniList = Nothing
             Next
 
