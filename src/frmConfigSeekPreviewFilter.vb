@@ -82,7 +82,7 @@ Public Class frmConfigSeekPreviewFilter
             Dim n As IntPtr
             ' Next returns 0 only when it fetched one moniker, which ends the loop at the end of
             ' the list.
-            While enumMon.Next(1, mon, n) = 0
+            While enumMon IsNot Nothing AndAlso enumMon.Next(1, mon, n) = 0
                 Dim propertyBagInterface As Object = Nothing
                 mon(0).BindToStorage(Nothing, Nothing, GetType(IPropertyBag).GUID, propertyBagInterface)
                 Dim propertyBag As IPropertyBag = CType(propertyBagInterface, IPropertyBag)
@@ -115,7 +115,7 @@ Public Class frmConfigSeekPreviewFilter
                 Marshal.ReleaseComObject(propertyBag)
             End While
 
-            Marshal.ReleaseComObject(enumMon) : enumMon = Nothing
+            If enumMon IsNot Nothing Then Marshal.ReleaseComObject(enumMon) : enumMon = Nothing
 
             Marshal.ReleaseComObject(devEnum) : devEnum = Nothing
 
@@ -190,10 +190,11 @@ Public Class frmConfigSeekPreviewFilter
         Dim idx As Integer = 0
         For Each lvi As ListViewItem In lvAllFilter.Items
             If lvi.Selected Then
+                Dim filter As IBaseFilter = Nothing
                 Try
                     ' idx counts every row, so it is the allFilterList index of the selected row.
                     ' MultiSelect is off, so at most one frame opens.
-                    Dim filter As IBaseFilter = Activator.CreateInstance(Type.GetTypeFromCLSID(System.Guid.Parse(allFilterList(idx).clsid)))
+                    filter = Activator.CreateInstance(Type.GetTypeFromCLSID(System.Guid.Parse(allFilterList(idx).clsid)))
 
                     Dim cauuid As DsCAUUID
                     ' If the filter has no ISpecifyPropertyPages, this cast throws and the message
@@ -209,9 +210,12 @@ Public Class frmConfigSeekPreviewFilter
                             System.Runtime.InteropServices.Marshal.FreeCoTaskMem(cauuid.pElems)
                         End If
                     End If
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(filter)
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                Finally
+                    If Not filter Is Nothing Then
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(filter)
+                    End If
                 End Try
             End If
             idx += 1
@@ -222,9 +226,10 @@ Public Class frmConfigSeekPreviewFilter
         Dim idx As Integer = 0
         For Each lvi As ListViewItem In lvUseFilter.Items
             If lvi.Selected Then
+                Dim filter As IBaseFilter = Nothing
                 Try
                     ' Same as tsmiPropAll_Click, but row positions map to addFilterList.
-                    Dim filter As IBaseFilter = Activator.CreateInstance(Type.GetTypeFromCLSID(System.Guid.Parse(addFilterList(idx).clsid)))
+                    filter = Activator.CreateInstance(Type.GetTypeFromCLSID(System.Guid.Parse(addFilterList(idx).clsid)))
 
                     Dim cauuid As DsCAUUID
                     Dim hr As Integer = CType(filter, ISpecifyPropertyPages).GetPages(cauuid)
@@ -236,9 +241,12 @@ Public Class frmConfigSeekPreviewFilter
                             System.Runtime.InteropServices.Marshal.FreeCoTaskMem(cauuid.pElems)
                         End If
                     End If
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(filter)
                 Catch ex As Exception
                     MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+                Finally
+                    If Not filter Is Nothing Then
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(filter)
+                    End If
                 End Try
             End If
             idx += 1
