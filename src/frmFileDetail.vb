@@ -68,14 +68,15 @@ Public Class frmFileDetail
                 Dim ps As New clsPlayStatus()
 
                 Dim sz As New XmlSerializer(GetType(clsPlayStatus))
-                Dim fs As New FileStream(filePath, FileMode.Open)
-                Dim xrs As New XmlReaderSettings()
-                ' Prohibiting DTDs and clearing the resolver keep a .cbm file from pulling in DTDs
-                ' or external entities while it is read.
-                xrs.DtdProcessing = DtdProcessing.Prohibit
-                xrs.XmlResolver = Nothing
-                ps = CType(sz.Deserialize(XmlReader.Create(fs, xrs)), clsPlayStatus)
-                fs.Close()
+                Using fs As New FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                    Dim xrs As New XmlReaderSettings()
+                    ' Prohibiting DTDs and clearing the resolver keep a .cbm file from pulling in DTDs
+                    ' or external entities while it is read.
+                    xrs.DtdProcessing = DtdProcessing.Prohibit
+                    xrs.XmlResolver = Nothing
+                    ps = CType(sz.Deserialize(XmlReader.Create(fs, xrs)), clsPlayStatus)
+                    fs.Close()
+                End Using
 
                 lvFileInCbm.BeginUpdate()
 
