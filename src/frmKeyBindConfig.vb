@@ -66,6 +66,7 @@ Public Class frmKeyBindConfig
                     End If
                 Next
             End If
+            form.Dispose()
         Next
     End Sub
 
