@@ -97,6 +97,9 @@ Partial Public Class b
                         ' the whole download at once, without the error message below.
                         If (ex.Status = WebExceptionStatus.ProtocolError) Then
                             ' エラーの場合も無視する
+                            If (ex.Response IsNot Nothing) Then
+                                ex.Response.Close()
+                            End If
                             Thread.Sleep(1000)
                         Else
                             Exit While
@@ -123,10 +126,10 @@ Partial Public Class b
                         getReplayChatAnalyse(respJson)
 
                         ' maxVideoOffsetTimeMsec starts at 0 on every page, so the next
-                        ' playerOffsetMs is this page's first action offset, not a running
+                        ' playerOffsetMs is this page's last action offset, not a running
                         ' maximum.
-                        If (maxVideoOffsetTimeMsec < respJson.continuationContents.liveChatContinuation.actions(0).replayChatItemAction.videoOffsetTimeMsec) Then
-                            maxVideoOffsetTimeMsec = respJson.continuationContents.liveChatContinuation.actions(0).replayChatItemAction.videoOffsetTimeMsec
+                        If (maxVideoOffsetTimeMsec < respJson.continuationContents.liveChatContinuation.actions(respJson.continuationContents.liveChatContinuation.actions.Count - 1).replayChatItemAction.videoOffsetTimeMsec) Then
+                            maxVideoOffsetTimeMsec = respJson.continuationContents.liveChatContinuation.actions(respJson.continuationContents.liveChatContinuation.actions.Count - 1).replayChatItemAction.videoOffsetTimeMsec
                         End If
 
                         argPlayerOffsetMs = maxVideoOffsetTimeMsec
@@ -204,7 +207,8 @@ Partial Public Class b
                     ' Keeps the text after "ytcfg.set(" up to the first "});", closing brace
                     ' included, e.g. "ytcfg.set({...});" → "{...}". With no such line ytCfgLine
                     ' stays Nothing, the JSON read throws and the function returns False.
-                    Dim cfgLine As String = WebUtility.HtmlDecode(s).Substring(s.IndexOf("ytcfg.set({") + "ytcfg.set(".Length).Trim
+                    Dim decodedCfg As String = WebUtility.HtmlDecode(s)
+                    Dim cfgLine As String = decodedCfg.Substring(decodedCfg.IndexOf("ytcfg.set({") + "ytcfg.set(".Length).Trim
                     ytCfgLine = cfgLine.Substring(0, cfgLine.IndexOf("});") + 1)
                     Exit For
                 End If
@@ -224,7 +228,8 @@ Partial Public Class b
             For Each s As String In resultHtml.Split(vbLf)
                 If (s.Contains("window[""ytInitialData""]")) Then
                     ' Same cut for ytInitialData, ending at the first "};".
-                    Dim ytInitialDataStr As String = WebUtility.HtmlDecode(s).Substring(s.IndexOf("window[""ytInitialData""] = {") + "window[""ytInitialData""] = ".Length).Trim
+                    Dim ytInitialDataStr As String = WebUtility.HtmlDecode(s)
+                    ytInitialDataStr = ytInitialDataStr.Substring(ytInitialDataStr.IndexOf("window[""ytInitialData""] = {") + "window[""ytInitialData""] = ".Length).Trim
                     ytInitialDataLine = ytInitialDataStr.Substring(0, ytInitialDataStr.IndexOf("};") + 1)
                     Exit For
                 End If
