@@ -312,8 +312,12 @@ Public Class frmMaintenance
         ' This clears the shared nickname list at once, not on OK, and it leaves bModify
         ' unchanged.
         clsCommon.nickNameList.Clear()
+        For Each wMaster As clsUserMaster In userMasterList
+            wMaster.nickName = ""
+        Next
         lvUserItems.Clear()
         lvUser.VirtualListSize = lvUserItems.Count
+        search()
 
     End Sub
 End Class
