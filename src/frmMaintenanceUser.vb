@@ -41,6 +41,7 @@ Public Class frmMaintenanceUser
             lblUserColor.BackColor = cdUserColor.Color
             userColor = cdUserColor.Color
         End If
+        cdUserColor.Dispose()
     End Sub
 
     Private Sub btnUserColorRand_Click(sender As Object, e As EventArgs) Handles btnUserColorRand.Click
@@ -107,7 +108,7 @@ Public Class frmMaintenanceUser
                 bImageLoadError = True
                 pbUserImage.LoadAsync("http://uni.res.nimg.jp/img/user/thumb/blank.jpg")
             End If
-        Else
+        ElseIf bImageLoadError = False Then
             Try
                 Dim saveFileName As String = clsCommon.CONFIG_FOLDER + "\" + clsCommon.appFileName + "_usericon"
 
