@@ -137,7 +137,7 @@ Public Class frmMovieCut
             ssMain.Update()
 
             'オプション
-            Dim options As String = "-y -ss " & startPos & " -t " & (endPos - startPos) & " -i """ & inputMoviePath & """ " & strvcodec & " " & strRotate & " """ & outputMoviePath & """"
+            Dim options As String = "-y -ss " & startPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & " -t " & (endPos - startPos).ToString(System.Globalization.CultureInfo.InvariantCulture) & " -i """ & inputMoviePath & """ " & strvcodec & " " & strRotate & " """ & outputMoviePath & """"
 
             'ffmpeg実行
             If processStartWait(ffmpegPath, options) = False Then
@@ -272,6 +272,7 @@ Public Class frmMovieCut
             If bAbort Then
                 '中止なら処理を終了させる
                 p.Kill()
+                p.Close()
                 ' Returning False skips saving the comment file.
                 Return False
             End If
@@ -283,8 +284,9 @@ Public Class frmMovieCut
             System.Threading.Thread.Sleep(16)
         Loop
 
+        Dim exitCode As Integer = p.ExitCode
         p.Close()
-        Return True
+        Return exitCode = 0
     End Function
 
     Private Sub btnFfmpegPathBrowse_Click(sender As Object, e As EventArgs) Handles btnFfmpegPathBrowse.Click
