@@ -193,6 +193,7 @@ Public Class frmNicoCommentLog
     Private Sub pbDateScroll_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pbDateScroll.Paint
         Dim g As Drawing.Graphics = e.Graphics
         Dim font As New Drawing.Font("MS UI Gothic", 14)
+        Dim smallFont As New Drawing.Font("MS UI Gothic", 10)
         Dim s As SizeF
         Dim backColor As Drawing.Brush
         Dim foreColor As Drawing.Brush
@@ -204,11 +205,11 @@ Public Class frmNicoCommentLog
 
         ' Months alternate colours by even or odd number so their borders stay visible.
         If dtpDateStart.Value.Month Mod 2 = 0 Then
-            backColor = New Drawing.SolidBrush(SystemColors.ControlLight)
-            foreColor = New Drawing.SolidBrush(SystemColors.ControlDarkDark)
+            backColor = Drawing.SystemBrushes.ControlLight
+            foreColor = Drawing.SystemBrushes.ControlDarkDark
         Else
             backColor = Drawing.Brushes.LightGray
-            foreColor = New Drawing.SolidBrush(SystemColors.ControlDarkDark)
+            foreColor = Drawing.SystemBrushes.ControlDarkDark
         End If
         ' The strip draws one pixel per day, and the selected day sits at the centre line. For
         ' example, width 338 and the 10th of a month give start = 169 - 9 = 160, and end_ = 160 +
@@ -220,7 +221,7 @@ Public Class frmNicoCommentLog
         g.DrawString(dtpDateStart.Value.Month, font, foreColor, New Point(CInt(start + (DateTime.DaysInMonth(dtpDateStart.Value.Year, dtpDateStart.Value.Month) - s.Width) / 2), CInt((pbDateScroll.Height - s.Height) / 2)))
         ' January also shows the year in white at the top.
         If dtpDateStart.Value.Month = 1 Then
-            g.DrawString(dtpDateStart.Value.Year, New Drawing.Font("MS UI Gothic", 10), Drawing.Brushes.White, New Point(CInt(start + (DateTime.DaysInMonth(dtpDateStart.Value.Year, dtpDateStart.Value.Month) - g.MeasureString(dtpDateStart.Value.Year, New Drawing.Font("MS UI Gothic", 10)).Width) / 2), 0))
+            g.DrawString(dtpDateStart.Value.Year, smallFont, Drawing.Brushes.White, New Point(CInt(start + (DateTime.DaysInMonth(dtpDateStart.Value.Year, dtpDateStart.Value.Month) - g.MeasureString(dtpDateStart.Value.Year, smallFont).Width) / 2), 0))
         End If
         work = dtpDateStart.Value
         ' Earlier months are drawn leftwards until one reaches past x = 0.
@@ -230,11 +231,11 @@ Public Class frmNicoCommentLog
             work = DateAdd(DateInterval.Month, -1, work)
             start -= DateTime.DaysInMonth(work.Year, work.Month)
             If work.Month Mod 2 = 0 Then
-                backColor = New Drawing.SolidBrush(SystemColors.ControlLight)
-                foreColor = New Drawing.SolidBrush(SystemColors.ControlDarkDark)
+                backColor = Drawing.SystemBrushes.ControlLight
+                foreColor = Drawing.SystemBrushes.ControlDarkDark
             Else
                 backColor = Drawing.Brushes.LightGray
-                foreColor = New Drawing.SolidBrush(SystemColors.ControlDarkDark)
+                foreColor = Drawing.SystemBrushes.ControlDarkDark
             End If
             g.FillRectangle(backColor, New RectangleF(start, 0, DateTime.DaysInMonth(work.Year, work.Month), pbDateScroll.Height))
             s = g.MeasureString(work.Month, font)
@@ -242,7 +243,7 @@ Public Class frmNicoCommentLog
 
 
             If work.Month = 1 Then
-                g.DrawString(work.Year, New Drawing.Font("MS UI Gothic", 10), Drawing.Brushes.White, New Point(CInt(start + (DateTime.DaysInMonth(work.Year, work.Month) - g.MeasureString(work.Year, New Drawing.Font("MS UI Gothic", 10)).Width) / 2), 0))
+                g.DrawString(work.Year, smallFont, Drawing.Brushes.White, New Point(CInt(start + (DateTime.DaysInMonth(work.Year, work.Month) - g.MeasureString(work.Year, smallFont).Width) / 2), 0))
             End If
         Loop While (start >= 0)
 
@@ -251,17 +252,17 @@ Public Class frmNicoCommentLog
         Do
             work = DateAdd(DateInterval.Month, 1, work)
             If work.Month Mod 2 = 0 Then
-                backColor = New Drawing.SolidBrush(SystemColors.ControlLight)
-                foreColor = New Drawing.SolidBrush(SystemColors.ControlDarkDark)
+                backColor = Drawing.SystemBrushes.ControlLight
+                foreColor = Drawing.SystemBrushes.ControlDarkDark
             Else
                 backColor = Drawing.Brushes.LightGray
-                foreColor = New Drawing.SolidBrush(SystemColors.ControlDarkDark)
+                foreColor = Drawing.SystemBrushes.ControlDarkDark
             End If
             g.FillRectangle(backColor, New RectangleF(end_, 0, DateTime.DaysInMonth(work.Year, work.Month), pbDateScroll.Height))
             s = g.MeasureString(work.Month, font)
             g.DrawString(work.Month, font, foreColor, New Point(CInt(end_ + (DateTime.DaysInMonth(work.Year, work.Month) - s.Width) / 2), CInt((pbDateScroll.Height - s.Height) / 2)))
             If work.Month = 1 Then
-                g.DrawString(work.Year, New Drawing.Font("MS UI Gothic", 10), Drawing.Brushes.White, New Point(CInt(end_ + (DateTime.DaysInMonth(work.Year, work.Month) - g.MeasureString(work.Year, New Drawing.Font("MS UI Gothic", 10)).Width) / 2), 0))
+                g.DrawString(work.Year, smallFont, Drawing.Brushes.White, New Point(CInt(end_ + (DateTime.DaysInMonth(work.Year, work.Month) - g.MeasureString(work.Year, smallFont).Width) / 2), 0))
             End If
             If end_ > pbDateScroll.Width Then
                 Exit Do
@@ -272,6 +273,9 @@ Public Class frmNicoCommentLog
         Dim p As New Drawing.Pen(Drawing.Brushes.White, 3)
         p.DashStyle = Drawing.Drawing2D.DashStyle.Dot
         g.DrawLine(p, New Point(CInt(pbDateScroll.Width / 2), 0), New Point(CInt(pbDateScroll.Width / 2), pbDateScroll.Height))
+        p.Dispose()
+        smallFont.Dispose()
+        font.Dispose()
     End Sub
 
     ''' <summary>
