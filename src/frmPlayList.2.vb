@@ -413,8 +413,10 @@ Partial Public Class frmPlayList
                 newPlayFiles.Add(selectedPlayList.movieFilePath)
                 ' A single video replaces any sequential play, then the flags ask the main window
                 ' to start playback of playStartFiles.
-                clsCommon.seqPlayFlg = False
-                clsCommon.seqPlayList.Clear()
+                SyncLock clsCommon.syncPlayNext
+                    clsCommon.seqPlayFlg = False
+                    clsCommon.seqPlayList.Clear()
+                End SyncLock
                 mainWindow.bStreamingStopFlag = True
                 mainWindow.bPlayStart = True                            '再生開始
                 mainWindow.playStartFiles = newPlayFiles                   '再生開始するファイル群をセット
@@ -493,7 +495,7 @@ Partial Public Class frmPlayList
                 ' Inserting above the original pushes it down one place. Example: oldIndex 5,
                 ' index 2: the copy goes in at 2, the original moves to 6 and is removed there,
                 ' and row 2 is selected.
-                If oldIndex > index Then
+                If oldIndex >= index Then
                     clsCommon.playListBookmark.RemoveAt(oldIndex + 1)
                     lvBookmark.Items.RemoveAt(oldIndex + 1)
                     lvBookmark.Items(index).Selected = True
