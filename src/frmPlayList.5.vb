@@ -75,6 +75,10 @@ Partial Public Class frmPlayList
             playListInfo = playListBookmark
         End If
 
+        If playList IsNot Nothing AndAlso playList.SelectedItems.Count = 0 Then
+            Exit Sub
+        End If
+
         Dim lockFlg As Boolean = False
         Try
 
