@@ -37,8 +37,10 @@ Partial Public Class frmPlayList
 
             ' A single file cancels sequential play: the flag is cleared before the queue is
             ' emptied.
-            clsCommon.seqPlayFlg = False
-            clsCommon.seqPlayList.Clear()
+            SyncLock clsCommon.syncPlayNext
+                clsCommon.seqPlayFlg = False
+                clsCommon.seqPlayList.Clear()
+            End SyncLock
             mainWindow.bStreamingStopFlag = True
             mainWindow.bPlayStart = True
             mainWindow.playStartFiles = playFiles
@@ -458,9 +460,9 @@ Partial Public Class frmPlayList
                 cbm = clsCommon.playListBookmark.Item(lvBookmark.SelectedItems(0).Index).movieFilePath
             End If
             Dim socSerializer As New XmlSerializer(GetType(clsPlayStatus))
-            Dim stream As New FileStream(cbm, FileMode.Open)
-            pst = socSerializer.Deserialize(stream)
-            stream.Close()
+            Using stream As New FileStream(cbm, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                pst = socSerializer.Deserialize(stream)
+            End Using
             If pst.seqPlayList.Count = 0 Then
                 If tcPlayList.SelectedTab.Name = "tpHistory" Then
                     Dim pl As New clsPlayList
