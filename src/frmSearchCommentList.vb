@@ -159,7 +159,7 @@ Public Class frmSearchCommentList
                 If clsCommon.nickNameList.ContainsKey(comment.userId) Then
                     nickName = clsCommon.nickNameList(comment.userId)
                 End If
-                nickName = StrConv(nickName, VbStrConv.Wide)
+                nickName = StrConv(LCase(nickName), VbStrConv.Wide)
                 Dim commentNo As String = comment.no
                 commentNo = StrConv(commentNo, VbStrConv.Wide)
 
@@ -205,13 +205,14 @@ Public Class frmSearchCommentList
                 ' "12ｺﾒ 5人".
                 userList.Add(comment.userId)
             Next
-            Me.lvCommentList.EndUpdate()
             ' A new search resets the header mark to the time column, ascending.
             Me.columnIdx = 1
             Me.desc = False
             Call sortMark()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
+        Finally
+            Me.lvCommentList.EndUpdate()
         End Try
         ' This runs even after an error, so it shows the counts reached before the failure.
         Me.tsslResult.Text = cnt & "ｺﾒ " & userList.Count & "人"
