@@ -24,6 +24,8 @@ Public Class ListViewItemComparer
                 ' Backslashes and commas are stripped before CInt, so "1,234" compares as 1234.
                 If CInt(itemx.SubItems(_column).Text.Replace("\", "").Replace(",", "")) > CInt(itemy.SubItems(_column).Text.Replace("\", "").Replace(",", "")) Then
                     return -1
+                ElseIf CInt(itemx.SubItems(_column).Text.Replace("\", "").Replace(",", "")) = CInt(itemy.SubItems(_column).Text.Replace("\", "").Replace(",", "")) Then
+                    return 0
                 Else
                     return 1
                 End If
