@@ -53,6 +53,7 @@ Public Class frmToGif
     '・ボタンクリック：開始
     '----------------------------------------------------------------------------
     Private Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
+        Dim strPalettePath As String = Nothing
         Try
             isProcessing = True
             btnStart.Enabled = False
@@ -93,7 +94,7 @@ Public Class frmToGif
             tsslMessage.Text = "パレット生成中..."
             ' Forces a repaint now, before the process starts.
             ssMain.Update()
-            Dim strPalettePath As String = clsCommon.CONFIG_FOLDER + "\" + clsCommon.appFileName + "_gif_palette"
+            strPalettePath = clsCommon.CONFIG_FOLDER + "\" + clsCommon.appFileName + "_gif_palette"
             System.IO.Directory.CreateDirectory(strPalettePath)
             ' A new GUID name per run, so palette files from separate runs never collide.
             strPalettePath = strPalettePath + "\" + Guid.NewGuid().ToString() + ".png"
@@ -101,7 +102,7 @@ Public Class frmToGif
             ' First pass: builds the palette from the same segment the GIF uses, so the colours
             ' match the frames. -t is the length, not the end, e.g. start 12 and end 20 give -ss
             ' 12 -t 8.
-            If processStartWait(strFfmpegPath, "-y -ss " & startPos & " -t " & (endPos - startPos) & " -i " & Chr(34) & strReadMovieFilePath & Chr(34) & " -vf palettegen " & Chr(34) & strPalettePath & Chr(34)) = False Then
+            If processStartWait(strFfmpegPath, "-y -ss " & startPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & " -t " & (endPos - startPos).ToString(System.Globalization.CultureInfo.InvariantCulture) & " -i " & Chr(34) & strReadMovieFilePath & Chr(34) & " -vf palettegen " & Chr(34) & strPalettePath & Chr(34)) = False Then
                 tsslMessage.Text = "中止しました。"
                 ssMain.Update()
                 Exit Sub
@@ -113,7 +114,7 @@ Public Class frmToGif
 
             ' Second pass: input 1 is the palette file, referenced as [1:v]. A height of -1 keeps
             ' the aspect ratio, e.g. 1280x720 at width 320 gives 320x180.
-            If processStartWait(strFfmpegPath, "-y -ss " & startPos & " -t " & (endPos - startPos) & " -i " & Chr(34) & strReadMovieFilePath & Chr(34) & " -i " & Chr(34) & strPalettePath & Chr(34) & " -lavfi " & Chr(34) & "fps=" & gifFps & ",scale=" & gifWidth & ":-1:flags=lanczos [x]; [x][1:v] paletteuse=dither=bayer:bayer_scale=5:diff_mode=rectangle" & Chr(34) & " " & Chr(34) & strSaveGifPath & Chr(34)) = False Then
+            If processStartWait(strFfmpegPath, "-y -ss " & startPos.ToString(System.Globalization.CultureInfo.InvariantCulture) & " -t " & (endPos - startPos).ToString(System.Globalization.CultureInfo.InvariantCulture) & " -i " & Chr(34) & strReadMovieFilePath & Chr(34) & " -i " & Chr(34) & strPalettePath & Chr(34) & " -lavfi " & Chr(34) & "fps=" & gifFps & ",scale=" & gifWidth & ":-1:flags=lanczos [x]; [x][1:v] paletteuse=dither=bayer:bayer_scale=5:diff_mode=rectangle" & Chr(34) & " " & Chr(34) & strSaveGifPath & Chr(34)) = False Then
                 tsslMessage.Text = "中止しました。"
                 ssMain.Update()
                 Exit Sub
@@ -127,6 +128,12 @@ Public Class frmToGif
             tsslMessage.Text = "例外エラーが発生しました。"
             MsgBox(ex.Message, MsgBoxStyle.Critical)
         Finally
+            Try
+                If strPalettePath IsNot Nothing AndAlso System.IO.File.Exists(strPalettePath) Then
+                    System.IO.File.Delete(strPalettePath)
+                End If
+            Catch ex As System.IO.IOException
+            End Try
             btnStart.Enabled = True
             isProcessing = False
         End Try
@@ -173,14 +180,16 @@ Public Class frmToGif
             End If
             If bAbort Then
                 p.Kill()
+                p.Close()
                 Return False
             End If
             System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(16)
         Loop
 
+        Dim bSucceeded As Boolean = (p.ExitCode = 0)
         p.Close()
-        Return True
+        Return bSucceeded
     End Function
 
     '----------------------------------------------------------------------------
