@@ -20,6 +20,7 @@ Public Class frmTrackSelect
                 While enumFilters.Next(1, pGot, 0) = 0
                     result = pGot(0).QueryFilterInfo(filterInfoData)
                     If result = 0 Then
+                        If filterInfoData.pGraph IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(filterInfoData.pGraph)
                         Try
                             ' Assigning the filter to IAMStreamSelect throws when the filter lacks
                             ' that interface; the empty Catch then skips the filter.
@@ -43,6 +44,9 @@ Public Class frmTrackSelect
                                         lvItem.SubItems.Add(ppszName)
                                         lvTrack.Items.Add(lvItem)
                                     End If
+                                    If mt IsNot Nothing Then DsUtils.FreeAMMediaType(mt)
+                                    If ppObject IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ppObject)
+                                    If ppUnk IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ppUnk)
                                 Next
                             End If
                         Catch e1 As Exception
@@ -50,7 +54,9 @@ Public Class frmTrackSelect
                         End Try
 
                     End If
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(pGot(0))
                 End While
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(enumFilters)
             End If
         End If
 
@@ -76,10 +82,12 @@ Public Class frmTrackSelect
                 Dim pGot(0) As IBaseFilter
                 Dim filterInfoData As FilterInfo
                 filterInfoData = Nothing
+                Dim row As Integer = 0
 
                 While enumFilters.Next(1, pGot, 0) = 0
                     result = pGot(0).QueryFilterInfo(filterInfoData)
                     If result = 0 Then
+                        If filterInfoData.pGraph IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(filterInfoData.pGraph)
 
                         Try
                             Dim streamSelect As IAMStreamSelect = pGot(0)
@@ -93,13 +101,17 @@ Public Class frmTrackSelect
                                     Dim ppObject As Object = Nothing
                                     Dim ppUnk As Object = Nothing
                                     If streamSelect.Info(i, mt, dwFlags, lcid, dwGroup, ppszName, ppObject, ppUnk) = 0 Then
-                                        ' i is the stream index within the current filter,
+                                        ' row counts the listed streams across all filters and is
                                         ' compared against the selected row index of the list.
-                                        If Not lvTrack.SelectedItems Is Nothing AndAlso i = lvTrack.SelectedIndices(0) Then
+                                        If Not lvTrack.SelectedItems Is Nothing AndAlso row = lvTrack.SelectedIndices(0) Then
                                             ' Enable switches playback to stream i of this filter.
                                             streamSelect.Enable(i, AMStreamSelectEnableFlags.Enable)
                                         End If
+                                        row += 1
                                     End If
+                                    If mt IsNot Nothing Then DsUtils.FreeAMMediaType(mt)
+                                    If ppObject IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ppObject)
+                                    If ppUnk IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(ppUnk)
                                 Next
                             End If
                         Catch ex As Exception
@@ -108,7 +120,9 @@ Public Class frmTrackSelect
 
 
                     End If
+                    System.Runtime.InteropServices.Marshal.ReleaseComObject(pGot(0))
                 End While
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(enumFilters)
             End If
         End If
 

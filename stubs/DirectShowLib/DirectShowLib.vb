@@ -82,6 +82,15 @@ Namespace DirectShowLib
     Public Class AMMediaType
     End Class
 
+    Public Class DsUtils
+        ''' <summary>
+        ''' Frees the format block and the object a media type holds. The stand-in's AMMediaType
+        ''' holds neither, so there is nothing to free.
+        ''' </summary>
+        Public Shared Sub FreeAMMediaType(ByVal mt As AMMediaType)
+        End Sub
+    End Class
+
     Public Interface IBaseFilter
         Function QueryFilterInfo(ByRef pInfo As FilterInfo) As Integer
         ''' <summary>
