@@ -122,25 +122,31 @@ Public Class frmWebView2LoginYoutube
     ''' </summary>
     Private Async Sub saveYoutubeCookieFilePath()
 
-        Dim sessionId As String = ""
+        Try
 
-        Dim cookie As List(Of CoreWebView2Cookie) = Await wb.CoreWebView2.CookieManager.GetCookiesAsync("https://www.youtube.com/")
+            Dim sessionId As String = ""
 
-        For Each c As CoreWebView2Cookie In cookie
+            Dim cookie As List(Of CoreWebView2Cookie) = Await wb.CoreWebView2.CookieManager.GetCookiesAsync("https://www.youtube.com/")
 
-            sessionId &= c.Domain & vbTab & c.IsHttpOnly & vbTab & c.Path & vbTab & c.IsSecure & vbTab & c.Expires & vbTab & c.Name & vbTab & c.Value & vbLf
+            For Each c As CoreWebView2Cookie In cookie
+
+                sessionId &= c.Domain & vbTab & c.IsHttpOnly & vbTab & c.Path & vbTab & c.IsSecure & vbTab & c.Expires & vbTab & c.Name & vbTab & c.Value & vbLf
 
 
-        Next
+            Next
 
-        Dim cookieFilePath As String = clsCommon.getYoutubeCookieFilePath
+            Dim cookieFilePath As String = clsCommon.getYoutubeCookieFilePath
 
-        ' False overwrites any earlier file; text is written as Shift_JIS.
-        Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(cookieFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
+            ' False overwrites any earlier file; text is written as Shift_JIS.
+            Dim sw As System.IO.StreamWriter = New System.IO.StreamWriter(cookieFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
 
-        sw.Write(sessionId)
+            sw.Write(sessionId)
 
-        sw.Close()
+            sw.Close()
+
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
 
     End Sub
 
