@@ -244,8 +244,8 @@ Partial Public Class b
                         currentPositionMilliseconds = charPos / 1000 / 10
                     Else
                         ' With comments only there is no stream to seek. seekBarValue is in
-                        ' seconds, so the new clock is (seekBarValue - skip) * 1000 ms.
-                        currentPositionMilliseconds = (seekBarValue - skipSecondsPrev) * 1000
+                        ' seconds, so the new clock is (seekBarValue - skip) * 1000 ms, not below 0.
+                        currentPositionMilliseconds = Math.Max(0.0, seekBarValue - skipSecondsPrev) * 1000
                     End If
 
                     If bPlaying = PLAY_STAT.PLAYING Then
@@ -407,7 +407,7 @@ Partial Public Class b
                         mainWindow.ms.SetPositions(currentPosition, positionFlag, Nothing, DsLib.AMSeekingSeekingFlags.NoPositioning)
                         currentPositionMilliseconds = currentPosition / 1000 / 10
                     Else
-                        currentPositionMilliseconds = (seekBarValue - WHEEL_SKIP_PREV) * 1000
+                        currentPositionMilliseconds = Math.Max(0.0, seekBarValue - WHEEL_SKIP_PREV) * 1000
                     End If
 
                 Else
