@@ -299,8 +299,10 @@ Partial Public Class b
         f.ShowDialog()
         If f.returnVideoUrl IsNot Nothing AndAlso mainWindow IsNot Nothing Then
             clsCommon.bookmarkHistoryAdd(mainWindow)
-            clsCommon.seqPlayFlg = False
-            clsCommon.seqPlayList.Clear()
+            SyncLock clsCommon.syncPlayNext
+                clsCommon.seqPlayFlg = False
+                clsCommon.seqPlayList.Clear()
+            End SyncLock
             If frmPlayList.isInstance Then
                 frmPlayList.Instance.bDrawPlayingFileList = True
             End If
