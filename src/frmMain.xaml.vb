@@ -163,8 +163,10 @@ Partial Public Class b
                 ' The continuous play list is cleared only when a video is among the dropped
                 ' files. Comment-only drops leave it alone.
                 If Not isCommentOnly Then
-                    clsCommon.seqPlayFlg = False
-                    clsCommon.seqPlayList.Clear()
+                    SyncLock clsCommon.syncPlayNext
+                        clsCommon.seqPlayFlg = False
+                        clsCommon.seqPlayList.Clear()
+                    End SyncLock
                     If frmPlayList.isInstance Then
                         frmPlayList.Instance.bDrawPlayingFileList = True
                     End If
@@ -186,8 +188,10 @@ Partial Public Class b
                     Dim paths As New List(Of String)
                     paths.Add(url)
                     If Me.bCommentFileOnly = False Then
-                        clsCommon.seqPlayFlg = False
-                        clsCommon.seqPlayList.Clear()
+                        SyncLock clsCommon.syncPlayNext
+                            clsCommon.seqPlayFlg = False
+                            clsCommon.seqPlayList.Clear()
+                        End SyncLock
                         If frmPlayList.isInstance Then
                             frmPlayList.Instance.bDrawPlayingFileList = True
                         End If
