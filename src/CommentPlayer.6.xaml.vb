@@ -78,8 +78,10 @@ Partial Public Class b
         ' Replaced rather than edited, so every field of the playing state goes back to its
         ' default.
         playingMovieInfo = New clsPlayingMovieInfo()
-        seqPlayFlg = False
-        seqPlayList.Clear()
+        SyncLock syncPlayNext
+            seqPlayFlg = False
+            seqPlayList.Clear()
+        End SyncLock
         mainWindow.Title = "commeon"
         If frmCommentList.isInstance = True Then
             frmCommentList.Instance.bCommentReload = True
