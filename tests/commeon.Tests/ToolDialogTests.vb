@@ -18,4 +18,14 @@ Public Class ToolDialogTests
             Assert.Equal(expected, CType(f.Controls.Find("txtUrl", True)(0), TextBox).Text)
         End Using
     End Sub
+
+    ' frmStatistics' lists sort on the count column largest first; equal counts compare as equal.
+    <Fact>
+    Public Sub StatisticsCountColumnComparesEqualCountsAsEqual()
+        Dim sorter As New commeon.ListViewItemComparer(2)
+        Dim x As New ListViewItem(New String() {"a", "x", "1,234"})
+        Dim y As New ListViewItem(New String() {"b", "y", "1,234"})
+        Assert.Equal(0, sorter.Compare(x, y))
+        Assert.Equal(0, sorter.Compare(x, x))
+    End Sub
 End Class
