@@ -69,6 +69,35 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub MissingWheelSkipsFallBackToFiveSecondsBothWays()
+        File.WriteAllText(Path.Combine(folder, "commeon.config"),
+            "<config><setting fps=""30"" fps_display=""False"" comment_rows=""15"" comment_display_time=""4"" comment_shift=""0""" &
+            " comment_display_max=""0"" main_window_left=""0"" main_window_top=""0"" /></config>")
+        Assert.True(clsConfig.load())
+        Assert.Equal(5.0, clsConfig.wheel_skip_prev)
+        Assert.Equal(5.0, clsConfig.wheel_skip_next)
+    End Sub
+
+    ''' <summary>
+    ''' load skips a side file it cannot read; the file must be closed again so that save can
+    ''' write it anew.
+    ''' </summary>
+    <Fact>
+    Public Sub UnreadableSideFilesAreWrittenAnewBySave()
+        clsConfig.load()
+        Assert.True(clsConfig.save())
+        Dim sideFiles = {"addfilterlist", "commentposthistorylist", "seekpreviewfilterlist", "keybindlist", "playstatus", "commentshift"}
+        For Each name In sideFiles
+            File.WriteAllText(Path.Combine(folder, "commeon_" & name & ".xml"), "not xml")
+        Next
+        Assert.True(clsConfig.load())
+        Assert.True(clsConfig.save())
+        For Each name In sideFiles
+            Assert.StartsWith("<?xml", File.ReadAllText(Path.Combine(folder, "commeon_" & name & ".xml")))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SaveThenLoadGivesTheSameValuesBack()
         clsConfig.load()
         clsConfig.comment_rows = 20
