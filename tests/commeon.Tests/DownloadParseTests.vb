@@ -51,6 +51,20 @@ Public Class DownloadParseTests
         Assert.Equal("owner", df.nvCommentData.paramsTargets(0).fork)
     End Sub
 
+    ''' <summary>
+    ''' Watch page data without a video object, and with the old DMC info but no media block.
+    ''' </summary>
+    <Theory>
+    <InlineData("{""client"":{""watchTrackId"":""trk1""}}", False, False, Nothing)>
+    <InlineData("{""video"":{""dmcInfo"":{""tracking_id"":""trk2"",""session_api"":{""token"":""{\""service_id\"":\""nicovideo\""}""}}}}", True, True, "trk2")>
+    Public Sub WatchPageDataWithoutVideoOrMediaIsRead(json As String, downloadVideo As Boolean, dmc As Boolean, trackingId As String)
+        Dim df As New clsDownloadFile
+        Dim args As Object() = {False, json, df, downloadVideo}
+        GetType(clsDownloadUtil).GetMethod("html5ApiPage", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
+        Assert.Equal(dmc, CBool(args(0)))
+        Assert.Equal(trackingId, df.tracking_id)
+    End Sub
+
     <Fact>
     Public Sub JikkyoLogUrlGivesChannelAndRange()
         Dim channels As New List(Of clsChannel) From {
