@@ -270,6 +270,7 @@ Partial Public Class frmConfig
         If cd.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             lbl.BackColor = cd.Color
         End If
+        cd.Dispose()
     End Sub
 
     Private Sub btnDefaultColor_Click(sender As Object, e As EventArgs) Handles btnDefaultColor.Click
@@ -358,8 +359,9 @@ Partial Public Class frmConfig
     ''' The filter's property pages in a modal frame; the page array is freed after it closes.
     ''' </summary>
     Private Sub showFilterProperty(af As clsAddFilter)
+        Dim filter As Object = Nothing
         Try
-            Dim filter As Object = Activator.CreateInstance(Type.GetTypeFromCLSID(System.Guid.Parse(af.clsid)))
+            filter = Activator.CreateInstance(Type.GetTypeFromCLSID(System.Guid.Parse(af.clsid)))
             Dim cauuid As DirectShowLib.DsCAUUID
             Dim hr As Integer = CType(filter, DirectShowLib.ISpecifyPropertyPages).GetPages(cauuid)
             If hr = 0 Then
@@ -368,9 +370,10 @@ Partial Public Class frmConfig
                     System.Runtime.InteropServices.Marshal.FreeCoTaskMem(cauuid.pElems)
                 End If
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(filter)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OkOnly)
+        Finally
+            If filter IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(filter)
         End Try
     End Sub
 
