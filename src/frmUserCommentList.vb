@@ -53,7 +53,6 @@ Public Class frmUserCommentList
                 lvCommentList.Items.RemoveAt(idx - 1)
             Next
 
-            lvCommentList.EndUpdate()
             ' Marks the header for the current columnIdx and direction; the default is column 1,
             ' ascending.
             sortMark()
@@ -62,6 +61,8 @@ Public Class frmUserCommentList
 
         Catch ex As Exception
             MsgBox(ex.Message, vbCritical)
+        Finally
+            lvCommentList.EndUpdate()
         End Try
     End Sub
 
