@@ -28,4 +28,19 @@ Public Class ToolDialogTests
         Assert.Equal(0, sorter.Compare(x, y))
         Assert.Equal(0, sorter.Compare(x, x))
     End Sub
+
+    ' frmToGif and frmMovieCut: an encoder run that exits with an error counts as failed, so no
+    ' completion is reported (and the cut's comment file is not saved). CreateControl gives the
+    ' process events a window without Show, whose Load needs the playing movie's info.
+    <Theory>
+    <InlineData(GetType(commeon.frmToGif))>
+    <InlineData(GetType(commeon.frmMovieCut))>
+    Public Sub EncoderRunWithErrorExitFails(formType As Type)
+        Dim windows As Boolean = IO.Path.DirectorySeparatorChar = "\"c
+        Using f As Form = CType(Activator.CreateInstance(formType), Form)
+            f.CreateControl()
+            Dim run = formType.GetMethod("processStartWait", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Assert.False(CBool(run.Invoke(f, {If(windows, "cmd.exe", "/bin/sh"), If(windows, "/c exit 1", "-c ""exit 1""")})))
+        End Using
+    End Sub
 End Class
