@@ -152,6 +152,7 @@ Public Class frmCommentListConfig
         If cd.ShowDialog = Windows.Forms.DialogResult.OK Then
             lblCommentListBackColor.BackColor = cd.Color
         End If
+        cd.Dispose()
     End Sub
 
     '================================================================
@@ -165,6 +166,7 @@ Public Class frmCommentListConfig
         If cd.ShowDialog = Windows.Forms.DialogResult.OK Then
             lblCommentListForeColor.BackColor = cd.Color
         End If
+        cd.Dispose()
     End Sub
 
     '================================================================
@@ -191,6 +193,7 @@ Public Class frmCommentListConfig
         If cd.ShowDialog = Windows.Forms.DialogResult.OK Then
             lblCurrentCommentHighlightColor.BackColor = cd.Color
         End If
+        cd.Dispose()
     End Sub
 
     '================================================================
@@ -204,5 +207,6 @@ Public Class frmCommentListConfig
         If cd.ShowDialog = Windows.Forms.DialogResult.OK Then
             lblPermCommentColor.BackColor = cd.Color
         End If
+        cd.Dispose()
     End Sub
 End Class
