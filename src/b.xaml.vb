@@ -42,8 +42,10 @@ Partial Public Class b
         ' Old comments and play state are reset before the new files are handed over.
         clearCommentList()
         playStatus = New clsPlayStatus()
-        seqPlayFlg = False
-        seqPlayList.Clear()
+        SyncLock syncPlayNext
+            seqPlayFlg = False
+            seqPlayList.Clear()
+        End SyncLock
         If frmPlayList.isInstance Then
             frmPlayList.Instance.bDrawPlayingFileList = True
         End If
