@@ -650,8 +650,10 @@ Public Module clsCommon
         ofd.Multiselect = True
         If ofd.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Return False
         bookmarkHistoryAdd(mainWindow)
-        seqPlayFlg = False
-        seqPlayList.Clear()
+        SyncLock syncPlayNext
+            seqPlayFlg = False
+            seqPlayList.Clear()
+        End SyncLock
         If frmPlayList.isInstance Then frmPlayList.Instance.bDrawPlayingFileList = True
         mainWindow.bStreamingStopFlag = True
         mainWindow.playStartFiles = New List(Of String)(ofd.FileNames)
