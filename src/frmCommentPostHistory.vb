@@ -182,8 +182,10 @@ Public Class frmCommentPostHistory
 
             ' Sequential play is switched off and its list emptied before the single-file list is
             ' handed to mainWindow through its flags.
-            clsCommon.seqPlayFlg = False
-            clsCommon.seqPlayList.Clear()
+            SyncLock clsCommon.syncPlayNext
+                clsCommon.seqPlayFlg = False
+                clsCommon.seqPlayList.Clear()
+            End SyncLock
 
             mainWindow.bStreamingStopFlag = True
             mainWindow.bPlayStart = True
