@@ -75,9 +75,20 @@ Namespace DirectShowLib
 
     Public Structure FilterInfo
         Public achName As String
+        ''' <summary>The graph the filter is in (the real one is IFilterGraph, which IGraphBuilder extends).</summary>
+        Public pGraph As IGraphBuilder
     End Structure
 
     Public Class AMMediaType
+    End Class
+
+    Public Class DsUtils
+        ''' <summary>
+        ''' Frees the format block and the object a media type holds. The stand-in's AMMediaType
+        ''' holds neither, so there is nothing to free.
+        ''' </summary>
+        Public Shared Sub FreeAMMediaType(ByVal mt As AMMediaType)
+        End Sub
     End Class
 
     Public Interface IBaseFilter
