@@ -6,7 +6,7 @@ Imports System.Windows.Media
 Imports System.Windows.Media.Imaging
 Imports System.Windows.Interop
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     ''' <summary>

@@ -3,7 +3,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 Imports System.Windows.Interop
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
 

@@ -6,7 +6,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Input
 Imports DirectShowLib
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     Private bMouseRightDown As Boolean

@@ -6,7 +6,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Media.Imaging
 Imports DsLib = DirectShowLib
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     Friend WithEvents btnStop As System.Windows.Controls.Label

@@ -8,7 +8,7 @@ Imports System.Windows.Threading
 Imports commeon.clsCommon
 Imports DirectShowLib
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
 

@@ -5,7 +5,7 @@ Imports System.Security
 Imports System.Runtime.InteropServices
 Imports System.Windows.Interop
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
     Implements System.Windows.Markup.IComponentConnector
 
@@ -15,7 +15,7 @@ Partial Public Class b
     ''' </summary>
     Private _contentLoaded As Boolean
 
-    Friend WithEvents CommentPlayer As b
+    Friend WithEvents CommentPlayer As CommentPlayerWindow
     Friend WithEvents canvas1 As System.Windows.Controls.Canvas
     Friend WithEvents thumbStackPanel As System.Windows.Controls.StackPanel
     Friend WithEvents btnOpenPlayList As System.Windows.Controls.Button
@@ -45,7 +45,7 @@ Partial Public Class b
         ' element's type differs.
         If (connectionId = 1) Then
             ' Id 1 is the root element, so this field refers to the window itself.
-            Me.CommentPlayer = CType(target,b)
+            Me.CommentPlayer = CType(target,CommentPlayerWindow)
             Return
         End If
         If (connectionId = 2) Then

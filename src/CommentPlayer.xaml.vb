@@ -12,7 +12,7 @@ Imports System.Drawing.Bitmap
 Imports System.Net.Security
 Imports System.Security.Cryptography.X509Certificates
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     Public Sub New()

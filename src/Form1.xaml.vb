@@ -7,7 +7,7 @@ Imports System.Windows.Media.Imaging
 Imports System.Windows.Media.Effects
 
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     ''' <summary>

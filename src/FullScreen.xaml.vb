@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Windows
 Imports System.Windows.Media
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     Private rnd As New Random

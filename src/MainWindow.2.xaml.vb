@@ -4,7 +4,7 @@ Imports SharpDX.DirectWrite
 Imports SharpDX.Mathematics.Interop
 Imports SharpDX.WIC
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
 #Region "メソッド"

@@ -41,7 +41,7 @@ Imports controlPanels
 Imports JikkyouList
 Imports JikkyouChecklist
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     ''' <summary>

@@ -7,7 +7,7 @@ Imports SharpDX.Mathematics.Interop
 Imports Color = System.Windows.Media.Color
 Imports Point = System.Windows.Point
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
 

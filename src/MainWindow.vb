@@ -1,13 +1,13 @@
 ''' <summary>
 ''' The start window (StartupUri MainWindow.xaml). It owns the DirectShow graph and shows the video;
-''' the comment player b lies over it as a separate borderless window and copies its position,
+''' the comment player CommentPlayerWindow lies over it as a separate borderless window and copies its position,
 ''' size and state here. Other threads ask for a new file through bPlayStart/playStartFiles, which
 ''' the timer picks up on this window's thread.
 ''' </summary>
 Partial Public Class MainWindow
     Inherits System.Windows.Window
 
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     '動画用フィルタグラフオブジェクト
     Public gb As DirectShowLib.IGraphBuilder = Nothing
@@ -95,7 +95,7 @@ Partial Public Class MainWindow
         windowMoveAdjust(False, True, True, True, False)
 
         'コメントプレイヤーを作成して動画の上に重ねる
-        commentPlayer = New b()
+        commentPlayer = New CommentPlayerWindow()
         commentPlayer.mainWindow = Me
         commentPlayer.Left = Me.Left
         commentPlayer.Top = Me.Top
@@ -153,7 +153,7 @@ Partial Public Class MainWindow
             saveVolumeCnt += 1
             If saveVolumeCnt = VOLUME_SAVE_TICKS Then saveConfig(False)
             ' 動画再生中はディスプレイの省電力またはスクリーンセーバー起動を抑止する
-            If clsCommon.bRestraintScreenSaver AndAlso commentPlayer.bPlaying = b.PLAY_STAT.PLAYING AndAlso (clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing OrElse clsCommon.playingMovieInfo.isCommentOnlyPlaying) Then SetThreadExecutionState(3UI)
+            If clsCommon.bRestraintScreenSaver AndAlso commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING AndAlso (clsCommon.playingMovieInfo.playingMovieFilePath IsNot Nothing OrElse clsCommon.playingMovieInfo.isCommentOnlyPlaying) Then SetThreadExecutionState(3UI)
 
             If clsCommon.ipcServer IsNot Nothing AndAlso clsCommon.ipcServer.RemoteObject.bNewVideoOpen Then
                 clsCommon.ipcServer.RemoteObject.bNewVideoOpen = False
@@ -186,7 +186,7 @@ Partial Public Class MainWindow
     ''' entry starts; without a playlist playListEnd decides: 1 repeats, 2 closes the application.
     ''' </summary>
     Private Sub checkVideoEnd()
-        If ms Is Nothing OrElse commentPlayer.bPlaying <> b.PLAY_STAT.PLAYING Then
+        If ms Is Nothing OrElse commentPlayer.bPlaying <> CommentPlayerWindow.PLAY_STAT.PLAYING Then
             endStopwatch.Reset()
             Return
         End If
@@ -280,7 +280,7 @@ Partial Public Class MainWindow
         If movieFile IsNot Nothing Then
             If Not videoLoad(movieFile) Then
                 clsCommon.playingMovieInfo.errMsg = "再生できませんでした。" & movieFile
-                commentPlayer.bPlaying = b.PLAY_STAT.STOPPING
+                commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.STOPPING
                 clsCommon.sw.Reset()
                 Return
             End If
@@ -330,7 +330,7 @@ Partial Public Class MainWindow
         Dim imp As New System.Windows.Controls.Image
         imp.Source = New System.Windows.Media.Imaging.BitmapImage(New Uri("Resources/pause.ico", UriKind.Relative))
         commentPlayer.btnPlay.Content = imp
-        commentPlayer.bPlaying = b.PLAY_STAT.PLAYING
+        commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING
         If clsCommon.PLAY_START_FULL_SCREEN Then commentPlayer.fullScreen()
 
         ' コメントファイルが無い(or 設定で常に)ときはサイトから取得する
@@ -538,7 +538,7 @@ Partial Public Class MainWindow
 
     Public Sub videoPlayForReload()
         If mc Is Nothing Then Return
-        If commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then
+        If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
             mc.Run()
         Else
             mc.Pause()

@@ -9,7 +9,7 @@ Imports System.Threading
 Imports System.Windows.Media
 Imports System.Windows.Media.Imaging
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     '-------------------------------------------------------------------------------

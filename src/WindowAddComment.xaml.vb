@@ -7,7 +7,7 @@ Imports System.Text
 Imports System.Xml
 Imports System.Threading
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     Public Sub loadCommentXml(ByVal xmlText As String, ByVal maxDate As Long, ByVal bNicoComment As Boolean, ByVal bNetworkDownload As Boolean, ByVal bVposAdd As Boolean, ByVal minDate As Long, ByVal bYoutubeComment As Boolean, ByVal bExtraComment As Boolean)

@@ -8,7 +8,7 @@ Imports System.Windows.Media.Animation
 Imports System.Web.HttpUtility
 Imports System.Runtime.InteropServices
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     Public bCommentShiftReset As Boolean
@@ -23,7 +23,7 @@ Partial Public Class b
     ''' Each shortcut is checked independently, so one key event can trigger several actions. A
     ''' Return in any branch skips every later check, and any exception is swallowed.
     ''' </summary>
-    Public Sub keyDownProc(ByVal e As System.Windows.Input.KeyEventArgs, mainWindow As MainWindow, commentPlayer As b)
+    Public Sub keyDownProc(ByVal e As System.Windows.Input.KeyEventArgs, mainWindow As MainWindow, commentPlayer As CommentPlayerWindow)
         Try
             ' Only the children before the first Border are checked. When a ScrollViewer among
             ' them has focus, the keys are left for the playlist.

@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Text.RegularExpressions
 Imports System.Windows
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     ''' <summary>

@@ -22,7 +22,7 @@ Imports System.Text
 Imports Microsoft.Web.WebView2.Core
 Imports Svg
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     Private forceList As List(Of Integer)

@@ -8,7 +8,7 @@ Imports System.Xml.Serialization
 ''' <summary>
 ''' The right-click menu's playback, file and link items, and the speed menu of btnSpeed.
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     ''' <summary>

@@ -3,7 +3,7 @@ Imports System.Windows
 ''' <summary>
 ''' 設定: the settings dialog (frmConfig), opened from the right-click menu.
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     ''' <summary>

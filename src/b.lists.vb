@@ -3,7 +3,7 @@
 ''' NG settings, comment edit) and the messages that keep the comment list beside the player and
 ''' on the current comment.
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
 
     Private isCommentListFormCreating As Boolean
     Private isCommentEditFormCreating As Boolean

@@ -7,7 +7,7 @@ Imports System.Windows.Input
 ''' menus; CommentPlayer_MouseRightButtonUp sets their check marks from the settings each time
 ''' the menu opens, so the handlers here only change the settings.
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     Private topMostMenu As New MenuItem

@@ -6,7 +6,7 @@ Imports System.Windows
 ''' niconico log dialogs. Downloads run on background threads while saveMessageCnt is -1, and a
 ''' second request meanwhile starts nothing (startCommentThread returns False).
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     ''' <summary>

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The comment player's openers of the playlist window (history, bookmarks, my list, playing list).
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
 
     Private isPlayListFormCreating As Boolean
 

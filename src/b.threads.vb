@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.Threading
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     ''' <summary>

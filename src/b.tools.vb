@@ -5,7 +5,7 @@ Imports System.Windows
 ''' Openers of the tool dialogs that the time label and the right-click menu name: 指定時間に移動
 ''' (frmDirectSeek) and the comment post window (frmCommentArt).
 ''' </summary>
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits Window
 
     Private isCommentArtFormCreating As Boolean

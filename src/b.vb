@@ -4,7 +4,7 @@ Imports System.Web.HttpUtility
 Imports System.Windows.Media.Animation
 Imports System.Xml
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
 #Region "getReplayChatAnalyse"

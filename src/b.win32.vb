@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
 #Region "windows api"

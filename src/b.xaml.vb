@@ -13,7 +13,7 @@ Imports Microsoft.Web.WebView2.Core
 Imports System.Windows.Media.Animation
 
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
 	Inherits System.Windows.Window
 
 	Public mainWindow As MainWindow

@@ -635,7 +635,7 @@ Public Module clsCommon
 
     ''' <summary>
     ''' The receiving end of the single-copy hand-over (Application.App.Main's IpcClient); the main
-    ''' window creates it and hands its fileList to b.ipcVideoLoad.
+    ''' window creates it and hands its fileList to CommentPlayerWindow.ipcVideoLoad.
     ''' </summary>
     Public ipcServer As IpcServer = Nothing
 
@@ -1324,7 +1324,7 @@ Public Module clsCommon
     ''' comment is shown at once, goes into the post history (saveCommentPostHistory) and the
     ''' text boxes are emptied.
     ''' </summary>
-    Public Sub nicoCommentPost(ByVal mainWindow As MainWindow, ByVal player As b, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
+    Public Sub nicoCommentPost(ByVal mainWindow As MainWindow, ByVal player As CommentPlayerWindow, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
         login()
         If userSessionCookie Is Nothing Then
             MsgBox("ログインできません。", MsgBoxStyle.Critical, "エラー")
@@ -1426,7 +1426,7 @@ Public Module clsCommon
     ''' <summary>
     ''' ひまわり動画: its comment download (getHimaComment) is empty, and no post is made either.
     ''' </summary>
-    Public Sub himaCommentPost(ByVal mainWindow As MainWindow, ByVal player As b, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
+    Public Sub himaCommentPost(ByVal mainWindow As MainWindow, ByVal player As CommentPlayerWindow, ByVal txtCommand As System.Windows.Forms.TextBox, ByVal txtComment As System.Windows.Forms.TextBox, ByVal txtVpos As System.Windows.Forms.TextBox, ByVal wpfTextBox As System.Windows.Controls.TextBox)
     End Sub
 #End Region
 

@@ -5,7 +5,7 @@ Partial Public Class frmPlayList
     ''' Set by the owner before any menu that reads it (sort, shuffle, paste) is used.
     ''' </summary>
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     Dim copyNode As TreeNode
 

@@ -1,7 +1,7 @@
 Public Class frmCommentArt
     Public Shared _instance As frmCommentArt
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     Public bTopMost As Boolean = False
     Private mousePoint As System.Windows.Point
 

@@ -26,7 +26,7 @@ Public Class frmCommentEdit
     Public bCommentReload As Boolean = False    'コメントのリロード
     Public bTopMost As Boolean = False          '最前面に移動
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     ''' <summary>
     ''' A copy of commentList in its (time) order; the virtual rows index it.

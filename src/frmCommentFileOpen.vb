@@ -1,6 +1,6 @@
 Public Class frmCommentFileOpen
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     ''' <summary>
     ''' Each entry here lines up by index with the item at the same position in lvCommentFile, so
     ''' both must always be added to together and never reordered apart.
@@ -91,7 +91,7 @@ Public Class frmCommentFileOpen
                 currentPositionMilliseconds = positionMilliseconds / 1000 / 10
                 ' The stopwatch restarts only while playing, so a paused player stays at zero
                 ' until resumed.
-                If commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then
+                If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                     sw.Restart()
                 Else
                     sw.Reset()

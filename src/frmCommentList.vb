@@ -77,7 +77,7 @@ Public Class frmCommentList
     Public bWindowMove As Boolean = False
     Dim bWindowFrameRemove As Boolean = False
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     Dim selectComment As clsComment
 
     Const WM_NCHITTEST = &H84

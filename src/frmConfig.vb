@@ -81,7 +81,7 @@ Partial Public Class frmConfig
     ''' dialog assigns them. Any member reached through them fails with NullReferenceException
     ''' before that.
     ''' </summary>
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     Public mainWindow As MainWindow
 
     ''' <summary>

@@ -5,7 +5,7 @@
 Public Class frmDirectSeek
 
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         Dim seekSecond As Integer = 0
@@ -58,7 +58,7 @@ Public Class frmDirectSeek
             End If
 
             ' Restart zeroes and starts the stopwatch. Reset zeroes it and leaves it stopped.
-            If commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then
+            If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                 sw.Restart()
             Else
                 sw.Reset()

@@ -3,7 +3,7 @@ Public Class frmHimaCommentLog
     Public commentLimit As Integer = 5000
     Public id As String = ""
     Public groupId As String = ""
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     ''' <summary>
     ''' While True, FormClosing cancels every close, so the title bar close box does nothing; only

@@ -39,7 +39,7 @@ Public Class frmLogDownload
         End Get
     End Property
 
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     Public mainWindow As MainWindow
 
     ''' <summary>
@@ -924,7 +924,7 @@ Public Class frmLogDownload
 
             ' The stopwatch restarts only when the player is PLAYING; otherwise it is reset and
             ' left stopped.
-            If commentPlayer.bPlaying = b.PLAY_STAT.PLAYING Then
+            If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                 clsCommon.sw.Restart()
             Else
                 clsCommon.sw.Reset()

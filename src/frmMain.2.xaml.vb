@@ -12,7 +12,7 @@ Imports System.Web
 Imports System.Xml
 
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     ''' <summary>

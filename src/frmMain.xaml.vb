@@ -8,7 +8,7 @@ Imports System.Threading
 Imports System.Xml
 Imports System.Text.RegularExpressions
 
-Partial Public Class b
+Partial Public Class CommentPlayerWindow
     Inherits System.Windows.Window
 
     Friend WithEvents btnPlay As System.Windows.Controls.Label

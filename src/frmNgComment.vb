@@ -5,7 +5,7 @@
 ''' </summary>
 Public Class frmNgComment
 
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     ''' <summary>
     ''' The selected comment's user and text, put in the input boxes ready to be added.
     ''' </summary>

@@ -6,7 +6,7 @@ Public Class frmNicoCommentLog
     Public Shared _instance As frmNicoCommentLog 'シングルトン
     Public minDate As Long
     Public getCnt As Integer
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     ''' <summary>
     ''' While True, FormClosing cancels every close, so the title bar button and Esc leave the
     ''' dialog open. Only btnCancel and getComment clear it.

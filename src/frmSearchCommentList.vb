@@ -1,6 +1,6 @@
 Public Class frmSearchCommentList
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     Private selectComment As clsComment
     Private selectCommentList As New List(Of clsComment)

@@ -6,7 +6,7 @@ Imports System.Threading
 ''' </summary>
 Public Class frmStatistics
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
     Private userCommentList As New List(Of clsUserCommentCount)
     Private selectedUserComment As clsUserCommentCount
     Private selectedModeratorComment As clsComment

@@ -4,7 +4,7 @@ Imports System.Threading
 Public Class frmUserCommentList
 
     Public mainWindow As MainWindow
-    Public commentPlayer As b
+    Public commentPlayer As CommentPlayerWindow
 
     Public argUserId As String
 

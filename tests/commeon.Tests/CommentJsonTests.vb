@@ -4,7 +4,7 @@ Imports System.Text
 Imports Xunit
 
 ''' <summary>
-''' The comment server's answer is read into NvComment.Comment the way b's comment loader reads it.
+''' The comment server's answer is read into NvComment.Comment the way CommentPlayerWindow's comment loader reads it.
 ''' </summary>
 Public Class CommentJsonTests
     <Fact>

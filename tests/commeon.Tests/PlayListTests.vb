@@ -6,7 +6,7 @@ Imports commeon
 
 ''' <summary>
 ''' The playlist window's data: the playing list sorted by clsFileNameSorter (the sort menus and
-''' buttons of frmPlayList and b), and the .cbm bookmark (clsPlayStatus) it opens and imports.
+''' buttons of frmPlayList and CommentPlayerWindow), and the .cbm bookmark (clsPlayStatus) it opens and imports.
 ''' </summary>
 Public Class PlayListTests
 

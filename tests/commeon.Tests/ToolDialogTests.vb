@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' The tool dialogs whose classes load under Mono (no MainWindow or b field).
+''' The tool dialogs whose classes load under Mono (no MainWindow or CommentPlayerWindow field).
 ''' </summary>
 Public Class ToolDialogTests
     ' frmFileDetail (the playlist's ファイルの詳細): the page of a file is guessed from its name, a
