@@ -2,7 +2,7 @@ Imports System.Resources
 Imports Xunit
 
 ''' <summary>
-''' CommentPlayerWindow.InitializeComponent (CommentPlayer.7.xaml.vb) loads "/commeon;component/commentplayer.xaml":
+''' CommentPlayerWindow.InitializeComponent (CommentPlayerWindow.g.vb) loads "/commeon;component/commentplayer.xaml":
 ''' the compiled view must stand in the assembly's WPF resources under that name.
 ''' </summary>
 Public Class CommentPlayerViewTests

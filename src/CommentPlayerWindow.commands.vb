@@ -350,7 +350,7 @@ Partial Public Class CommentPlayerWindow
 
     ''' <summary>
     ''' 枠なし: with the frame removed and no resize border, the window keeps no native resize
-    ''' border either; it resizes itself from its edges (CommentPlayer.3.xaml.vb MouseMove).
+    ''' border either; it resizes itself from its edges (CommentPlayerWindow.mouseMove.vb MouseMove).
     ''' </summary>
     Private Sub removeFrame()
         If bWindowFramRemove AndAlso bWindowResizeBorder = False Then
