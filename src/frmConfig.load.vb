@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Load fills every control from the shared settings (clsCommon) and takes the prev* snapshots
-''' OK compares against; the handlers here edit the controls, and OK (frmConfig.3.vb) copies them
+''' OK compares against; the handlers here edit the controls, and OK (frmConfig.save.vb) copies them
 ''' back.
 ''' </summary>
 Partial Public Class frmConfig
