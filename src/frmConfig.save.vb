@@ -408,7 +408,7 @@ Partial Public Class frmConfig
     ''' Runs for OK, Cancel and the close box alike. It remembers the selected tab, reapplies the
     ''' control opacity, and drops the cached file name and speed button bitmaps.
     ''' </summary>
-    Private Sub frmCommentPlayerConfig_FormClosing(sender As Object, e As FormClosingEventArgs) _
+    Private Sub frmConfig_FormClosing(sender As Object, e As FormClosingEventArgs) _
     Handles Me.FormClosing
         clsCommon.commentPlayerConfigTabIndex = tcMain.SelectedIndex
         ' This undoes any opacity preview made while the dialog was open, unless OK already copied

@@ -24,7 +24,7 @@ Public Class frmMovieCut
     ''' <summary>
     ''' 初期化
     ''' </summary>
-    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmMovieCut_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         '前回の設定を復元
         rbRotateNone.Checked = True
 
@@ -338,7 +338,7 @@ Public Class frmMovieCut
         End If
     End Function
 
-    Private Sub frmMain_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub frmMovieCut_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         If isProcessing = True Then
             ' This can fire mid-encode, because the wait loop keeps pumping messages.
             If MsgBox("処理中ですが終了してもよろしいですか？", MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.Question) = MsgBoxResult.Cancel Then
@@ -363,7 +363,7 @@ Public Class frmMovieCut
         bAbort = True
     End Sub
 
-    Private Sub frmMain_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+    Private Sub frmMovieCut_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         sizeChange()
     End Sub
 

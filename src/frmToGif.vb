@@ -11,7 +11,7 @@ Public Class frmToGif
     '----------------------------------------------------------------------------
     '・ロード
     '----------------------------------------------------------------------------
-    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmToGif_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         txtFfmpegPath.Text = clsCommon.FFMPEG_PATH
         txtGifWidth.Text = clsCommon.GIF_WIDTH
         txtGifFps.Text = clsCommon.GIF_FPS
@@ -233,7 +233,7 @@ Public Class frmToGif
     '----------------------------------------------------------------------------
     '・閉じる
     '----------------------------------------------------------------------------
-    Private Sub frmMain_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
+    Private Sub frmToGif_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         If isProcessing Then
             If MsgBox("処理中ですが終了してもよろしいですか？", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Cancel Then
                 e.Cancel = True
@@ -261,7 +261,7 @@ Public Class frmToGif
     '----------------------------------------------------------------------------
     '・フォーム
     '----------------------------------------------------------------------------
-    Private Sub frmMain_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
+    Private Sub frmToGif_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         sizeChange()
     End Sub
     Private Sub sizeChange()

@@ -3,7 +3,7 @@ Public Class frmTrackSelect
     Inherits System.Windows.Forms.Form
     Public mainWindow As MainWindow
 
-    Private Sub frmAudioSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmTrackSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Fits the controls to the client area before the form first shows.
         controlReset()
 
