@@ -532,7 +532,7 @@ Partial Public Class CommentPlayerWindow
                 For Each strSelect As String In vote.selection
                     num += 1
                     Dim strNum As String = num & ". " & strSelect
-                    Dim strPerCent As String = (CDbl(vote.answerPercent(num - 1)) * 100).ToString("##0.0") & "%"
+                    Dim strPerCent As String = (vote.answerPercent(num - 1) * 100).ToString("##0.0") & "%"
                     strResult &= strNum & " (" & strPerCent & ")" & vbCrLf
                 Next
                 comment.comment = strResult

@@ -78,14 +78,14 @@ Partial Public Class CommentPlayerWindow
             If (comment.colorRGB.R = 0 And comment.colorRGB.G = 0 And comment.colorRGB.B = 0 And outlineColor.R = 0 And outlineColor.G = 0 And outlineColor.B = 0) Then
                 outlineC = System.Drawing.Color.FromArgb(255, 192, 192, 192)
             Else
-                outlineC = System.Drawing.Color.FromArgb(255, CType(outlineColor.R, Integer), CType(outlineColor.G, Integer), CType(outlineColor.B, Integer))
+                outlineC = System.Drawing.Color.FromArgb(255, outlineColor.R, outlineColor.G, outlineColor.B)
             End If
 
             Dim outlineC2 As System.Drawing.Color
             If (comment.colorRGB.R = 0 And comment.colorRGB.G = 0 And comment.colorRGB.B = 0 And outlineColor.R = 0 And outlineColor.G = 0 And outlineColor.B = 0) Then
                 outlineC2 = System.Drawing.Color.FromArgb(255, 128, 128, 128)
             Else
-                outlineC2 = System.Drawing.Color.FromArgb(255, CType(outlineColor.R, Integer), CType(outlineColor.G, Integer), CType(outlineColor.B, Integer))
+                outlineC2 = System.Drawing.Color.FromArgb(255, outlineColor.R, outlineColor.G, outlineColor.B)
             End If
 
             ' The shadow distance and edge width are set for a 1080 draw height and scaled
@@ -452,13 +452,13 @@ Partial Public Class CommentPlayerWindow
                             Dim nicoruText As String = ""
                             nicoruText = "(" & comment.nicoru & ")"
 
-                            Dim size As Single = CType(comment.fontSize / 2, Single)
+                            Dim size As Single = comment.fontSize / 2
                             If (size < 1) Then
                                 size = 1
                             End If
 
-                            tFText = New System.Windows.Media.FormattedText(nicoruText, System.Globalization.CultureInfo.CurrentCulture, System.Windows.FlowDirection.LeftToRight, New System.Windows.Media.Typeface(New System.Windows.Media.FontFamily(getDrawFont(comment)), getDrawFontStyle(comment), getDrawFontBold(comment), System.Windows.FontStretches.Normal), CType(size, Double), New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(comment.colorRGB.A, CType(&HFF, Byte), CType(&HC0, Byte), CType(&H0, Byte))), System.Windows.Media.VisualTreeHelper.GetDpi(Me).PixelsPerDip)
-                            tFTextKage = New System.Windows.Media.FormattedText(nicoruText, System.Globalization.CultureInfo.CurrentCulture, System.Windows.FlowDirection.LeftToRight, New System.Windows.Media.Typeface(New System.Windows.Media.FontFamily(getDrawFont(comment)), getDrawFontStyle(comment), getDrawFontBold(comment), System.Windows.FontStretches.Normal), CType(size, Double), New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(comment.colorRGB.A, CType(&HC0, Byte), CType(&H80, Byte), CType(&H0, Byte))), System.Windows.Media.VisualTreeHelper.GetDpi(Me).PixelsPerDip)
+                            tFText = New System.Windows.Media.FormattedText(nicoruText, System.Globalization.CultureInfo.CurrentCulture, System.Windows.FlowDirection.LeftToRight, New System.Windows.Media.Typeface(New System.Windows.Media.FontFamily(getDrawFont(comment)), getDrawFontStyle(comment), getDrawFontBold(comment), System.Windows.FontStretches.Normal), size, New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(comment.colorRGB.A, CType(&HFF, Byte), CType(&HC0, Byte), CType(&H0, Byte))), System.Windows.Media.VisualTreeHelper.GetDpi(Me).PixelsPerDip)
+                            tFTextKage = New System.Windows.Media.FormattedText(nicoruText, System.Globalization.CultureInfo.CurrentCulture, System.Windows.FlowDirection.LeftToRight, New System.Windows.Media.Typeface(New System.Windows.Media.FontFamily(getDrawFont(comment)), getDrawFontStyle(comment), getDrawFontBold(comment), System.Windows.FontStretches.Normal), size, New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(comment.colorRGB.A, CType(&HC0, Byte), CType(&H80, Byte), CType(&H0, Byte))), System.Windows.Media.VisualTreeHelper.GetDpi(Me).PixelsPerDip)
 
                             commentSizeWidth = tFText.WidthIncludingTrailingWhitespace + 1
                         End If

@@ -37,7 +37,7 @@ Partial Public Class CommentPlayerWindow
                 bb.dwFlags = 3
                 ' The blur region handed to DWM is a zero-size elliptic region, not the whole
                 ' client area.
-                Dim hRgn As IntPtr = CType(CreateEllipticRgn(0, 0, 0, 0), IntPtr)
+                Dim hRgn As IntPtr = CreateEllipticRgn(0, 0, 0, 0)
                 bb.hRgnBlur = hRgn
                 DwmEnableBlurBehindWindow(hwnd, bb)
             Catch ex As Exception
@@ -232,7 +232,7 @@ Partial Public Class CommentPlayerWindow
 
         For Each speedValue In speedXList
             Dim speedXMenuItem As New MenuItem()
-            speedXMenuItem.Header = CStr(speedValue) & "倍"
+            speedXMenuItem.Header = speedValue & "倍"
             ' Every preset item shares the speedX handler; the Double in Tag is what tells them
             ' apart.
             speedXMenuItem.Tag = speedValue

@@ -655,7 +655,7 @@ Partial Public Class CommentPlayerWindow
 
                     ' Returning here skips the stopwatch and timer updates below.
                     If mainWindow.ms Is Nothing Then Exit Sub
-                    Dim llPos As Long = CLng(0)
+                    Dim llPos As Long = 0
                     clsCommon.limitCurrentPostion(llPos)
                     ' NoPositioning for the stop argument leaves the stop position as it was.
                     mainWindow.ms.SetPositions(llPos, seekOption, Nothing, AMSeekingSeekingFlags.NoPositioning)

@@ -50,7 +50,7 @@ Public Class clsCommentDetailOwnerDraw
 
                             haveEmojiImage = True
                             'テキスト文字のフォントサイズに合わせてリサイズ
-                            Dim imageScale As Double = CDbl(textBox.Font.Height) / CDbl(emojiImage.Height)
+                            Dim imageScale As Double = textBox.Font.Height / emojiImage.Height
                             ' Each picture is scaled to the text box font height, keeping its
                             ' aspect ratio. For example, a font height of 18 and a 36x36 emoji
                             ' give a scale of 0.5 and add 18 to the width.
@@ -92,7 +92,7 @@ Public Class clsCommentDetailOwnerDraw
                             clsDto.commentImageOwnerDraw = bmp
                             emojiImageOwnerDrawList.Add(clsDto)
 
-                            totalWidth = CInt(totalWidth + bmp.Width * (CDbl(maxHeight) / CDbl(bmp.Height)))
+                            totalWidth = CInt(totalWidth + bmp.Width * (maxHeight / bmp.Height))
                         End Using
                     End If
                 Next
@@ -127,7 +127,7 @@ Public Class clsCommentDetailOwnerDraw
                             clsDto.commentImageOwnerDraw = bmp
                             emojiImageOwnerDrawList.Add(clsDto)
 
-                            totalWidth = CInt(totalWidth + bmp.Width * (CDbl(maxHeight) / CDbl(bmp.Height)))
+                            totalWidth = CInt(totalWidth + bmp.Width * (maxHeight / bmp.Height))
                         End Using
                     End If
 
@@ -143,7 +143,7 @@ Public Class clsCommentDetailOwnerDraw
 
                         haveEmojiImage = True
                         'テキスト文字のフォントサイズに合わせてリサイズ
-                        Dim imageScale As Double = CDbl(textBox.Font.Height) / CDbl(stickerImage.Height)
+                        Dim imageScale As Double = textBox.Font.Height / stickerImage.Height
                         totalWidth = CInt(totalWidth + stickerImage.Width * imageScale)
                     Else
                         '絵文字画像が見つからない時は文字のみとする
@@ -164,7 +164,7 @@ Public Class clsCommentDetailOwnerDraw
                     For Each clsDto As clsYoutubeEmojiImage In emojiImageOwnerDrawList
                         'テキスト文字のフォントサイズに合わせてリサイズ
                         If clsDto.isEmoji Then
-                            Dim imageScale As Double = CDbl(maxHeight) / CDbl(clsDto.emojiImageOwnerDraw.Height)
+                            Dim imageScale As Double = maxHeight / clsDto.emojiImageOwnerDraw.Height
                             g.DrawImage(clsDto.emojiImageOwnerDraw, New System.Drawing.Rectangle(CInt(posX), 0, CInt(clsDto.emojiImageOwnerDraw.Width * imageScale), CInt(clsDto.emojiImageOwnerDraw.Height * imageScale)))
                             posX = CSng(posX + clsDto.emojiImageOwnerDraw.Width * imageScale)
                             ' Each picture is disposed right after it is drawn, so the list
@@ -172,7 +172,7 @@ Public Class clsCommentDetailOwnerDraw
                             ' until this point.
                             clsDto.emojiImageOwnerDraw.Dispose()
                         Else
-                            Dim imageScale As Double = CDbl(maxHeight) / CDbl(clsDto.commentImageOwnerDraw.Height)
+                            Dim imageScale As Double = maxHeight / clsDto.commentImageOwnerDraw.Height
                             g.DrawImage(clsDto.commentImageOwnerDraw, New System.Drawing.Rectangle(CInt(posX), 0, CInt(clsDto.commentImageOwnerDraw.Width * imageScale), CInt(clsDto.commentImageOwnerDraw.Height * imageScale)))
                             posX = CSng(posX + clsDto.commentImageOwnerDraw.Width * imageScale)
                             clsDto.commentImageOwnerDraw.Dispose()
@@ -265,8 +265,8 @@ Public Class clsCommentDetailOwnerDraw
                     'テキストレイアウト
                     Using textLayout As New DirectWrite.TextLayout(factory, textString, textFormat, Single.MaxValue, Single.MaxValue)
                         'Widthはスペース1個に対して1になるので使わない
-                        Dim tmpWidth As Integer = CInt(CDbl(textLayout.Metrics.WidthIncludingTrailingWhitespace))
-                        Dim tmpHeight As Integer = CInt(CDbl(textLayout.Metrics.Height))
+                        Dim tmpWidth As Integer = CInt(textLayout.Metrics.WidthIncludingTrailingWhitespace)
+                        Dim tmpHeight As Integer = CInt(textLayout.Metrics.Height)
 
                         ' RenderTargetのプロパティ
                         Dim renderTargetProp As New RenderTargetProperties() With {

@@ -547,7 +547,7 @@ Public Class clsCommentListOwnerDraw
                     Dim g As Integer = Math.Floor((rgbValue - r * 256 * 256) / 256)
                     Dim b As Integer = rgbValue Mod 256
 
-                    Return Color.FromArgb(255, CInt(r), CInt(g), CInt(b))
+                    Return Color.FromArgb(255, r, g, b)
                 Catch ex As Exception
 
                 End Try

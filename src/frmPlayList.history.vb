@@ -667,11 +667,11 @@ Partial Public Class frmPlayList
                 If originalIndex > targetIndex Then
                     clsCommon.playListHistory.RemoveAt(originalIndex + 1)
                     lvHistory.Items.RemoveAt(originalIndex + 1)
-                    lvHistory.Items(CInt(targetIndex)).Selected = True
+                    lvHistory.Items(targetIndex).Selected = True
                 Else
                     clsCommon.playListHistory.RemoveAt(originalIndex)
                     lvHistory.Items.RemoveAt(originalIndex)
-                    lvHistory.Items(CInt(targetIndex - 1)).Selected = True
+                    lvHistory.Items(targetIndex - 1).Selected = True
                 End If
             End If
 

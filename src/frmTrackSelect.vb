@@ -29,7 +29,7 @@ Public Class frmTrackSelect
                             If streamSelect.Count(cStreams) = 0 Then
                                 ' When cStreams is 0 the loop does not run, so the filter adds no
                                 ' rows.
-                                For i As Integer = 0 To CInt(cStreams - 1)
+                                For i As Integer = 0 To cStreams - 1
                                     Dim mt As AMMediaType = Nothing
                                     Dim dwFlags As AMStreamSelectInfoFlags = AMStreamSelectInfoFlags.Disabled
                                     Dim lcid, dwGroup As Integer
@@ -93,7 +93,7 @@ Public Class frmTrackSelect
                             Dim streamSelect As IAMStreamSelect = pGot(0)
                             Dim cStreams As Integer
                             If streamSelect.Count(cStreams) = 0 Then
-                                For i As Integer = 0 To CInt(cStreams - 1)
+                                For i As Integer = 0 To cStreams - 1
                                     Dim mt As AMMediaType = Nothing
                                     Dim dwFlags As AMStreamSelectInfoFlags = AMStreamSelectInfoFlags.Disabled
                                     Dim lcid, dwGroup As Integer

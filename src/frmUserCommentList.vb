@@ -57,7 +57,7 @@ Public Class frmUserCommentList
             ' ascending.
             sortMark()
 
-            tsslResult.Text = CStr(commentList.Count) & "ｺﾒ"
+            tsslResult.Text = commentList.Count & "ｺﾒ"
 
         Catch ex As Exception
             MsgBox(ex.Message, vbCritical)
@@ -513,7 +513,7 @@ Public Class frmUserCommentList
                     Else
                         item.Visible = True
                         If selectComment.nicoru > 0 Then
-                            tsmiNicoru.Text = "このコメントをニコる (" & CStr(clsCommon.selectComment.nicoru) & ")"
+                            tsmiNicoru.Text = "このコメントをニコる (" & clsCommon.selectComment.nicoru & ")"
                         Else
                             tsmiNicoru.Text = "このコメントをニコる (0)"
                         End If
