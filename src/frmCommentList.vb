@@ -1004,7 +1004,7 @@ Public Class frmCommentList
                 ' 120450.
                 currentPositionMilliseconds = vTime / 1000 / 1000 / 10 * 1000
             End If
-            If commentPlayer.bPlaying = 0 Then
+            If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                 sw.Restart()
             Else
                 sw.Reset()

@@ -54,7 +54,7 @@ Public Class frmHimaCommentLog
             clsCommon.getCurrentPosition(pos)
             ' pos is divided by 10,000; for example, 50,000,000 gives 5000.
             clsCommon.currentPositionMilliseconds = (pos / 1000) / 10
-            If commentPlayer.bPlaying = False Then
+            If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                 clsCommon.sw.Restart()
             Else
                 clsCommon.sw.Reset()

@@ -329,7 +329,7 @@ Public Class frmSearchCommentList
                     Dim pos As Double = (commentList.Item(item.Index).vpos / 100) - (clsCommon.logElapsedMilliseconds / 1000)
                     commentPlayer.seekBarValue = pos
                 End If
-                If Me.commentPlayer.bPlaying = False Then
+                If Me.commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                     clsCommon.sw.Restart()
                 Else
                     clsCommon.sw.Reset()

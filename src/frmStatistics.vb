@@ -438,7 +438,7 @@ Public Class frmStatistics
                 commentPlayer.seekBarValue = currentpos
             End If
 
-            If commentPlayer.bPlaying = False Then
+            If commentPlayer.bPlaying = CommentPlayerWindow.PLAY_STAT.PLAYING Then
                 clsCommon.sw.Restart()
             Else
                 clsCommon.sw.Reset()
