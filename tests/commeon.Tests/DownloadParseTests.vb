@@ -12,7 +12,7 @@ Imports commeon
 Public Class DownloadParseTests
 
     ''' <summary>
-    ''' The watch page's data-api-data, as pageAccess hands it to html5ApiPage (first commit's code).
+    ''' The watch page's data-api-data, as pageAccess hands it to html5ApiPage.
     ''' </summary>
     <Fact>
     Public Sub WatchPageDataFillsDownloadFile()
