@@ -75,11 +75,14 @@ Public Class frmKeyBindConfig
     End Sub
 
     Private Sub btnInitialize_Click(sender As Object, e As EventArgs) Handles btnInitialize.Click
-        ' This replaces the shared list at once, so a later Cancel does not bring back the earlier
-        ' bindings.
+        ' The defaults are drawn from a fresh list and the shared list is put back, so only OK
+        ' stores them and a later Cancel keeps the earlier bindings.
+        Dim prev As New List(Of clsKeyBind)(keyBindList)
         keyBindList.Clear()
         initKeyBind()
         drawKeyBindList()
+        keyBindList.Clear()
+        keyBindList.AddRange(prev)
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click

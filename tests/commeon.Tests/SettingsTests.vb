@@ -185,6 +185,19 @@ Public Class SettingsTests
         Assert.Equal(clsCommon.keyBindList.Count, clsCommon.keyBindList.Select(Function(k) k.bCtrl & "," & k.bShift & "," & k.keyCode).Distinct().Count())
     End Sub
 
+    ' frmKeyBindConfig's 初期化 only shows the defaults: OK stores them, Cancel keeps the bindings.
+    <Fact>
+    Public Sub KeyBindResetThenCancelKeepsTheBindings()
+        clsCommon.keyBindList.Add(New clsKeyBind("一時停止/再生", True, True, 101))
+        Using f As New frmKeyBindConfig()
+            f.Show()
+            CType(f.Controls.Find("btnInitialize", True)(0), System.Windows.Forms.Button).PerformClick()
+            Assert.True(CType(f.Controls.Find("lvKeyBind", True)(0), System.Windows.Forms.ListView).Items.Count > 1)
+            CType(f.Controls.Find("btnCancel", True)(0), System.Windows.Forms.Button).PerformClick()
+        End Using
+        Assert.Equal(101, clsCommon.keyBindList.Single().keyCode)
+    End Sub
+
     <Theory>
     <InlineData(6512L, "00:01:05")>
     <InlineData(366099L, "01:01:00")>
